@@ -104,6 +104,7 @@ Module basCfg
     Private Const LIB_OptionChkExtendedInserts As String = "OptionChkExtendedInserts"
     Private Const LIB_OptionLogFileGameLocation As String = "OptionLogFileGameLocation"
     Private Const LIB_OptionChkOverWriteLogFileGame As String = "OptionChkOverWriteLogFileGame"
+    Private Const LIB_OptionChkRUProperties As String = "OptionChkRUProperties"
     Private Const LIB_OptionMisGameFolder As String = "OptionMisGameFolder"
     Private Const LIB_OptionFolderLogFileCmdLine As String = "OptionFolderLogFileCmdLine"
 
@@ -356,6 +357,10 @@ Module basCfg
         If getInnerText(xmldocument, SUB_SECTION_OPT, LIB_OptionChkOverWriteLogFileGame, OptionChkOverWriteLogFileGame) Then
         End If
 
+        'Option RU properties
+        If getInnerText(xmldocument, SUB_SECTION_OPT, LIB_OptionChkRUProperties, OptionChkRUProperties) Then
+        End If
+
         'Option folder mission game
         If getInnerText(xmldocument, SUB_SECTION_OPT, LIB_OptionMisGameFolder, OptionMisGameFolder) Then
         End If
@@ -593,6 +598,10 @@ Module basCfg
 
             'Option overwrite log game
             If setInnerText(configXmlDocument, SUB_SECTION_OPT, LIB_OptionChkOverWriteLogFileGame, OptionChkOverWriteLogFileGame) Then
+            End If
+
+            'Option RU properties
+            If setInnerText(configXmlDocument, SUB_SECTION_OPT, LIB_OptionChkRUProperties, OptionChkRUProperties) Then
             End If
 
             'Option folder mission game

@@ -109,7 +109,7 @@ ErrorHandler:
                             strSS = "production data"
                         End If
                         If intIsFL = 1 Then
-                            strPilotName = strGetPilotByAircraft(rsReconPoints.Fields("Recon_Unit").Value & "0")
+                            strPilotName = strGetPilotByAircraft(rsLastMissionRecon.Fields("Recon_Unit").Value & "0")
                             If strPilotName = "AI" Then
                                 strPilotCivilianName = " flight "
                             Else

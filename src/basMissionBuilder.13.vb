@@ -9,23 +9,6 @@ Imports ADODB
 ''' </summary>
 Module basMissionBuilder
     '====================================================================================================
-    Public strThisMissionName As String
-    Public strThisMissionMap As String
-    Private hashTarget As Hashtable
-    Private hashTargetSuburb As Hashtable
-    Private strTargetsRed As String
-    Private strTargetsBlue As String
-    Private strPropertiesRed As String
-    Private strPropertiesBlue As String
-    Private strMissionWingList As String
-    Public strMissionStationary As String
-    ''' <summary>
-    ''' Running counter for static object names ("5_Static", "6_Static", ...). It is module-level,
-    ''' so numbering carries on across calls and names stay unique within the mission.
-    ''' </summary>
-    Public intStatic As Integer
-    Private strSQLUNM As String
-    '====================================================================================================
     'CREATES MISSION TARGET LIST FOR LOADPLAN
     Private Sub subGenerateInfrastructureTargets(ByVal item As Integer)
         ' Every hashTarget key is either an industrial installation, a railway station or, failing

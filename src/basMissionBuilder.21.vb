@@ -89,7 +89,7 @@ Partial Module basMissionBuilder
 			rsTempDB.Close()
 			' do installations refit
 			
-			If modCfg.User.Item(item).DatabaseProvider = "mysql" Then
+			If modCfg.User(item).DatabaseProvider = "mysql" Then
 				' MySQL spells the string length function LENGTH and the other provider spells it
 				' LEN. Only installations with a non-empty Event_Date are selected, so the others
 				' get no recon decay here.
@@ -164,7 +164,7 @@ Partial Module basMissionBuilder
 					
 					modDB.ExecuteDBCommand(item, strSQL, True)
 				End If
-				strSQL = "UPDATE Ship_Damage_Status SET " & "Total_Damage = " & sngTotalDamage & ", " & "Hull1 = " & sngHull1Damage & ", " & "Hull2 = " & sngHull2Damage & ", " & "Hull3 = " & sngHull3Damage & ", " & "Guns = " & sngGunsDamage & " WHERE " & "Ship_Unit = '" & modDB.strSQLquote(strShipUnit) & "' AND " & "Mission_Name = '" & modDB.strSQLquote(strLastMissionName) & "' AND " & "Ship_Nation = '" & modDB.strSQLquote(strShipNation) & "';"
+				strSQL = "UPDATE Ship_Damage_Status SET " & "Total_Damage = " & sngTentativeTotalDamage & ", " & "Hull1 = " & sngTentativeHull1Damage & ", " & "Hull2 = " & sngTentativeHull2Damage & ", " & "Hull3 = " & sngTentativeHull3Damage & ", " & "Guns = " & sngTentativeGunsDamage & " WHERE " & "Ship_Unit = '" & modDB.strSQLquote(strShipUnit) & "' AND " & "Mission_Name = '" & modDB.strSQLquote(strLastMissionName) & "' AND " & "Ship_Nation = '" & modDB.strSQLquote(strShipNation) & "';"
 				
 				modDB.ExecuteDBCommand(item, strSQL, True)
 				rsTempDB3.MoveNext()

@@ -773,7 +773,7 @@ Partial Module basMissionBuilder
 					End If
 					' Dynamic recon flights are always cut to one aircraft.
 					If CInt(strPlanes) > 1 And blnDynamicRecon Then
-						MessageBox("basMissionBuilder.subMakeAirMission: forcing RECON flight " & Affiliation(item, rsUnits.Fields("Obj_Group_Name").Value, rsUnits.Fields("Obj_Class").Value, rsUnits.Fields("Obj_Nationality").Value) & " to send only 1 aircraft.", MsgBoxStyle.Information)
+						MessageBox("basMissionBuilder.subMakeAirMission: forcing RECON flight " & Affiliation(item, rsUnits.Fields("Obj_Group_Name").Value, rsUnits.Fields("Object_Class").Value, rsUnits.Fields("Obj_Nationality").Value) & " to send only 1 aircraft.", MsgBoxStyle.Information)
 						strPlanes = "1"
 					End If
 					TempFormation = "  " & "Planes " & strPlanes & vbNewLine

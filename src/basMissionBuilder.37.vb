@@ -344,7 +344,7 @@ Partial Module basMissionBuilder
         Try
             ' Ground units only: classes starting with T or A, or VMI, with quantity above 0, from
             ' the last mission on this map. The recordset stays open until subClosersArmyControl.
-            strSQL = "SELECT Start_X_Axis, Start_Y_Axis, Obj_Nationality As Nationality FROM ObjMissionData, Object_Specifications, MissionData WHERE ObjMissionData.Mission_Name = MissionData.Mission_Name AND ObjMissionData.Mission_Name = '" & strSQLText(strLastMissionName) & "' AND ObjMissionData.Obj_Type = Object_Specifications.Object_Type AND ObjMissionData.Quantity > 0 AND MissionData.Map = '" & strSQLText(strThisMissionMap) & "' AND MissionData.Theatre = ObjMissionData.Theatre AND (Object_Specifications.Object_Class LIKE 'T%' OR Object_Specifications.Object_Class LIKE 'A%' OR Object_Specifications.Object_Class = 'VMI')"
+            strSQL = "SELECT Obj_Group_Name, Start_X_Axis, Start_Y_Axis, Obj_Nationality As Nationality FROM ObjMissionData, Object_Specifications, MissionData WHERE ObjMissionData.Mission_Name = MissionData.Mission_Name AND ObjMissionData.Mission_Name = '" & strSQLText(strLastMissionName) & "' AND ObjMissionData.Obj_Type = Object_Specifications.Object_Type AND ObjMissionData.Quantity > 0 AND MissionData.Map = '" & strSQLText(strThisMissionMap) & "' AND MissionData.Theatre = ObjMissionData.Theatre AND (Object_Specifications.Object_Class LIKE 'T%' OR Object_Specifications.Object_Class LIKE 'A%' OR Object_Specifications.Object_Class = 'VMI')"
             Call modDB.openDBRecordset(item, rsArmyControl, strSQL)
         Catch excError As Exception
             MessageBox("subMissionBuilder.subGetrsArmy_Control: " & CStr(Err.Number) & " " & Err.Description, MsgBoxStyle.Critical)

@@ -324,15 +324,15 @@ Partial Module basMissionBuilder
             ' why would anyone bother with a subordinate element if the
             ' leader didn't survive to the next action?
 
-            strNextMissionSeq = DT2SN(DateAdd(DateInterval.Hour, 1, dtLastMissionStart))
+            strNextMissionSeq = DT2SN(DateAdd(DateInterval.Hour, CS_Mission_Length, dtLastMissionStart))
 
             ' need to read in sequentially by task force in unit group sorted by stated task force rank
             ' sort by nation and subsorted by task force name
 
             TempSQL = "SELECT Task_Forces.Nationality, Task_Forces.Unit_Group_Name, Task_Forces.Task_Force_Rank, ObjMissionData.Start_X_Axis, ObjMissionData.Start_Y_Axis, ObjMissionData.Start_Orientation, ObjMissionData.Quantity FROM Task_Forces, ObjMissionData WHERE ObjMissionData.Mission_Name='" & strEscapeSQLText(strLastMissionName) & "' AND Task_Forces.Mission_Sequence = '" & strNextMissionSeq & "' AND Task_Forces.Map = '" & strEscapeSQLText(strThisMissionMap) & "' AND Task_Forces.Unit_Group_Name=ObjMissionData.Obj_Group_Name ORDER BY Task_Forces.Nationality, Task_Forces.Task_Force_Name, Task_Forces.Task_Force_Rank;"
 
-            ' The Task_Forces key here is one hour after the last start. Rows stored under any
-            ' other time stamp are not read.
+            ' The Task_Forces key here is the last start plus the mission length, the same key
+            ' subUpdateTaskForces uses. Rows stored under any other time stamp are not read.
             openDBRecordset(item, oAdjDispRS, TempSQL)
 
             While Not oAdjDispRS.EOF

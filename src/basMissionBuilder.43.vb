@@ -6,15 +6,6 @@ Partial Module basMissionBuilder
 	
 	'This module contains only what is need to generate the mission file
 	'Contains structure declarations and variables used in the mission generator
-	Public Structure SE_Rocket
-		Dim Rocket_Type As String
-		Dim Min_Range As Double
-		Dim Max_Range As Double
-		Dim Load_Period As Integer
-		Dim Uncertainty As Integer
-		Dim Capacity As Integer
-	End Structure
-	
 	Private Structure SE_UrbanTile
 		Dim Tile_X As String
 		Dim Tile_Y As String
@@ -26,16 +17,6 @@ Partial Module basMissionBuilder
 		Dim City As String
 		Dim Sector As String
 		Dim Aggressor As String
-	End Structure
-	
-	Public Structure SE_Ship_Damage
-		Dim Unit As String
-		Dim Type As String
-		Dim Total_Damage As Double
-		Dim Hull1 As Double
-		Dim Hull2 As Double
-		Dim Hull3 As Double
-		Dim Guns As Double
 	End Structure
 	
 	Public Structure SE_TaskForceMember

@@ -31,9 +31,9 @@ Partial Module basMissionBuilder
                     Else 'from off-map suply
                         ' Allied reserves are the default. Nation "G", in either case, switches
                         ' the charge to the Axis reserve.
-                        strSQL = "UPDATE OffMap_Suppy_Reserves SET Allied_OffMap_Reserves = Allied_OffMap_Reserves - " & CStr(intQuantity * intIdleUse) & " WHERE Map = '" & strSQLquote(strThisMap) & "';"
+                        strSQL = "UPDATE OffMap_Supply_Reserves SET Allied_OffMap_Reserves = Allied_OffMap_Reserves - " & CStr(intQuantity * intIdleUse) & " WHERE Map = '" & strSQLquote(strThisMap) & "';"
                         If UCase(strNation) = "G" Then
-                            strSQL = "UPDATE OffMap_Suppy_Reserves SET Axis_OffMap_Reserves = Axis_OffMap_Reserves - " & CStr(intQuantity * intIdleUse) & " WHERE Map = '" & strSQLquote(strThisMap) & "';"
+                            strSQL = "UPDATE OffMap_Supply_Reserves SET Axis_OffMap_Reserves = Axis_OffMap_Reserves - " & CStr(intQuantity * intIdleUse) & " WHERE Map = '" & strSQLquote(strThisMap) & "';"
                         End If
                     End If
                     Call ExecuteDBCommand(item, strSQL, True)

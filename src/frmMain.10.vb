@@ -289,7 +289,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub chkTOUnderFire_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub chkTOUnderFire_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkTOUnderFire.CheckedChanged
         If lockAllEvenement = True Then Exit Sub
 
         If chkTOUnderFire.Checked = True Then

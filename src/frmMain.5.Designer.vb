@@ -423,7 +423,7 @@ Partial Class frmMain
         Me.LblGen = New System.Windows.Forms.Label
         Me.txtCodeRevision = New System.Windows.Forms.Label
         Me.DCSBanner = New System.Windows.Forms.PictureBox
-        Me.timeFENDALIABlock = New System.Windows.Forms.Timer(Me.components)
+        Me.timeSEOWBlock = New System.Windows.Forms.Timer(Me.components)
         Me.GroupBox2.SuspendLayout()
         Me.TabCO.SuspendLayout()
         Me.Generate.SuspendLayout()

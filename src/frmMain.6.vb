@@ -537,9 +537,6 @@ Partial Public Class frmMain
                 StatusLabelTxt("Loading campaign template " & Mid(strMissionTemplateFileName, InStrRev(strMissionTemplateFileName, "/") + 1), False)
                 Call FormRefresh(Me)
                 launchAnalyze(Me, TreeView.SelectedNode.Index, isAnalyzeSuccessful)
-                ' launchAnalyze catches its own exceptions and isAnalyzeSuccessful is not checked,
-                ' so this also runs after a failed analysis.
-                Call isExecuteWebService(TreeView.SelectedNode.Index)
 
             Catch ex As Exception
                 Call MessageBox(("frmMain.cmdImportLog_Click: " & Err.Number & " " & Err.Description), MsgBoxStyle.Exclamation)
@@ -549,6 +546,9 @@ Partial Public Class frmMain
         ' These run after success, failure or a caught exception, and restore the cursor set by
         ' CursorHourGlass.
         Call SearchIfThereAreErrorsAndPostMessage(TreeView.SelectedNode.Index, True, TextBoxMes.Text)
+        ' The web service reports MisDate/MisTime, which the search above loads from the new
+        ' campaign. isAnalyzeSuccessful is not checked, so this also runs after a failed analysis.
+        Call isExecuteWebService(TreeView.SelectedNode.Index)
         Call setEnabledOrDisabledTabs(TreeView.SelectedNode.Index)
         Call refreshCurrentTab(TreeView.SelectedNode.Index, TabCO.SelectedTab.Name)
         Call treeViewModifLibItem(TreeView.SelectedNode.Index)
@@ -577,13 +577,13 @@ Partial Public Class frmMain
             ' The analysis outcome is not checked. The web service call and the refresh steps
             ' below run regardless.
             launchAnalyze(Me, TreeView.SelectedNode.Index, isAnalyzeSuccessful)
-            Call isExecuteWebService(TreeView.SelectedNode.Index)
 
         Catch ex As Exception
             Call MessageBox(("frmMain.cmdAnalyzeLastMission_Click: " & Err.Number & " " & Err.Description), MsgBoxStyle.Exclamation)
         End Try
 
         Call SearchIfThereAreErrorsAndPostMessage(TreeView.SelectedNode.Index, True, TextBoxMes.Text)
+        Call isExecuteWebService(TreeView.SelectedNode.Index)
         Call setEnabledOrDisabledTabs(TreeView.SelectedNode.Index)
         Call refreshCurrentTab(TreeView.SelectedNode.Index, TabCO.SelectedTab.Name)
         Call treeViewModifLibItem(TreeView.SelectedNode.Index)

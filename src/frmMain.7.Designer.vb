@@ -93,7 +93,7 @@ Partial Public Class frmMain
         Me.domainHostAircraft.Items.Add(HOST_AIRCRAFT_VERBOSE_Yak)
         Me.domainHostAircraft.Items.Add(HOST_AIRCRAFT_VERBOSE_Rufe)
         Me.domainHostAircraft.Items.Add(HOST_AIRCRAFT_VERBOSE_Radar)
-        Me.domainHostAircraft.Items.Add("Radar Control (Late)")
+        Me.domainHostAircraft.Items.Add(HOST_AIRCRAFT_VERBOSE_Radar_Late)
         Me.domainHostAircraft.Location = New System.Drawing.Point(415, 11)
         Me.domainHostAircraft.Name = "domainHostAircraft"
         Me.domainHostAircraft.Size = New System.Drawing.Size(148, 20)

@@ -131,7 +131,7 @@ Partial Public Class frmMain
 			' Both an empty archive folder and "undefined" count as no archive folder. Only then,
 			' with overwrite checked, does the log become the single .old copy, replacing any
 			' earlier one.
-			If modCfg.User(item).chkOverWriteLog And Len(Replace(modCfg.User(item).txtAutoArchiveFolder, "undefined", "")) = 0 Then
+			If modCfg.User(item).chkOverWriteLog And Len(Replace(CS_Auto_Archive_Folder, "undefined", "")) = 0 Then
 
 				' Check to see if there is already a File with the same name there, if so then delete it.
 				If fso.FileExists(strNewLogFileLocation) Then

@@ -91,7 +91,7 @@ Partial Public Class frmMain
 
 #Region "Menu.Configure.hostname"
     Private Sub MenuHostName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuHostName.Click
-        Me.txtHost.Enabled = True
+        TxtEnabled(Me.txtHost, True)
         Me.txtHost.Focus()
     End Sub
 #End Region

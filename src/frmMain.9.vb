@@ -87,6 +87,11 @@ Partial Public Class frmMain
         strLastMissionName = strPriorMissionName
         ' strThisMissionMap fills the Map column of the combined unit status and loss rows.
         strThisMissionMap = User(Me.TreeView.SelectedNode.Index).strLoadedSector
+        ' The debrief and the supply below read these as the build and the analysis set them: the
+        ' last mission's start, the next mission's sequence number and the map.
+        dtLastMissionStart = DateAdd(DateInterval.Hour, CDbl(Replace(User(Me.TreeView.SelectedNode.Index).MisTime, ":", ".")), CDate(User(Me.TreeView.SelectedNode.Index).MisDate))
+        strThisMissionSequenceNumber = DT2SN(DateAdd(DateInterval.Hour, CS_Mission_Length, dtLastMissionStart))
+        modMissionAnalyzer.strThisMap = strThisMissionMap
 
         '*****************************
         '   Resolve battlefield status
@@ -144,7 +149,9 @@ Partial Public Class frmMain
                 subLoadClimate(Me.TreeView.SelectedNode.Index, Sector(User(Me.TreeView.SelectedNode.Index).strLoadedSector))
                 SectorTakeoffVector = intTakeoffVector(TreeView.SelectedNode.Index, Sector(User(Me.TreeView.SelectedNode.Index).strLoadedSector))
 
-                subIncrementWeather(Me.TreeView.SelectedNode.Index, Sector(User(Me.TreeView.SelectedNode.Index).strLoadedSector), dtCurrentMissionTime)
+                ' Appends after the last stored row only, so no sequence number is written twice;
+                ' with no row at this hour there is nothing to extend.
+                isExtendWeather(Me.TreeView.SelectedNode.Index, Sector(User(Me.TreeView.SelectedNode.Index).strLoadedSector), dtCurrentMissionTime)
 
                 ProgressBarLabel("Building next day's weather ...")
 

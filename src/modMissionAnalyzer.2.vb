@@ -510,7 +510,7 @@ Partial Module modMissionAnalyzer
 									' the ship.  Subsequent calculations will determine how much returned
 									' to base.
 									sunkenFreight = 1 'destroy all remaining freight
-									subDestroyFreight(item, strIndex, CStr(udtShipDamageEvent.LastHitX), CStr(udtShipDamageEvent.LastHitY), "sunk", udtShipDamageEvent.LastAntagonist, udtShipDamageEvent.LastAntagonistGroup, strEndOfMission, sunkenFreight)
+									subDestroyFreight(item, strIndex, CStr(udtShipDamageEvent.LastHitX), CStr(udtShipDamageEvent.LastHitY), "sunk", udtShipDamageEvent.LastAntagonist, StrMissionName, strEndOfMission, sunkenFreight)
 
 								Else
 									subCalculateShipDamageFromEvents(sngOverallDamage, damage1, damage2, damage3, gunDamage, strShipEventsChunks, sngOverallDamageB, damage1b, damage2b, damage3b, gunDamageB)

@@ -91,7 +91,8 @@ Partial Module modMissionAnalyzer
 
                 ' Keeps the text after the last ".", so "x.y.Z" gives "Z".
                 strGroupNameOurs = Trim(Mid(strTempLines(1), InStrRev(strTempLines(1), ".") + 1))
-                Unit.Object_Class = strObjectClass(item, strGroupNameOurs)
+                Call subParseArmour(strGroupNameOurs, Unit.Object_Type, Unit.Quantity)
+                Unit.Object_Class = basMissionBuilder.getObjectClass(item, Unit.Object_Type)
                 ' An unknown class on a campaign that is not yet initialized flushes the database
                 ' and stops, with isValid False.
                 If Unit.Object_Class = "" And modCfg.User(item).IsCampaignInitialized = False Then
@@ -257,7 +258,9 @@ Partial Module modMissionAnalyzer
                     ' strWayPointLine holds every group already written, joined by "|", so a
                     ' repeated route block adds no second set of rows. The test is a substring
                     ' match on the proper name.
-                    If Left(Unit.Object_Class, 1) = "S" And InStr(strWayPointLine, sngAngle.Item(strObjGroupName)) <= 0 Then
+                    If InStr(strRollingStopTrains, Unit.Object_Group_Name) >= 1 Then
+                        ' Rolling-stop trains get no waypoint rows (their rows were deleted).
+                    ElseIf Left(Unit.Object_Class, 1) = "S" And InStr(strWayPointLine, sngAngle.Item(strObjGroupName)) <= 0 Then
                         strWaypointClause = strWaypointClause & "(" & "'" & Replace(basFiles.StrMissionName, "'", "''") & "'" & "," & "'" & Replace(Unit.Object_Group_Name, "'", "''") & "'" & "," & intWayNode & "," & dblWayY & "," & dblWayX & "," & dblTerrain & "," & dblWayF & "," & intDelay & ")" & ","
                         intWayCount = intWayCount + 1
                     ElseIf InStr(strWayPointLine, sngAngle.Item(strObjGroupName)) <= 0 Then
@@ -284,7 +287,7 @@ Partial Module modMissionAnalyzer
                 End If
             Loop
             ' Trims the trailing comma left by the last appended row.
-            If InStr(strRollingStopTrains, Unit.Object_Group_Name) < 1 Then
+            If intWayCount + intWayNodeCount > 0 Then
                 strUnitClause = Left(strUnitClause, Len(strUnitClause) - 1)
                 strWaypointClause = Left(strWaypointClause, Len(strWaypointClause) - 1)
 

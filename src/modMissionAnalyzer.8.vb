@@ -232,7 +232,7 @@ Partial Module modMissionAnalyzer
                 unit.Y = strSplit(4)
                 unit.Z = strSplit(5)
                 ' Target coordinates are read from fields 9 and 10 when present, else set to 0.
-                If strSplit.Length > 9 Then
+                If strSplit.Length > 10 Then
                     unit.TargetX = strSplit(9)
                     unit.TargetY = strSplit(10)
                 Else

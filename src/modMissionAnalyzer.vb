@@ -275,6 +275,10 @@ Partial Module modMissionAnalyzer
             strAlliedPlatoons = ""                          ' Older format Tank units
             strAxisPlatoons = ""                            ' Older format Tank units
             strRollingStopTrains = ""
+            hashUnit.Clear()                                ' A failed run leaves its units behind
+            intMissionDuration = 0                          ' Set again by the log's BEGIN/END pair
+            BeginTime = ""
+            EndTime = ""
 
             ' isSuccessful was set to False at the start and is passed by reference, so any early
             ' Exit Sub inside the analysis that leaves it unassigned still reads as a failure

@@ -1,4 +1,4 @@
-Module modSupply
+Partial Module modSupply
     ' Mission supply & morale module contains all of the functions that affect supply & morale in a mission
 
     Dim SHIP_REFUELING_RATE As Integer = 5 ' per cent of capacity per hour

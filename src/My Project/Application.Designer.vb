@@ -1,0 +1,25 @@
+' My Project/Application.Designer.vb
+' The Windows Forms application model: frmMain is the main form, so the running window is its default
+' instance (My.Forms.frmMain), the one the modules write to through frmMain.X.
+
+Namespace My
+
+    Partial Friend Class MyApplication
+
+        <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
+        Public Sub New()
+            MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
+            Me.IsSingleInstance = False
+            Me.EnableVisualStyles = True
+            Me.SaveMySettingsOnExit = False
+            Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
+        End Sub
+
+        <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.SOLVONEX.frmMain
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,537 @@
+Option Strict Off
+Option Explicit On
+Module modComplexGround
+    ' Complex ground missions (CGM): the route of a ground unit or train follows the road or rail
+    ' network of the map through the points the commander ordered in NewWaypoints.
+    ' - ROAD: the chief roads of the mission file <map>_HWY.mis in the mission folder; the points of
+    '   one [n_Chief_Road] are joined in order, and roads meet where points share a position.
+    ' - RAIL: Railway_Waypoints (the points of each route by Waypoint_Number), with the routes
+    '   joined at Railway_Intersections.
+    ' A bridge n is a network point whose Z is -(n+1), as in the chief roads; a destroyed bridge is
+    ' not passed. Road text rows: "  X Y Z delay npoints speed" starts a segment, "  X Y Z" is any
+    ' other point, the last row is bare and npoints counts the segment up to the next start.
+
+    Public Structure StructGMOWaypoint
+        Public Nbr As Double
+        Public X As Double
+        Public Y As Double
+        Public Delay As Integer
+    End Structure
+
+    Public CGM_Mode_Requested As String = ""    ' "ROAD" or "RAIL"
+    Public CURRENT_CGM_VALUE As Integer = 0     ' 0 Simple, 1 Relaxed, 2 Normal, 3 Strict
+    Public CommanderGMO As New List(Of StructGMOWaypoint) ' the commander's ordered points, by Way_Nbr
+    Public intMaxGMOWP As Integer = 0           ' most points of one chief road; 0 or less: no cap
+
+    ' The network: per node its position, Z (20 on a road or rail point, -(n+1) on bridge n) and links.
+    Private lstNodeX As New List(Of Double)
+    Private lstNodeY As New List(Of Double)
+    Private lstNodeZ As New List(Of Double)
+    Private lstNodeLinks As New List(Of List(Of Integer))
+    Private hashNodeKey As New Dictionary(Of String, Integer)
+    Private strNetworkKey As String = ""        ' map|mode of the loaded network
+    Private strBridgeNetworkKey As String = ""  ' the network the bridges were placed on
+    ' Bridges by Z code: destroyed or not, and position; loaded per map|mode|last mission.
+    Private strBridgeKey As String = ""
+    Private hashBridgeDestroyed As New Dictionary(Of Integer, Boolean)
+    Private hashBridgeXY As New Dictionary(Of Integer, Double())
+
+    ''' <summary>
+    ''' The CGM value (0 Simple .. 3 Strict) set for the unit's category and side: Column (type
+    ''' contains "Column"), Armour (class T* or VMI), Infantry (VRI) or Other; "r" is Allied.
+    ''' </summary>
+    Public Function allocateCGMValue(ByVal strObjType As String, ByVal strObjClass As String, ByVal strNationality As String) As Integer
+        Dim blnAllied As Boolean
+        Try
+            blnAllied = (UCase(strNationality) = "R")
+            If InStr(strObjType, COMBINED_VEHICLE) > 0 Then
+                allocateCGMValue = If(blnAllied, CS_CGM_Column_Allied, CS_CGM_Column_Axis)
+            ElseIf UCase(Left(strObjClass, 1)) = "T" Or UCase(strObjClass) = "VMI" Then
+                allocateCGMValue = If(blnAllied, CS_CGM_Armour_Allied, CS_CGM_Armour_Axis)
+            ElseIf UCase(strObjClass) = "VRI" Then
+                allocateCGMValue = If(blnAllied, CS_CGM_Infantry_Allied, CS_CGM_Infantry_Axis)
+            Else
+                allocateCGMValue = If(blnAllied, CS_CGM_Other_Allied, CS_CGM_Other_Axis)
+            End If
+        Catch ex As Exception
+            basMess.MessageBox("modComplexGround.allocateCGMValue: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Loads the network of CGM_Mode_Requested for the map, kept until the map or mode changes.
+    ''' False when the map has none.
+    ''' </summary>
+    Public Function loadHighways(ByVal item As Integer) As Boolean
+        Dim rs As New ADODB.Recordset
+        Dim hashJunction As New Dictionary(Of String, Integer)
+        Dim strKey As String, strRoute As String, strFile As String, strLine As String, strField() As String
+        Dim intNode As Integer, intLast As Integer
+        Dim blnRoad As Boolean
+        Dim dblZ As Double
+        Try
+            If strNetworkKey <> strThisMissionMap & "|" & CGM_Mode_Requested Then
+                subClearNetwork()
+                strNetworkKey = strThisMissionMap & "|" & CGM_Mode_Requested
+                If CGM_Mode_Requested = "RAIL" Then
+                    ' The route points listed at an intersection all become the intersection's node.
+                    modDB.openDBRecordset(item, rs, "SELECT * FROM Railway_Intersections WHERE Map = '" & strSQLquote(strThisMissionMap) & "'")
+                    Do While Not rs.EOF
+                        hashJunction(rs.Fields("Route").Value & "|" & rs.Fields("Waypoint_Number").Value) = intAddNode(CDbl(rs.Fields("Intersection_X_Axis").Value), CDbl(rs.Fields("Intersection_Y_Axis").Value), 20)
+                        rs.MoveNext()
+                    Loop
+                    rs.Close()
+                    modDB.openDBRecordset(item, rs, "SELECT * FROM Railway_Waypoints WHERE Map = '" & strSQLquote(strThisMissionMap) & "' ORDER BY Route, Waypoint_Number")
+                    strRoute = ""
+                    Do While Not rs.EOF
+                        strKey = rs.Fields("Route").Value & "|" & rs.Fields("Waypoint_Number").Value
+                        If hashJunction.ContainsKey(strKey) Then
+                            intNode = hashJunction(strKey)
+                        Else
+                            intNode = intAddNode(CDbl(rs.Fields("X_Axis").Value), CDbl(rs.Fields("Y_Axis").Value), 20)
+                        End If
+                        If CStr(rs.Fields("Route").Value) = strRoute Then subLinkNodes(intLast, intNode)
+                        strRoute = CStr(rs.Fields("Route").Value)
+                        intLast = intNode
+                        rs.MoveNext()
+                    Loop
+                    rs.Close()
+                Else
+                    strFile = System.IO.Path.Combine(modCfg.User(item).txtMissionFolder, strThisMissionMap & "_HWY.mis")
+                    If System.IO.File.Exists(strFile) Then
+                        For Each strLine In System.IO.File.ReadAllLines(strFile)
+                            strLine = Trim(strLine)
+                            If Left(strLine, 1) = "[" Then
+                                blnRoad = strLine.EndsWith("_Chief_Road]")
+                                intLast = -1
+                            ElseIf blnRoad And strLine <> "" Then
+                                strField = strLine.Split(New Char() {" "c, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
+                                dblZ = Val(strField(2))
+                                If dblZ >= 0 Then dblZ = 20
+                                intNode = intAddNode(Val(strField(0)), Val(strField(1)), dblZ)
+                                If intLast >= 0 Then subLinkNodes(intLast, intNode)
+                                intLast = intNode
+                            End If
+                        Next
+                    End If
+                End If
+            End If
+            loadHighways = lstNodeX.Count > 1
+        Catch ex As Exception
+            basMess.MessageBox("modComplexGround.loadHighways: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Loads the map's road or railway bridges and their state, and places on the network each
+    ''' bridge its points do not carry yet (on the nearest link within dblMinWaypointSeparation).
+    ''' Destroyed as in isBridgeDestroyed (basMissionBuilder.11.vb): Obj_State > 0, or a "Bridge
+    ''' n" event of the last mission no later than its start.
+    ''' </summary>
+    Public Function loadBridges(ByVal item As Integer) As Boolean
+        Dim rs As New ADODB.Recordset
+        Dim strKey As String, arrTokens() As String
+        Dim intCode As Integer, intStart As Integer, intStartH As Integer, intEvent As Integer
+        Try
+            strKey = strThisMissionMap & "|" & CGM_Mode_Requested & "|" & strLastMissionName
+            If strBridgeKey <> strKey Then
+                hashBridgeDestroyed.Clear()
+                hashBridgeXY.Clear()
+                modDB.openDBRecordset(item, rs, "SELECT * FROM Bridges WHERE Map = '" & strSQLquote(strThisMissionMap) & "' AND Obj_Type = '" & If(CGM_Mode_Requested = "RAIL", "Railway Bridge", "Road Bridge") & "'")
+                Do While Not rs.EOF
+                    intCode = -CInt(rs.Fields("Obj_Name").Value) - 1
+                    hashBridgeDestroyed(intCode) = (rs.Fields("Obj_State").Value > 0)
+                    hashBridgeXY(intCode) = New Double() {CDbl(rs.Fields("X_Axis").Value), CDbl(rs.Fields("Y_Axis").Value)}
+                    rs.MoveNext()
+                Loop
+                rs.Close()
+                arrTokens = Split(Format(dtLastMissionStart, "H:mm:ss"), ":")
+                intStart = 3600 * CInt(arrTokens(0)) + 60 * CInt(arrTokens(1)) + CInt(arrTokens(2))
+                intStartH = CInt(arrTokens(0))
+                modDB.openDBRecordset(item, rs, "SELECT Obj1, EventTime FROM ActionData WHERE Mission = '" & strSQLquote(strLastMissionName) & "' AND Obj1 LIKE 'Bridge%' ORDER BY EventTime")
+                Do While Not rs.EOF
+                    intCode = -CInt(Val(Mid(rs.Fields("Obj1").Value, 7))) - 1
+                    arrTokens = Split(rs.Fields("EventTime").Value, ":")
+                    intEvent = 3600 * CInt(arrTokens(0)) + 60 * CInt(arrTokens(1)) + CInt(arrTokens(2))
+                    If CInt(arrTokens(0)) < intStartH Then intEvent = intEvent + 86400
+                    If hashBridgeDestroyed.ContainsKey(intCode) And intEvent - intStart <= 0 Then hashBridgeDestroyed(intCode) = True
+                    rs.MoveNext()
+                Loop
+                rs.Close()
+                strBridgeKey = strKey
+                strBridgeNetworkKey = ""
+            End If
+            If strBridgeNetworkKey <> strNetworkKey Then
+                For Each intCode In hashBridgeXY.Keys
+                    If Not lstNodeZ.Contains(intCode) Then subPlaceBridge(intCode, hashBridgeXY(intCode)(0), hashBridgeXY(intCode)(1))
+                Next
+                strBridgeNetworkKey = strNetworkKey
+            End If
+            loadBridges = True
+        Catch ex As Exception
+            basMess.MessageBox("modComplexGround.loadBridges: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Copies the unit's NewWaypoints rows into gmo, sorted by Way_Nbr, and leaves the recordset on
+    ''' its first row. False when there is no leg to route.
+    ''' </summary>
+    Public Function loadGMO(ByRef gmo As List(Of StructGMOWaypoint), ByVal rs As ADODB.Recordset) As Boolean
+        Dim udtPoint As StructGMOWaypoint
+        Try
+            gmo = New List(Of StructGMOWaypoint)
+            rs.MoveFirst()
+            Do While Not rs.EOF
+                udtPoint.Nbr = CDbl(rs.Fields("Way_Nbr").Value)
+                udtPoint.X = CDbl(rs.Fields("Way_X_Axis").Value)
+                udtPoint.Y = CDbl(rs.Fields("Way_Y_Axis").Value)
+                udtPoint.Delay = CInt(Val(rs.Fields("Delay").Value & ""))
+                gmo.Add(udtPoint)
+                rs.MoveNext()
+            Loop
+            rs.MoveFirst()
+            gmo.Sort(Function(a, b) a.Nbr.CompareTo(b.Nbr))
+            loadGMO = gmo.Count > 1
+        Catch ex As Exception
+            basMess.MessageBox("modComplexGround.loadGMO: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The road text through CommanderGMO along the network: each ordered point starts a segment
+    ''' (Z 120.00, the first with its Delay, later ones 0, strNumberName in the speed slot), the
+    ''' network points between them follow (Z 20.00 or the bridge code). Strict (3) keeps the unit
+    ''' on the network: the ordered points are replaced by their nearest network points. Where the
+    ''' next point cannot be reached (destroyed bridge), the route ends at the reached network
+    ''' point nearest to it. At most intMaxGMOWP points (set per side here).
+    ''' </summary>
+    Public Function isInitiateComplexGroundMission(ByVal strNumberName As String, ByRef strRoute As String, ByVal strNationality As String) As Boolean
+        Dim lstRows As New List(Of String())
+        Dim lstPath As List(Of Integer)
+        Dim i As Integer, intNode As Integer, intFrom As Integer, intTo As Integer
+        Dim blnStrict As Boolean
+        Dim strDelay As String
+        Try
+            If UCase(strNationality) = "R" Then
+                intMaxGMOWP = CS_CGM_Maximum_Waypoints_Allied
+            Else
+                intMaxGMOWP = CS_CGM_Maximum_Waypoints_Axis
+            End If
+            blnStrict = (CURRENT_CGM_VALUE >= 3)
+            intFrom = intNearestNode(CommanderGMO(0).X, CommanderGMO(0).Y)
+            If intFrom < 0 Then Exit Function
+            strDelay = CStr(CommanderGMO(0).Delay)
+            subAddRow(lstRows, intFrom, 0, blnStrict, strDelay, strNumberName)
+            For i = 1 To CommanderGMO.Count - 1
+                intTo = intNearestNode(CommanderGMO(i).X, CommanderGMO(i).Y)
+                lstPath = lstShortestPath(intFrom, intTo)
+                For Each intNode In lstPath
+                    subAddRow(lstRows, intNode, -1, False, "", "")
+                Next
+                If lstPath(lstPath.Count - 1) <> intTo Then Exit For
+                subAddRow(lstRows, intTo, i, blnStrict, "0", strNumberName)
+                intFrom = intTo
+            Next i
+            If intMaxGMOWP > 0 AndAlso lstRows.Count > intMaxGMOWP Then lstRows.RemoveRange(intMaxGMOWP, lstRows.Count - intMaxGMOWP)
+            strRoute = strJoinRoad(lstRows)
+            isInitiateComplexGroundMission = lstRows.Count > 1
+        Catch ex As Exception
+            basMess.MessageBox("modComplexGround.isInitiateComplexGroundMission: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The road body of one chief: the route with its first point moved to the chief's start.
+    ''' </summary>
+    Public Function strMakeWP(ByVal strRoute As String, ByVal strStartX As String, ByVal strStartY As String) As String
+        Dim lstRows As List(Of String())
+        Try
+            lstRows = lstSplitRoad(strRoute)
+            If lstRows.Count > 0 Then
+                lstRows(0)(0) = strPad(strStartX)
+                lstRows(0)(1) = strPad(strStartY)
+            End If
+            strMakeWP = strJoinRoad(lstRows)
+        Catch ex As Exception
+            basMess.MessageBox("modComplexGround.strMakeWP: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Puts strNew in the speed slot of every segment start that holds strOld.
+    ''' </summary>
+    Public Function strWPChangeNumberName(ByVal strWP As String, ByVal strOld As String, ByVal strNew As String) As String
+        Dim lstRows As List(Of String())
+        Dim strRow() As String
+        Try
+            lstRows = lstSplitRoad(strWP)
+            For Each strRow In lstRows
+                If strRow.Length >= 6 AndAlso strRow(5) = strOld Then strRow(5) = strNew
+            Next
+            strWPChangeNumberName = strJoinRoad(lstRows)
+        Catch ex As Exception
+            basMess.MessageBox("modComplexGround.strWPChangeNumberName: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Ends the route where the unit's range (metres) runs out, on a point placed on that leg,
+    ''' then keeps at most intMaxGMOWP points.
+    ''' </summary>
+    Public Sub subTruncateWaypointsByRange(ByRef strWP As String, ByVal dblRange As Double)
+        Dim lstRows As List(Of String())
+        Dim i As Integer
+        Dim dblX As Double, dblY As Double, dblLeg As Double, dblDone As Double, dblK As Double
+        Try
+            lstRows = lstSplitRoad(strWP)
+            For i = 1 To lstRows.Count - 1
+                dblX = Val(lstRows(i - 1)(0))
+                dblY = Val(lstRows(i - 1)(1))
+                dblLeg = dblGetDistance(dblX, dblY, Val(lstRows(i)(0)), Val(lstRows(i)(1)))
+                If dblDone + dblLeg > dblRange Then
+                    dblK = (dblRange - dblDone) / dblLeg
+                    dblX = dblX + dblK * (Val(lstRows(i)(0)) - dblX)
+                    dblY = dblY + dblK * (Val(lstRows(i)(1)) - dblY)
+                    lstRows.RemoveRange(i, lstRows.Count - i)
+                    If dblK > 0 Then lstRows.Add(New String() {strPad(dblX), strPad(dblY), "120.00"})
+                    Exit For
+                End If
+                dblDone = dblDone + dblLeg
+            Next i
+            If intMaxGMOWP > 0 AndAlso lstRows.Count > intMaxGMOWP Then lstRows.RemoveRange(intMaxGMOWP, lstRows.Count - intMaxGMOWP)
+            strWP = strJoinRoad(lstRows)
+        Catch ex As Exception
+            basMess.MessageBox("modComplexGround.subTruncateWaypointsByRange: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Drops a point that repeats the position of the point before it; a segment start is kept.
+    ''' </summary>
+    Public Function strRemoveDuplicateWP(ByRef strWP As String) As String
+        Dim lstRows As List(Of String())
+        Dim i As Integer
+        Try
+            lstRows = lstSplitRoad(strWP)
+            For i = lstRows.Count - 1 To 1 Step -1
+                If Val(lstRows(i)(0)) = Val(lstRows(i - 1)(0)) And Val(lstRows(i)(1)) = Val(lstRows(i - 1)(1)) Then
+                    If lstRows(i - 1).Length < 6 Then lstRows(i - 1) = lstRows(i)
+                    lstRows.RemoveAt(i)
+                End If
+            Next i
+            strWP = strJoinRoad(lstRows)
+            strRemoveDuplicateWP = strWP
+        Catch ex As Exception
+            basMess.MessageBox("modComplexGround.strRemoveDuplicateWP: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Makes the road well formed again: npoints of each segment recounted, the last point bare,
+    ''' every row ending in vbCrLf.
+    ''' </summary>
+    Public Sub subConnectCGWay(ByRef strWP As String)
+        Try
+            strWP = strJoinRoad(lstSplitRoad(strWP))
+        Catch ex As Exception
+            basMess.MessageBox("modComplexGround.subConnectCGWay: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Drops the cached network, bridges and orders (the campaign profile changed).
+    ''' </summary>
+    Public Sub subClearCGMData()
+        subClearNetwork()
+        strNetworkKey = ""
+        strBridgeKey = ""
+        hashBridgeDestroyed.Clear()
+        hashBridgeXY.Clear()
+        CommanderGMO = New List(Of StructGMOWaypoint)
+        CGM_Mode_Requested = ""
+        CURRENT_CGM_VALUE = 0
+    End Sub
+
+    Private Sub subClearNetwork()
+        lstNodeX.Clear()
+        lstNodeY.Clear()
+        lstNodeZ.Clear()
+        lstNodeLinks.Clear()
+        hashNodeKey.Clear()
+        strBridgeNetworkKey = ""
+    End Sub
+
+    ' The node at this position (whole metres), added if new; a bridge code marks it.
+    Private Function intAddNode(ByVal dblX As Double, ByVal dblY As Double, ByVal dblZ As Double) As Integer
+        Dim strKey As String = Math.Round(dblX) & "|" & Math.Round(dblY)
+        If hashNodeKey.ContainsKey(strKey) Then
+            intAddNode = hashNodeKey(strKey)
+            If dblZ < 0 Then lstNodeZ(intAddNode) = dblZ
+        Else
+            intAddNode = intNewNode(dblX, dblY, dblZ)
+            hashNodeKey(strKey) = intAddNode
+        End If
+    End Function
+
+    Private Function intNewNode(ByVal dblX As Double, ByVal dblY As Double, ByVal dblZ As Double) As Integer
+        lstNodeX.Add(dblX)
+        lstNodeY.Add(dblY)
+        lstNodeZ.Add(dblZ)
+        lstNodeLinks.Add(New List(Of Integer))
+        Return lstNodeX.Count - 1
+    End Function
+
+    Private Sub subLinkNodes(ByVal intA As Integer, ByVal intB As Integer)
+        If intA <> intB And Not lstNodeLinks(intA).Contains(intB) Then
+            lstNodeLinks(intA).Add(intB)
+            lstNodeLinks(intB).Add(intA)
+        End If
+    End Sub
+
+    ' Puts bridge intCode on the nearest link: on its end node, or on a new node splitting the link.
+    Private Sub subPlaceBridge(ByVal intCode As Integer, ByVal dblX As Double, ByVal dblY As Double)
+        Dim a As Integer, b As Integer, intA As Integer = -1, intB As Integer
+        Dim dblDX As Double, dblDY As Double, dblT As Double, dblBestT As Double, dblD As Double
+        Dim dblBest As Double = dblMinWaypointSeparation
+        For a = 0 To lstNodeX.Count - 1
+            For Each b In lstNodeLinks(a)
+                dblDX = lstNodeX(b) - lstNodeX(a)
+                dblDY = lstNodeY(b) - lstNodeY(a)
+                dblT = 0
+                If dblDX <> 0 Or dblDY <> 0 Then dblT = Math.Max(0, Math.Min(1, ((dblX - lstNodeX(a)) * dblDX + (dblY - lstNodeY(a)) * dblDY) / (dblDX * dblDX + dblDY * dblDY)))
+                dblD = dblGetDistance(lstNodeX(a) + dblT * dblDX, lstNodeY(a) + dblT * dblDY, dblX, dblY)
+                If dblD <= dblBest Then
+                    dblBest = dblD
+                    intA = a
+                    intB = b
+                    dblBestT = dblT
+                End If
+            Next
+        Next a
+        If intA < 0 Then Exit Sub
+        If dblBestT <= 0 Then
+            lstNodeZ(intA) = intCode
+        ElseIf dblBestT >= 1 Then
+            lstNodeZ(intB) = intCode
+        Else
+            b = intNewNode(lstNodeX(intA) + dblBestT * (lstNodeX(intB) - lstNodeX(intA)), lstNodeY(intA) + dblBestT * (lstNodeY(intB) - lstNodeY(intA)), intCode)
+            lstNodeLinks(intA).Remove(intB)
+            lstNodeLinks(intB).Remove(intA)
+            subLinkNodes(intA, b)
+            subLinkNodes(b, intB)
+        End If
+    End Sub
+
+    Private Function isBlocked(ByVal intNode As Integer) As Boolean
+        Dim intCode As Integer = CInt(lstNodeZ(intNode))
+        Return intCode < 0 AndAlso hashBridgeDestroyed.ContainsKey(intCode) AndAlso hashBridgeDestroyed(intCode)
+    End Function
+
+    ' The linked road or rail point (not a bridge) nearest to a position; -1 without a network.
+    Private Function intNearestNode(ByVal dblX As Double, ByVal dblY As Double) As Integer
+        Dim n As Integer, dblD As Double, dblBest As Double = Double.MaxValue
+        intNearestNode = -1
+        For n = 0 To lstNodeX.Count - 1
+            If lstNodeZ(n) >= 0 And lstNodeLinks(n).Count > 0 Then
+                dblD = dblGetDistance(lstNodeX(n), lstNodeY(n), dblX, dblY)
+                If dblD < dblBest Then
+                    dblBest = dblD
+                    intNearestNode = n
+                End If
+            End If
+        Next n
+    End Function
+
+    ' Dijkstra from intFrom to intTo, not through a destroyed bridge. Without a way to intTo the
+    ' path ends at the reached node nearest to it.
+    Private Function lstShortestPath(ByVal intFrom As Integer, ByVal intTo As Integer) As List(Of Integer)
+        Dim dblDist(lstNodeX.Count - 1) As Double
+        Dim intPrev(lstNodeX.Count - 1) As Integer
+        Dim setOpen As New SortedSet(Of Tuple(Of Double, Integer))
+        Dim tplNext As Tuple(Of Double, Integer)
+        Dim n As Integer, m As Integer, intEnd As Integer
+        Dim dblD As Double
+        For n = 0 To lstNodeX.Count - 1
+            dblDist(n) = Double.MaxValue
+            intPrev(n) = -1
+        Next n
+        dblDist(intFrom) = 0
+        setOpen.Add(Tuple.Create(0.0, intFrom))
+        intEnd = intFrom
+        Do While setOpen.Count > 0
+            tplNext = setOpen.Min
+            setOpen.Remove(tplNext)
+            n = tplNext.Item2
+            If tplNext.Item1 > dblDist(n) Then Continue Do
+            If n = intTo Then
+                intEnd = n
+                Exit Do
+            End If
+            If dblGetDistance(lstNodeX(n), lstNodeY(n), lstNodeX(intTo), lstNodeY(intTo)) < dblGetDistance(lstNodeX(intEnd), lstNodeY(intEnd), lstNodeX(intTo), lstNodeY(intTo)) Then intEnd = n
+            For Each m In lstNodeLinks(n)
+                If Not isBlocked(m) Then
+                    dblD = dblDist(n) + dblGetDistance(lstNodeX(n), lstNodeY(n), lstNodeX(m), lstNodeY(m))
+                    If dblD < dblDist(m) Then
+                        dblDist(m) = dblD
+                        intPrev(m) = n
+                        setOpen.Add(Tuple.Create(dblD, m))
+                    End If
+                End If
+            Next
+        Loop
+        lstShortestPath = New List(Of Integer)
+        Do While intEnd >= 0
+            lstShortestPath.Insert(0, intEnd)
+            intEnd = intPrev(intEnd)
+        Loop
+    End Function
+
+    ' Adds a route row: a network point (intOrder -1: Z 20.00 or bridge code), or a segment start
+    ' at ordered point intOrder (blnSnap: at the network node instead). A row on the position of
+    ' the row before replaces it when it starts a segment, otherwise it is left out.
+    Private Sub subAddRow(ByVal lstRows As List(Of String()), ByVal intNode As Integer, ByVal intOrder As Integer, ByVal blnSnap As Boolean, ByVal strDelay As String, ByVal strNumberName As String)
+        Dim strRow() As String
+        If intOrder < 0 Then
+            strRow = New String() {strPad(lstNodeX(intNode)), strPad(lstNodeY(intNode)), If(lstNodeZ(intNode) < 0, strPad(lstNodeZ(intNode)), "20.00")}
+        ElseIf blnSnap Then
+            strRow = New String() {strPad(lstNodeX(intNode)), strPad(lstNodeY(intNode)), "120.00", strDelay, "2", strNumberName}
+        Else
+            strRow = New String() {strPad(CommanderGMO(intOrder).X), strPad(CommanderGMO(intOrder).Y), "120.00", strDelay, "2", strNumberName}
+        End If
+        If lstRows.Count > 0 AndAlso lstRows(lstRows.Count - 1)(0) = strRow(0) AndAlso lstRows(lstRows.Count - 1)(1) = strRow(1) Then
+            If intOrder < 0 Then Exit Sub
+            lstRows.RemoveAt(lstRows.Count - 1)
+        End If
+        lstRows.Add(strRow)
+    End Sub
+
+    ' The rows of a road text, each split into its fields.
+    Private Function lstSplitRoad(ByVal strWP As String) As List(Of String())
+        Dim strLine As String
+        lstSplitRoad = New List(Of String())
+        For Each strLine In Split(strWP & "", vbLf)
+            strLine = Trim(Replace(strLine, vbCr, ""))
+            If strLine <> "" Then lstSplitRoad.Add(strLine.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries))
+        Next
+    End Function
+
+    ' Writes rows as road text: a segment start (6 fields) gets npoints up to the next segment
+    ' start or the last row; the last row is bare.
+    Private Function strJoinRoad(ByVal lstRows As List(Of String())) As String
+        Dim i As Integer, j As Integer
+        strJoinRoad = ""
+        For i = 0 To lstRows.Count - 1
+            strJoinRoad = strJoinRoad & "  " & lstRows(i)(0) & " " & lstRows(i)(1) & " " & lstRows(i)(2)
+            If i < lstRows.Count - 1 And lstRows(i).Length >= 6 Then
+                j = i + 1
+                Do While j < lstRows.Count - 1 AndAlso lstRows(j).Length < 6
+                    j = j + 1
+                Loop
+                strJoinRoad = strJoinRoad & " " & lstRows(i)(3) & " " & (j - i + 1) & " " & lstRows(i)(5)
+            End If
+            strJoinRoad = strJoinRoad & vbCrLf
+        Next i
+    End Function
+
+End Module

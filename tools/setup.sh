@@ -21,3 +21,5 @@ if ! mysqladmin ping >/dev/null 2>&1; then
   for i in $(seq 1 30); do mysqladmin ping >/dev/null 2>&1 && break; sleep 1; done
 fi
 bash db/create.sh mysql
+# the folders the shipped settings file names
+mkdir -p /tmp/solvonex/missions /tmp/solvonex/logs /tmp/solvonex/cmdlogs

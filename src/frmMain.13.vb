@@ -26,7 +26,8 @@ Partial Public Class frmMain
 		For Each c In "\/:*?""<>|'"
 			str = Replace(str, c, "")
 		Next
-		Return str
+		' Replace gives Nothing for an empty text; under Mono a TextBox set to Nothing raises TextChanged again.
+		Return If(str, "")
 	End Function
 
 	''' <summary>

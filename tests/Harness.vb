@@ -9,7 +9,7 @@ Public Module Harness
     Private watchdog As System.Windows.Forms.Timer
     ''' <summary>Texts of the program's message boxes, in order.</summary>
     Public ReadOnly Messages As New List(Of String)
-    ''' <summary>Names of the buttons to click, one per dialog (e.g. "cmdOK", "cmdCancel", "close").</summary>
+    ''' <summary>Names of the buttons to click, one per dialog (e.g. "cmdOK", "cmdCancel", "close"), or "file:" and a path for a file dialog.</summary>
     Public ReadOnly Answers As New Queue(Of String)
 
     ''' <summary>Runs action on the UI thread and waits for it.</summary>
@@ -52,7 +52,15 @@ Public Module Harness
                 f.Close()
             ElseIf Answers.Count > 0 Then
                 Dim answer As String = Answers.Dequeue()
-                If answer = "close" Then f.Close() Else DirectCast(f.Controls(answer), Button).PerformClick()
+                If answer = "close" Then
+                    f.Close()
+                ElseIf answer.StartsWith("file:") Then
+                    ' A file dialog (Mono's own form): the path goes into the file-name box, then Open.
+                    f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = answer.Substring(5)
+                    f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                Else
+                    DirectCast(f.Controls(answer), Button).PerformClick()
+                End If
             End If
         Next
     End Sub
@@ -129,6 +137,7 @@ Public Module Harness
                If Global.SOLVONEX.My.MyProject.Forms.frmMain IsNot Nothing Then Global.SOLVONEX.My.MyProject.Forms.frmMain.Close()
                Global.SOLVONEX.My.MyProject.Forms.frmMain = Nothing
                modDB.CloseDBConnection()
+               basLog.RunBy = 0   ' as in a new process: no message boxes before the next Load
            End Sub)
     End Sub
 End Module

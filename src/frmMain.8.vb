@@ -98,19 +98,19 @@ Partial Public Class frmMain
 
 #Region "Menu.Help"
     Private Sub MenuHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuHelp.Click
-        Process.Start(StrHelpIP)
+        OpenURL(StrHelpIP)
     End Sub
 #End Region
 
 #Region "Menu.FAQ"
     Private Sub MenuFaq_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuFaq.Click
-        Process.Start(StrFAQIP)
+        OpenURL(StrFAQIP)
     End Sub
 #End Region
 
 #Region "Menu.Forums"
     Private Sub MenuForums_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuForums.Click
-        Process.Start(StrForumsIP)
+        OpenURL(StrForumsIP)
     End Sub
 #End Region
 

@@ -27,6 +27,9 @@ Public Class splashscreen
         ' The first Tick comes 8000 ms (8 s) after this start.
         objTimer.Start()
         '===Display Form
+        ' Mono maps a window shown inside its own Load only when Load returns; hiding it first
+        ' makes this Show map it now, for the wait below.
+        Me.Hide()
         Me.Show()
         ' Loop until the alarm is dismissed. *
         Do Until exitFlag
@@ -56,7 +59,7 @@ Public Class splashscreen
     ''' Shell to the project URL if the link is clicked
     ''' </summary>
     Private Sub linkFENDALIA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles linkFENDALIA.Click
-        Process.Start("http://campaign-project.example/")
+        OpenURL("http://campaign-project.example/")
     End Sub
 
 

@@ -140,10 +140,10 @@ Module basFiles
             OpenLogFile = basErr.N_NoErr
 
             ' For an uninitialized campaign no log is opened, and CloseLogFile skips closing under
-            ' the same condition. The name is the template file name after its last backslash.
+            ' the same condition. The name is the template file name after its last backslash or slash.
             If User(item).IsCampaignInitialized = False Then
 
-                StrMissionName = Mid(basFiles.strMissionTemplateFileName, InStrRev(basFiles.strMissionTemplateFileName, "\") + 1)
+                StrMissionName = Mid(basFiles.strMissionTemplateFileName, InStrRev(Replace(basFiles.strMissionTemplateFileName, "/", "\"), "\") + 1)
 
             Else
 

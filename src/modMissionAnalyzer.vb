@@ -276,6 +276,10 @@ Partial Module modMissionAnalyzer
             strAxisPlatoons = ""                            ' Older format Tank units
             strRollingStopTrains = ""
             hashUnit.Clear()                                ' A failed run leaves its units behind
+            hashShipEvents.Clear()                          ' The last run's ship hits would be applied again
+            hashAICrewDisposition.Clear()                   ' The last run's AI crews would be stored again
+            MISYEAR = 999999                                ' A template without [SEASON] asks for its date again
+            intControlPoints = 0                            ' A template's control points are named from CP1
             intMissionDuration = 0                          ' Set again by the log's BEGIN/END pair
             BeginTime = ""
             EndTime = ""

@@ -116,8 +116,8 @@ Module modScenery
                 If InStr(stringOfBuildings, "|" & Trim(tokensBuildings(0)) & "|") <= 0 Then
 
                     ' Control points are only created before the campaign is initialized.
-                    ' intControlPoints is not reset here, so names keep counting across calls
-                    ' (CP1, CP2, ...).
+                    ' intControlPoints is reset when each analysis starts, so names count CP1,
+                    ' CP2, ... per template.
                     If Not modCfg.User(item).IsCampaignInitialized Then
                         stringControlPointsSQL = "INSERT INTO Control_Points (Map,Control_Point_Name,Location_X,Location_Y,Control,Point_Value) VALUES "
 

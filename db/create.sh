@@ -13,6 +13,8 @@ mysql)
         CREATE USER IF NOT EXISTS 'solvonex'@'127.0.0.1' IDENTIFIED BY 'solvonex';
         GRANT ALL PRIVILEGES ON solvonex.* TO 'solvonex'@'localhost';
         GRANT ALL PRIVILEGES ON solvonex.* TO 'solvonex'@'127.0.0.1';
+        GRANT FILE ON *.* TO 'solvonex'@'localhost';
+        GRANT FILE ON *.* TO 'solvonex'@'127.0.0.1';
         SET GLOBAL sql_mode = 'NO_ENGINE_SUBSTITUTION';"
     mysql solvonex < "$dir/schema.sql" ;;
 sqlite)

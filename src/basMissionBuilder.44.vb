@@ -285,10 +285,24 @@ Partial Module basMissionBuilder
     End Sub
 
     ''' <summary>
-    ''' Vehicle convoys need no loading: the transported groups are read by the debrief from
-    ''' ObjMissionData itself.
+    ''' Loads onto each vehicle unit (class V) that moved out last mission (has Waypoints of it)
+    ''' the groups it transports (Transporting_Group, Quantity > 0): they take its position and
+    ''' heading, as the analyzer puts carried units on their transporters, so the debrief's
+    ''' transport steps (subAdvanceUnit, subDestroyFreight) move and destroy them with it.
     ''' </summary>
     Public Sub loadVehicleConvoys(ByVal item As Integer)
+        Dim rs As New ADODB.Recordset
+        Dim strMission As String = modDB.strSQLquote(strLastMissionName)
+        Try
+            modDB.openDBRecordset(item, rs, "SELECT DISTINCT ObjMissionData.Obj_Group_Name, ObjMissionData.Start_X_Axis, ObjMissionData.Start_Y_Axis, ObjMissionData.Start_Orientation FROM ObjMissionData, Object_Specifications, Waypoints WHERE ObjMissionData.Mission_Name = '" & strMission & "' AND ObjMissionData.Obj_Type = Object_Specifications.Object_Type AND Object_Specifications.Object_Class LIKE 'V%' AND ObjMissionData.Quantity > 0 AND Waypoints.Mission_Name = ObjMissionData.Mission_Name AND Waypoints.Unit_Group = ObjMissionData.Obj_Group_Name;")
+            Do Until rs.EOF
+                modDB.ExecuteDBCommand(item, "UPDATE ObjMissionData SET Start_X_Axis = " & CStr(rs.Fields("Start_X_Axis").Value) & ", Start_Y_Axis = " & CStr(rs.Fields("Start_Y_Axis").Value) & ", Start_Orientation = " & CStr(rs.Fields("Start_Orientation").Value) & " WHERE Mission_Name = '" & strMission & "' AND Transporting_Group = '" & modDB.strSQLquote(rs.Fields("Obj_Group_Name").Value & "") & "' AND Quantity > 0;", True)
+                rs.MoveNext()
+            Loop
+            rs.Close()
+        Catch ex As Exception
+            basMess.MessageBox("basMissionBuilder.loadVehicleConvoys: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        End Try
     End Sub
 
 #End Region
@@ -497,7 +511,8 @@ Partial Module basMissionBuilder
 
     ''' <summary>
     ''' Returns in intDuration the last mission's MissionData.Duration in seconds and sets
-    ''' dtLastMissionEnd to its Mis_Date + Mis_Time hours + Duration.
+    ''' dtLastMissionStart to its Mis_Date + Mis_Time hours (the analysis reaches here without a
+    ''' build having set it) and dtLastMissionEnd to that + Duration.
     ''' </summary>
     Public Sub subMissionTimes(ByVal item As Integer, ByRef intDuration As Integer)
         Dim rs As New ADODB.Recordset
@@ -507,9 +522,9 @@ Partial Module basMissionBuilder
             If rs.EOF Then
                 basMess.MessageBox("basMissionBuilder.subMissionTimes: no previous mission?", MsgBoxStyle.Information)
             Else
-                dtLastMissionEnd = DateAdd(DateInterval.Hour, CDbl(rs.Fields("Mis_Time").Value), CDate(rs.Fields("Mis_Date").Value))
+                dtLastMissionStart = DateAdd(DateInterval.Hour, CDbl(rs.Fields("Mis_Time").Value), CDate(rs.Fields("Mis_Date").Value))
                 intDuration = CInt(rs.Fields("Duration").Value)
-                dtLastMissionEnd = DateAdd(DateInterval.Second, intDuration, dtLastMissionEnd)
+                dtLastMissionEnd = DateAdd(DateInterval.Second, intDuration, dtLastMissionStart)
             End If
             rs.Close()
         Catch ex As Exception

@@ -348,6 +348,7 @@ Partial Module basMissionBuilder
             hashTargetSuburb.Clear()
             hashSupplyResource.Clear()
             hashCombinedUnit.Clear()
+            hashShipStatus.Clear()
             strFuneralPyreLocations = ""
             strActiveAirbases = ""
             strGroundTargets = ""

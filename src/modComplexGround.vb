@@ -202,9 +202,9 @@ Module modComplexGround
     ''' The road text through CommanderGMO along the network: each ordered point starts a segment
     ''' (Z 120.00, the first with its Delay, later ones 0, strNumberName in the speed slot), the
     ''' network points between them follow (Z 20.00 or the bridge code). Strict (3) keeps the unit
-    ''' on the network: the ordered points are replaced by their nearest network points. Where the
-    ''' next point cannot be reached (destroyed bridge), the route ends at the reached network
-    ''' point nearest to it. At most intMaxGMOWP points (set per side here).
+    ''' on the network: the ordered points after the start are replaced by their nearest network
+    ''' points. Where the next point cannot be reached (destroyed bridge), the route ends at the
+    ''' reached network point nearest to it. At most intMaxGMOWP points (set per side here).
     ''' </summary>
     Public Function isInitiateComplexGroundMission(ByVal strNumberName As String, ByRef strRoute As String, ByVal strNationality As String) As Boolean
         Dim lstRows As New List(Of String())
@@ -222,7 +222,7 @@ Module modComplexGround
             intFrom = intNearestNode(CommanderGMO(0).X, CommanderGMO(0).Y)
             If intFrom < 0 Then Exit Function
             strDelay = CStr(CommanderGMO(0).Delay)
-            subAddRow(lstRows, intFrom, 0, blnStrict, strDelay, strNumberName)
+            subAddRow(lstRows, intFrom, 0, False, strDelay, strNumberName)
             For i = 1 To CommanderGMO.Count - 1
                 intTo = intNearestNode(CommanderGMO(i).X, CommanderGMO(i).Y)
                 lstPath = lstShortestPath(intFrom, intTo)

@@ -654,6 +654,8 @@ Partial Public Class frmMain
 
     Private Sub MenuOptions_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuOptions.Click
 
+        ' The close box sets no tag, so the one of the last OK or Apply must not count.
+        frmOptions.Tag = "CMD_FALSE"
         frmOptions.ShowDialog()
 
         ' "CMD_FALSE" means nothing is saved. Any other tag saves the options, but only
@@ -666,7 +668,10 @@ Partial Public Class frmMain
         If frmOptions.Tag = "CMD_APPLY" Then
             ' Setting Checked below raises CheckedChanged. Unless lockAllEvenement is True, the
             ' handlers for compression, transactions, extended inserts, log overwrite and RU
-            ' properties then write these values into the selected database's User entry.
+            ' properties then write these values into the selected database's User entry. The tabs
+            ' are first filled from that entry, so a control still showing another value raises it.
+            Call refreshInfoInTabDatabase(TreeView.SelectedNode.Index)
+            Call refreshInfoInTabFileAndMisc(TreeView.SelectedNode.Index)
             txtMySQLServer.Text = OptionMySQLServer
             txtMySQLLogin.Text = OptionMySQLLogin
             txtMySQLPassword.Text = OptionMySQLPassword

@@ -32,8 +32,9 @@ Public Class frmOptions
         ApplyOptionToGlobalVar()
         ' tag of the form in used by the showdialog functio in basMain.vb
         Me.Tag = "CMD_OK"
-        ' Hide rather than Close keeps the form alive, so the caller can still read Tag.
-        Me.Hide()
+        ' A dialog result ends ShowDialog and keeps the form alive, so the caller can still read
+        ' Tag. Under Mono only a result re-enables the windows the dialog disabled (Hide did not).
+        Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
     ''' <summary>
@@ -43,7 +44,7 @@ Public Class frmOptions
         ApplyOptionToGlobalVar()
         ' tag of the form in used by the showdialog functio in basMain.vb
         Me.Tag = "CMD_APPLY"
-        Me.Hide()
+        Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
     ''' <summary>
@@ -74,7 +75,7 @@ Public Class frmOptions
     Private Sub cmdOptionsCancel_Click(sender As Object, e As EventArgs) Handles cmdOptionsCancel.Click
         ' tag of the form in used by the showdialog functio in basMain.vb
         Me.Tag = "CMD_FALSE"
-        Me.Hide()
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 
     ' Event handler when clicl on button for file location of log

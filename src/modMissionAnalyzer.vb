@@ -277,6 +277,7 @@ Partial Module modMissionAnalyzer
             strRollingStopTrains = ""
             hashUnit.Clear()                                ' A failed run leaves its units behind
             hashShipEvents.Clear()                          ' The last run's ship hits would be applied again
+            hashShipSpeedProfile.Clear()                    ' Profiles are made only for ships not yet listed
             hashAICrewDisposition.Clear()                   ' The last run's AI crews would be stored again
             MISYEAR = 999999                                ' A template without [SEASON] asks for its date again
             intControlPoints = 0                            ' A template's control points are named from CP1

@@ -504,10 +504,12 @@ Partial Module modUtilities
 
     ''' <summary>
     ''' Adds a line to the campaign log of a side (r/g) in table Campaign_Notices, under the map and
-    ''' sequence number it belongs to.
+    ''' sequence number it belongs to. An empty notice adds nothing (the analyzer passes all four
+    ''' airframe penalty logs of a flight, some of them empty).
     ''' </summary>
     Public Sub subCampaignNotice(ByVal item As Integer, ByVal strMap As String, ByVal strSequence As String, ByVal strNation As String, ByVal strNotice As String)
         Try
+            If Len(strNotice) = 0 Then Exit Sub
             modDB.ExecuteDBCommand(item, "INSERT INTO Campaign_Notices (Map, Sequence_Number, Nationality, Notice) VALUES ('" & _
                 modDB.strSQLquote(strMap) & "', '" & modDB.strSQLquote(strSequence) & "', '" & modDB.strSQLquote(strNation) & "', '" & _
                 modDB.strSQLquote(strNotice) & "')", True)

@@ -202,8 +202,11 @@ Public Class ProfilesTests
                ' write: a destroyed radio transmitter lowers the morale of its side's units in range
                Dim transmitter As New ADODB.Recordset
                modDB.openDBRecordset(0, transmitter, "SELECT 'R' AS Obj_Nationality, 'AMR1' AS Unit_Name, 'radio' AS Verbose_Names_Allies, 'radio' AS Verbose_Names_Axis")
+               Dim units As Object = builder.GetField("rsUnits", flags).GetValue(Nothing)
                builder.GetField("rsUnits", flags).SetValue(Nothing, transmitter)
                builder.GetMethod("subAMRMoraleCheck", flags).Invoke(Nothing, New Object() {0, 0, 1500.0R, 1500.0R})
+               transmitter.Close()
+               builder.GetField("rsUnits", flags).SetValue(Nothing, units)
            End Sub)
         Assert.Equal(0, CInt(Scalar("SELECT Holding FROM Supply_Drops")))
         Assert.Equal(2, CInt(Scalar("SELECT Morale FROM ObjMissionData")))

@@ -51,7 +51,7 @@ Public Class WebServiceTests
                               "SECTOR=TestMap" & vbLf & "CYCLE=Built" & vbLf & "SEQUENCE=194206151200" & vbLf, p(1))
             Assert.EndsWith("MISSIONFOLDER=" & User(0).txtMissionFolder & vbLf & "EXCEPTION=", p(1))
             ' Each step's reply (the fields sent) is shown after the step's own message.
-            Assert.Equal(4, Messages.Count)
+            Assert.True(Messages.Count = 4, String.Join(vbLf & "--" & vbLf, Messages))
             Assert.StartsWith("A new campaign has been created", Messages(0))
             Assert.Equal("Web Service completed with the following response ... " & vbNewLine & p(0) & vbLf, Messages(1))
             Assert.StartsWith("Mission 'SE-TestTheatre-194206151300' is built", Messages(2))

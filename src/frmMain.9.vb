@@ -502,7 +502,7 @@ Partial Public Class frmMain
 
             Else
 
-                strCommandSQL = strCommandSQL & "('" & strThisMissionMap & "', '" & strNextMissionSequenceNumber & "', '" & strQ(rsCUL.Fields("Unit_Group").Value) & "', '" & strQ(rsCUL.Fields("Object_Type").Value) & "', " & rsCUL.Fields("Member").Value & ", '" & strQ(rsCUL.Fields("Nation").Value) & "');"
+                strCommandSQL = strCommandSQL & "('" & strThisMissionMap & "', '" & strNextMissionSequenceNumber & "', '" & strQ(rsCUL.Fields("Unit_Group").Value) & "', '" & strQ(rsCUL.Fields("Object_Type").Value) & "', '" & strQ(rsCUL.Fields("Member").Value) & "', '" & strQ(rsCUL.Fields("Nation").Value) & "');"
 
                 ExecuteDBCommand(Me.TreeView.SelectedNode.Index, strCommandSQL, True)
 

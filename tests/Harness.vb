@@ -77,11 +77,16 @@ Public Module Harness
         Return IO.Path.Combine(dir, relative)
     End Function
 
-    ''' <summary>Database named by the shipped settings file's profile.</summary>
-    Public Function DatabaseName() As String
+    ''' <summary>A key of the first profile in the settings file beside the exe.</summary>
+    Public Function ProfileSetting(ByVal key As String) As String
         Dim doc As New Xml.XmlDocument()
         doc.Load(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "SEOW-DCS-V3.3.10.exe.config"))
-        Return doc.SelectSingleNode("//DB01/txtMySQLDatabase").InnerText
+        Return doc.SelectSingleNode("//DB01/" & key).InnerText
+    End Function
+
+    ''' <summary>Database named by the settings file's profile.</summary>
+    Public Function DatabaseName() As String
+        Return ProfileSetting("txtMySQLDatabase")
     End Function
 
     ''' <summary>Runs SQL files (or text) on the profile's MariaDB database with the mysql client.</summary>
@@ -101,8 +106,13 @@ Public Module Harness
         End Using
     End Sub
 
-    ''' <summary>Empties the database and loads the schema, then the given data files.</summary>
+    ''' <summary>Empties the database and the profile's folders and loads the schema, then the given data files.</summary>
     Public Sub ResetDatabase(ParamArray dataFiles As String())
+        ' a new campaign also starts with empty mission and log folders
+        For Each folder As String In {ProfileSetting("txtMissionFolder"), IO.Path.GetDirectoryName(ProfileSetting("txtLogFileLocation"))}
+            If IO.Directory.Exists(folder) Then IO.Directory.Delete(folder, True)
+            IO.Directory.CreateDirectory(folder)
+        Next
         Mysql("DROP DATABASE IF EXISTS " & DatabaseName() & "; CREATE DATABASE " & DatabaseName() & "; USE " & DatabaseName() & ";",
               New String() {"db/schema.sql"}.Concat(dataFiles).ToArray())
     End Sub

@@ -309,7 +309,7 @@ Partial Module basMissionBuilder
 
 #Region "Combined units"
 
-    Private Function getCUMember(ByVal cu As SE_CombinedUnit, ByVal intSlot As Integer) As String
+    Friend Function getCUMember(ByVal cu As SE_CombinedUnit, ByVal intSlot As Integer) As String
         Select Case intSlot
             Case 1 : Return cu.Member1
             Case 2 : Return cu.Member2
@@ -333,11 +333,11 @@ Partial Module basMissionBuilder
     ''' <summary>
     ''' A slot holds a member unless it is destroyed, empty ("no member") or never set.
     ''' </summary>
-    Private Function isCUMemberPresent(ByVal strMember As String) As Boolean
+    Friend Function isCUMemberPresent(ByVal strMember As String) As Boolean
         Return strMember <> COMBINED_MEMBER_DESTROYED And strMember <> COMBINED_NO_MEMBER And strMember <> COMBINED_MEMBER_NOT_SET
     End Function
 
-    Private Sub subSetCUMember(ByRef cu As SE_CombinedUnit, ByVal intSlot As Integer, ByVal strMember As String)
+    Friend Sub subSetCUMember(ByRef cu As SE_CombinedUnit, ByVal intSlot As Integer, ByVal strMember As String)
         Select Case intSlot
             Case 1 : cu.Member1 = strMember
             Case 2 : cu.Member2 = strMember
@@ -355,6 +355,51 @@ Partial Module basMissionBuilder
             Case 14 : cu.Member14 = strMember
             Case 15 : cu.Member15 = strMember
             Case Else : cu.Member16 = strMember
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' The in-game name that the last build gave the member in a slot (UNM1..UNM16).
+    ''' </summary>
+    Friend Function getCUUNM(ByVal cu As SE_CombinedUnit, ByVal intSlot As Integer) As String
+        Select Case intSlot
+            Case 1 : Return cu.UNM1
+            Case 2 : Return cu.UNM2
+            Case 3 : Return cu.UNM3
+            Case 4 : Return cu.UNM4
+            Case 5 : Return cu.UNM5
+            Case 6 : Return cu.UNM6
+            Case 7 : Return cu.UNM7
+            Case 8 : Return cu.UNM8
+            Case 9 : Return cu.UNM9
+            Case 10 : Return cu.UNM10
+            Case 11 : Return cu.UNM11
+            Case 12 : Return cu.UNM12
+            Case 13 : Return cu.UNM13
+            Case 14 : Return cu.UNM14
+            Case 15 : Return cu.UNM15
+            Case Else : Return cu.UNM16
+        End Select
+    End Function
+
+    Friend Sub subSetCUUNM(ByRef cu As SE_CombinedUnit, ByVal intSlot As Integer, ByVal strName As String)
+        Select Case intSlot
+            Case 1 : cu.UNM1 = strName
+            Case 2 : cu.UNM2 = strName
+            Case 3 : cu.UNM3 = strName
+            Case 4 : cu.UNM4 = strName
+            Case 5 : cu.UNM5 = strName
+            Case 6 : cu.UNM6 = strName
+            Case 7 : cu.UNM7 = strName
+            Case 8 : cu.UNM8 = strName
+            Case 9 : cu.UNM9 = strName
+            Case 10 : cu.UNM10 = strName
+            Case 11 : cu.UNM11 = strName
+            Case 12 : cu.UNM12 = strName
+            Case 13 : cu.UNM13 = strName
+            Case 14 : cu.UNM14 = strName
+            Case 15 : cu.UNM15 = strName
+            Case Else : cu.UNM16 = strName
         End Select
     End Sub
 
@@ -390,28 +435,34 @@ Partial Module basMissionBuilder
     End Sub
 
     ''' <summary>
-    ''' Writes hashCombinedUnit back to the mission's Combined_Unit_Status rows: strength and the
-    ''' twelve member columns. A destroyed unit (strength 0) has its row deleted.
+    ''' Writes hashCombinedUnit to the mission's Combined_Unit_Status rows, under the map of the
+    ''' mission's MissionData row: each unit's row is replaced by its type, class, nation,
+    ''' strengths and twelve member columns. A destroyed unit (strength 0) keeps no row.
     ''' </summary>
     Public Sub subStoreCombinedUnits(ByVal item As Integer, ByVal strMissionName As String)
         Dim cu As SE_CombinedUnit
-        Dim strWhere As String
-        Dim strSQL As String
+        Dim avarValues(19) As Object
         Dim i As Integer
         Try
             For Each de As DictionaryEntry In hashCombinedUnit
                 cu = CType(de.Value, SE_CombinedUnit)
-                strWhere = " WHERE Mission = '" & modDB.strSQLquote(strMissionName & "") & "' AND Unit_Group = '" & modDB.strSQLquote(de.Key & "") & "';"
-                If cu.CurrentStrength <= 0 Then
-                    strSQL = "DELETE " & modDB.strSQLglob(item) & " FROM Combined_Unit_Status" & strWhere
-                Else
-                    strSQL = "UPDATE Combined_Unit_Status SET Current_Strength = " & cu.CurrentStrength
+                modDB.ExecuteDBCommand(item, "DELETE " & modDB.strSQLglob(item) & " FROM Combined_Unit_Status WHERE Mission = ? AND Unit_Group = ?;", New Object() {strMissionName, de.Key & ""})
+                If cu.CurrentStrength > 0 Then
+                    avarValues(0) = strMissionName
+                    avarValues(1) = de.Key & ""
+                    avarValues(2) = cu.Type & ""
+                    avarValues(3) = cu.CUClass & ""
+                    avarValues(4) = cu.Nation & ""
+                    avarValues(5) = cu.MaxStrength
+                    avarValues(6) = cu.CurrentStrength
                     For i = 1 To 12
-                        strSQL = strSQL & ", Member" & i & " = '" & modDB.strSQLquote(getCUMember(cu, i) & "") & "'"
+                        avarValues(6 + i) = getCUMember(cu, i) & ""
                     Next
-                    strSQL = strSQL & strWhere
+                    avarValues(19) = strMissionName
+                    modDB.ExecuteDBCommand(item, "INSERT INTO Combined_Unit_Status (Map, Mission, Unit_Group, Object_Type, Class, Nation, Max_Strength, Current_Strength, " & _
+                        "Member1, Member2, Member3, Member4, Member5, Member6, Member7, Member8, Member9, Member10, Member11, Member12) " & _
+                        "SELECT Map, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ? FROM MissionData WHERE Mission_Name = ?;", avarValues)
                 End If
-                modDB.ExecuteDBCommand(item, strSQL, True)
             Next
         Catch ex As Exception
             basMess.MessageBox("basMissionBuilder.subStoreCombinedUnits: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)

@@ -280,6 +280,64 @@ Module modDB
 
     End Function
 
+    ''' <summary>
+    ''' Opens the rows of strSQL, whose "?" placeholders take avarValues in order.
+    ''' </summary>
+    Public Function openDBRecordset(ByVal item As Integer, ByRef adoRS As ADODB.Recordset, ByVal strSQL As String, ByVal avarValues() As Object) As Boolean
+        Try
+            openDBRecordset = False
+            adoRS.CursorType = CursorTypeEnum.adOpenStatic
+            adoRS.Open(cmdDBCommand(item, strSQL, avarValues))
+            openDBRecordset = True
+        Catch ex As Exception
+            messageBox("modDB.openDBRecordset: " & Err.Number & ": " & Err.Description & ": " & User(item).DatabaseProvider, vbCritical)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Executes strSQL, whose "?" placeholders take avarValues in order.
+    ''' </summary>
+    Public Function ExecuteDBCommand(ByVal item As Integer, ByVal strSQL As String, ByVal avarValues() As Object) As Boolean
+        Try
+            ExecuteDBCommand = False
+            cmdDBCommand(item, strSQL, avarValues).Execute()
+            ExecuteDBCommand = True
+        Catch ex As Exception
+            messageBox("modDB.executeDBCommand: failed SQL ... " & strSQL, 16)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' A Command on the profile's connection with one input parameter for each value: text,
+    ''' a date, a whole number or any other number.
+    ''' </summary>
+    Private Function cmdDBCommand(ByVal item As Integer, ByVal strSQL As String, ByVal avarValues() As Object) As ADODB.Command
+        Dim cmd As New ADODB.Command
+        Dim intType As DataTypeEnum
+        Dim i As Integer
+
+        If User(item).DatabaseProvider = DB_MS_PROVIDER Then
+            cmd.ActiveConnection = AdoMSAccess
+        Else
+            cmd.ActiveConnection = AdoMySQL
+        End If
+        cmd.CommandText = strSQL
+        For i = 0 To avarValues.GetUpperBound(0)
+            Select Case VarType(avarValues(i))
+                Case VariantType.String
+                    intType = DataTypeEnum.adVarWChar
+                Case VariantType.Date
+                    intType = DataTypeEnum.adDate
+                Case VariantType.Integer, VariantType.Short, VariantType.Byte
+                    intType = DataTypeEnum.adInteger
+                Case Else
+                    intType = DataTypeEnum.adDouble
+            End Select
+            cmd.Parameters.Append(cmd.CreateParameter("p" & i, intType, ParameterDirectionEnum.adParamInput, Math.Max(1, Len(avarValues(i) & "")), avarValues(i)))
+        Next
+        Return cmd
+    End Function
+
     Public Function strSQLglob(ByVal item As Integer) As String
         Try
             Select Case User(item).DatabaseProvider

@@ -90,6 +90,7 @@ Partial Module modMissionAnalyzer
             ' Ship damage must come after the unit loop, because it only updates units already in
             ' hashUnit.
             subLoadCombinedUnits(item, strPreviousMissionFileName, True)
+            subLoadCombinedUnitNames(item, StrMissionName)
             subLoadShipDamageValues(item, strPreviousMissionFileName)
             subLoadInstallationDamageValues(item, strPreviousMissionFileName)
             ' Errors in the three loads above are caught and shown inside them, so they do not

@@ -132,7 +132,7 @@ Partial Module modMissionAnalyzer
                 For i = 1 To udtDefinition.MaxStrength
                     strMember = modVehicleColumns.strParkedColumnMember(item, i - 1, strType)
                     isStationaryRow(item, strMember, strMember, strClass)
-                    setCombinedUnitField(udtDefinition, "Member" & i, strMember)
+                    subSetCUMember(udtDefinition, i, strMember)
                 Next i
                 hashCombinedUnitDefinition(strType) = udtDefinition
                 rs.MoveNext()
@@ -150,7 +150,7 @@ Partial Module modMissionAnalyzer
                     strMember = rs.Fields("Stationary_Member_" & i).Value & ""
                     If Len(strMember) > 0 Then
                         udtDefinition.MaxStrength = udtDefinition.MaxStrength + 1
-                        setCombinedUnitField(udtDefinition, "Member" & udtDefinition.MaxStrength, strMember)
+                        subSetCUMember(udtDefinition, udtDefinition.MaxStrength, strMember)
                     End If
                 Next i
                 hashCombinedUnitDefinition(strType) = udtDefinition
@@ -164,8 +164,8 @@ Partial Module modMissionAnalyzer
     End Sub
 
     ''' <summary>
-    ''' Finds the combined unit whose in-game member name (UNM1..UNM16) is strUNM. lngMember gets
-    ''' the slot number, or -1 when no combined unit has that member.
+    ''' Finds the combined unit whose in-game member name (UNM1..UNM16, subLoadCombinedUnitNames) is
+    ''' strUNM. lngMember gets the slot number, or -1 when no combined unit has that member.
     ''' </summary>
     Private Sub getCUByUNM(ByVal strUNM As String, ByRef udtCombinedUnit As SE_CombinedUnit, ByRef lngMember As Integer)
         Dim udtUnit As SE_CombinedUnit
@@ -176,7 +176,7 @@ Partial Module modMissionAnalyzer
             If Len(strUNM) = 0 Then Exit Sub
             For Each udtUnit In hashCombinedUnit.Values
                 For i = 1 To 16
-                    If GetType(SE_CombinedUnit).GetField("UNM" & i).GetValue(udtUnit) & "" = strUNM Then
+                    If getCUUNM(udtUnit, i) & "" = strUNM Then
                         udtCombinedUnit = udtUnit
                         lngMember = i
                         Exit Sub
@@ -186,6 +186,50 @@ Partial Module modMissionAnalyzer
 
         Catch ex As Exception
             MessageBox("modMissionAnalyzer.getCUByUNM: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fills UNM1..UNM16 of the loaded combined units with the in-game names that the build of
+    ''' strMission gave their members (Unit_Name_Mapping): a parked unit's members are statics
+    ''' numbered in slot order, one for each member still present.
+    ''' </summary>
+    Private Sub subLoadCombinedUnitNames(ByVal item As Integer, ByVal strMission As String)
+        Dim rs As New ADODB.Recordset
+        Dim udtUnit As SE_CombinedUnit
+        Dim astrNames() As String
+        Dim adblNumbers() As Double
+        Dim astrFields() As String
+        Dim i, j As Integer
+
+        Try
+            openDBRecordset(item, rs, "SELECT Unit_Name, InGame_Name FROM Unit_Name_Mapping WHERE Mission = ? AND InGame_Name LIKE '%_Static';", New Object() {strMission})
+            ReDim astrNames(rs.RecordCount - 1)
+            ReDim adblNumbers(rs.RecordCount - 1)
+            For j = 0 To rs.RecordCount - 1
+                astrNames(j) = rs.Fields("Unit_Name").Value & "|" & rs.Fields("InGame_Name").Value
+                adblNumbers(j) = Val(rs.Fields("InGame_Name").Value & "")
+                rs.MoveNext()
+            Next j
+            rs.Close()
+
+            Array.Sort(adblNumbers, astrNames)
+            For j = 0 To astrNames.GetUpperBound(0)
+                astrFields = Split(astrNames(j), "|")
+                If hashCombinedUnit.ContainsKey(astrFields(0)) Then
+                    udtUnit = CType(hashCombinedUnit(astrFields(0)), SE_CombinedUnit)
+                    For i = 1 To Math.Min(16, udtUnit.MaxStrength)
+                        If isCUMemberPresent(getCUMember(udtUnit, i)) And Len(getCUUNM(udtUnit, i)) = 0 Then
+                            subSetCUUNM(udtUnit, i, astrFields(1))
+                            Exit For
+                        End If
+                    Next i
+                    hashCombinedUnit(astrFields(0)) = udtUnit
+                End If
+            Next j
+
+        Catch ex As Exception
+            MessageBox("modMissionAnalyzer.subLoadCombinedUnitNames: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try
     End Sub
 

@@ -152,11 +152,12 @@ Partial Module modMissionAnalyzer
 
                     ' One combined-unit record per group name, created the first time the group is
                     ' seen.
-                    If isCombinedUnit(unit.Object_Type) And hashCombinedUnit.ContainsKey(unit.Object_Group_Name) = False Then
+                    If isCombinedUnit(unit.Object_Group_Name) And hashCombinedUnit.ContainsKey(unit.Object_Group_Name) = False Then
                         Call modUtilities.setCombinedUnitDefault(combinedUnit)
                         Call modUtilities.loadNewCombinedUnit(combinedUnit, unit.Object_Type)
                         combinedUnit.Group = unit.Object_Group_Name
                         combinedUnit.Nation = unit.Nationality
+                        combinedUnit.CurrentStrength = combinedUnit.MaxStrength
                         hashCombinedUnit(unit.Object_Group_Name) = combinedUnit
                     End If
 

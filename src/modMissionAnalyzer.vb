@@ -682,6 +682,7 @@ RecordAnalysisAborted: ' Jump here if the mission analysis is exited early due t
             If Not isValid Then
                 Exit Sub
             End If
+            subStoreCombinedUnits(item, StrMissionName)
 
             basMess.StatusLabelTxt("Debriefing mission performance ...", False)
 

@@ -55,20 +55,9 @@ Partial Module modUtilities
             .CurrentStrength = 0
         End With
         For i = 1 To 16
-            setCombinedUnitField(udtCombinedUnit, "Member" & i, COMBINED_NO_MEMBER)
-            setCombinedUnitField(udtCombinedUnit, "UNM" & i, "")
+            subSetCUMember(udtCombinedUnit, i, COMBINED_NO_MEMBER)
+            subSetCUUNM(udtCombinedUnit, i, "")
         Next i
-    End Sub
-
-    ''' <summary>
-    ''' Sets the field strField (Member1..16, UNM1..16) of a combined unit record. The boxed copy
-    ''' is held as ValueType: an Object variable would be copied again when passed on.
-    ''' </summary>
-    Friend Sub setCombinedUnitField(ByRef udtCombinedUnit As SE_CombinedUnit, ByVal strField As String, ByVal strValue As String)
-        Dim objUnit As ValueType = udtCombinedUnit
-
-        GetType(SE_CombinedUnit).GetField(strField).SetValue(objUnit, strValue)
-        udtCombinedUnit = CType(objUnit, SE_CombinedUnit)
     End Sub
 
     ''' <summary>
@@ -107,7 +96,7 @@ Partial Module modUtilities
         Try
             If isNewLoad Then hashCombinedUnit.Clear()
 
-            modDB.openDBRecordset(item, rs, "SELECT * FROM Combined_Unit_Status WHERE Mission = '" & modDB.strSQLquote(strMission) & "';")
+            modDB.openDBRecordset(item, rs, "SELECT * FROM Combined_Unit_Status WHERE Mission = ?;", New Object() {strMission})
             Do While Not rs.EOF
                 strGroup = rs.Fields("Unit_Group").Value & ""
                 If Not hashCombinedUnit.ContainsKey(strGroup) Then
@@ -121,7 +110,7 @@ Partial Module modUtilities
                         .CurrentStrength = rs.Fields("Current_Strength").Value
                     End With
                     For i = 1 To 12
-                        setCombinedUnitField(udtCombinedUnit, "Member" & i, rs.Fields("Member" & i).Value & "")
+                        subSetCUMember(udtCombinedUnit, i, rs.Fields("Member" & i).Value & "")
                     Next i
                     hashCombinedUnit(strGroup) = udtCombinedUnit
                 End If

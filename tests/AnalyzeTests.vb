@@ -4,7 +4,7 @@ Public Class AnalyzeTests
     Private Const Mission As String = "SE-TestTheatre-194206151300"
 
     ''' <summary>The campaign of tests/data/README.md with its first mission built, as the program does it.</summary>
-    Private Shared Function Built(Optional ByVal settings As String = "") As frmMain
+    Private Shared Function Built(Optional ByVal settings As String = "", Optional ByVal template As String = "tests/data/template/TestCampaign.mis") As frmMain
         ResetDatabase("tests/data/campaign.sql")
         Mysql("INSERT INTO Commander_System (Campaign_ID, Informationals, Track_Fuel_Consumption, Global_Fuel_Consumption_Multiplier, Host_Aircraft, Host_Alignment, " &
               "Initial_Allied_Unit_Fuel_Load, Initial_Axis_Unit_Fuel_Load, Initial_Allied_Infrastructure_Fuel_Load, Initial_Axis_Infrastructure_Fuel_Load, " &
@@ -13,7 +13,7 @@ Public Class AnalyzeTests
         Ui(Sub()
                main.txtHost.Text = "TestHost"
                main.txtTheatre.Text = "TestTheatre"
-               Answers.Enqueue("file:" & RepoPath("tests/data/template/TestCampaign.mis"))
+               Answers.Enqueue("file:" & RepoPath(template))
                main.cmdImportLog.PerformClick()
            End Sub)
         Mysql("", "tests/data/orders.sql")
@@ -75,6 +75,37 @@ Public Class AnalyzeTests
             Assert.Equal(2, Text.RegularExpressions.Regex.Matches(mis, "Stationary\$BT7 1 36000").Count)
         Finally
             Ui(Sub() main.chkUploadFiles.Checked = False)   ' the profile's setting is saved beside the exe
+            QuitProgram()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Issue "Trains and vehicle columns": a truck column parked in the template is stored at the
+    ''' import and built as three statics; the log destroys its second one; after a restart the next
+    ''' build finds its row one weaker, the loss against that member's slot, and places two statics.
+    ''' </summary>
+    <Fact>
+    Public Sub ColumnLossIsCarriedToTheNextMission()
+        Dim template As String = IO.Path.Combine(IO.Path.GetTempPath(), "solvonex-column-test", "TestCampaign.mis")
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(template))
+        IO.File.WriteAllText(template, IO.File.ReadAllText(RepoPath("tests/data/template/TestCampaign.mis")).Replace("[Buildings]", "  3_Static vehicles.stationary.Stationary$TruckColumn 1 26000.00 26000.00 90.00 0.0 0" & vbLf & "[Buildings]"))
+        IO.File.Copy(RepoPath("tests/data/template/TestCampaign.properties"), IO.Path.ChangeExtension(template, "properties"), True)
+        Dim main As frmMain = Built(template:=template)
+        Dim column As String = CStr(Scalar("SELECT Unit_Group FROM Combined_Unit_Status WHERE Mission = 'TestCampaign.mis' AND Object_Type = 'TruckColumn' AND Current_Strength = 3"))
+        Dim statics As Func(Of String, Integer) = Function(m) Text.RegularExpressions.Regex.Matches(IO.File.ReadAllText(IO.Path.Combine(User(0).txtMissionFolder, m & ".mis")), "Stationary\$(GAZ_AA|ZIS5)(_Broken)? 1 ").Count
+        Try
+            Assert.Equal(3, statics(Mission))
+            Dim second As String = CStr(Scalar("SELECT InGame_Name FROM Unit_Name_Mapping WHERE Mission = '" & Mission & ".mis' AND Unit_Name = '" & column & "' ORDER BY LENGTH(InGame_Name), InGame_Name LIMIT 1 OFFSET 1"))
+            WriteLog(Mission, "13:11:00 " & second & " destroyed by g01000 at 26000.0 26000.0" & vbLf)
+            Ui(Sub() main.cmdAnalyzeLastMission.PerformClick())
+            Assert.Single(Messages)
+            QuitProgram()
+            main = StartProgram()
+            Ui(Sub() main.cmdBuildMission.PerformClick())
+            Assert.Equal("3 2", CStr(Scalar("SELECT CONCAT(Max_Strength, ' ', Current_Strength) FROM Combined_Unit_Status WHERE Mission = '" & Mission & ".mis' AND Unit_Group = '" & column & "'")))
+            Assert.Equal("2", CStr(Scalar("SELECT Member FROM Combined_Unit_Losses WHERE Mission = '" & Mission & ".mis' AND Unit_Group = '" & column & "'")))
+            Assert.Equal(2, statics("SE-TestTheatre-194206151400"))
+        Finally
             QuitProgram()
         End Try
     End Sub

@@ -26,10 +26,9 @@ Public Class ClockTests
         Dim main As frmMain = Initialized()
         Const NEXT_MISSION As String = "Mission_Name = 'SE-TestTheatre-194206160100.mis'"
         Try
-            ' The initialized mission (12:00) with a refitting flight, a damaged ship, a combined unit with a loss, a task force.
+            ' The initialized mission (12:00) with a refitting flight, a damaged ship, a loss of a combined unit, a task force; the import stored the train.
             Mysql("UPDATE ObjMissionData SET Refueling = 3, Penalty = 12, Recon_Percent = 50 WHERE Obj_Group_Name = 'r0100';" &
                   "UPDATE Ship_Damage_Status SET Total_Damage = 0.5;" &
-                  "INSERT INTO Combined_Unit_Status (Map, Mission, Unit_Group, Object_Type, Class, Nation, Max_Strength, Current_Strength, Member1, Member2, Member3) VALUES ('TestMap', 'TestCampaign.mis', 'rT000', 'BT7', 'T', 'r', 3, 3, 'BT7', 'BT7', 'BT7');" &
                   "INSERT INTO Combined_Unit_Losses (Map, Mission, Unit_Group, Object_Type, Nation, Member) VALUES ('TestMap', 'TestCampaign.mis', 'rT000', 'BT7', 'r', 'X');" &
                   "INSERT INTO Task_Forces VALUES ('TestMap', '194206151300', 'TF1', 'gSCR002', '1', 'g');")
             Ui(Sub()
@@ -51,7 +50,7 @@ Public Class ClockTests
             Assert.Equal(0, CInt(Scalar("SELECT Fuel FROM ObjMissionData WHERE Obj_Group_Name = 'rT000' AND " & NEXT_MISSION)))
             Assert.Equal(7, Count("ObjMissionData", NEXT_MISSION))
             Assert.Equal(0.37, CDbl(Scalar("SELECT Total_Damage FROM Ship_Damage_Status WHERE " & NEXT_MISSION)), 6)
-            Assert.Equal(1, Count("Combined_Unit_Status", "Mission = 'SE-TestTheatre-194206160100.mis'"))
+            Assert.Equal(1, Count("Combined_Unit_Status", "Mission = 'SE-TestTheatre-194206160100.mis' AND Class = 'Train' AND Current_Strength = 3"))
             Assert.Equal(1, Count("Combined_Unit_Losses", "Mission = 'SE-TestTheatre-194206160100.mis' AND Member = 'X'"))
             Assert.Equal(1, Count("Task_Forces", "Mission_Sequence = '194206160200'"))
             Assert.Equal("194206160100 ClockAdvance", CStr(Scalar("SELECT CONCAT(Campaign_Sequence, ' ', Campaign_Status) FROM Sector_Status ORDER BY Campaign_Counter DESC")))

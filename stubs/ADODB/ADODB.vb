@@ -21,6 +21,17 @@ Public Enum StringFormatEnum
     adClipString = 2
 End Enum
 
+Public Enum DataTypeEnum
+    adInteger = 3
+    adDouble = 5
+    adDate = 7
+    adVarWChar = 202
+End Enum
+
+Public Enum ParameterDirectionEnum
+    adParamInput = 1
+End Enum
+
 Public Class Connection
     Public ConnectionString As String = ""
     Public CursorLocation As CursorLocationEnum = CursorLocationEnum.adUseServer
@@ -73,12 +84,52 @@ Public Class Connection
         Transaction = Nothing
     End Sub
 
-    Friend Function NewCommand(ByVal strSQL As String) As OdbcCommand
+    Friend Function NewCommand(ByVal strSQL As String, Optional ByVal params As Parameters = Nothing) As OdbcCommand
         If Odbc Is Nothing Then Throw New InvalidOperationException("Operation is not allowed when the object is closed.")
         If IsJet Then strSQL = JetSql.ToSqlite(strSQL)
         Dim cmd As New OdbcCommand(strSQL, Odbc)
         cmd.Transaction = Transaction
+        ' A Command's values go to its "?" placeholders in order.
+        If params IsNot Nothing Then
+            For Each p As Parameter In params.Items
+                cmd.Parameters.Add(New OdbcParameter(p.Name, If(p.Value Is Nothing, DBNull.Value, p.Value)))
+            Next
+        End If
         Return cmd
+    End Function
+End Class
+
+Public Class Parameter
+    Public Name As String
+    Public Type As DataTypeEnum
+    Public Direction As ParameterDirectionEnum
+    Public Size As Integer
+    Public Value As Object
+End Class
+
+Public Class Parameters
+    Friend ReadOnly Items As New List(Of Parameter)
+
+    Public Sub Append(ByVal Item As Object)
+        Items.Add(DirectCast(Item, Parameter))
+    End Sub
+End Class
+
+''' <summary>A statement whose values are passed as parameters: executed, or opened by a Recordset.</summary>
+Public Class Command
+    Public ActiveConnection As Object
+    Public CommandText As String = ""
+    Public ReadOnly Parameters As New Parameters()
+
+    Public Function CreateParameter(Optional ByVal Name As String = "", Optional ByVal Type As DataTypeEnum = DataTypeEnum.adVarWChar, Optional ByVal Direction As ParameterDirectionEnum = ParameterDirectionEnum.adParamInput, Optional ByVal Size As Integer = 0, Optional ByVal Value As Object = Nothing) As Parameter
+        Return New Parameter() With {.Name = Name, .Type = Type, .Direction = Direction, .Size = Size, .Value = Value}
+    End Function
+
+    ''' <summary>Runs the statement; the rows of a query come back as a Recordset.</summary>
+    Public Function Execute() As Recordset
+        Dim rs As New Recordset()
+        rs.Open(Me)
+        Return rs
     End Function
 End Class
 
@@ -90,12 +141,6 @@ Public Class Field
         rs = owner
         intColumn = column
     End Sub
-
-    Public ReadOnly Property Name As String
-        Get
-            Return rs.Table.Columns(intColumn).ColumnName
-        End Get
-    End Property
 
     Public ReadOnly Property Value As Object
         Get
@@ -110,12 +155,6 @@ Public Class Fields
     Friend Sub New(ByVal owner As Recordset)
         rs = owner
     End Sub
-
-    Public ReadOnly Property Count As Integer
-        Get
-            Return rs.Table.Columns.Count
-        End Get
-    End Property
 
     Default Public ReadOnly Property Item(ByVal Index As Object) As Field
         Get
@@ -150,7 +189,14 @@ Public Class Recordset
         If Connection IsNot Nothing Then ActiveConnection = Connection
         If State = 1 Then Throw New InvalidOperationException("Operation is not allowed when the object is open.")
         Dim newTable As New DataTable()
-        Using cmd As OdbcCommand = DirectCast(ActiveConnection, Connection).NewCommand(CStr(Source))
+        Dim odbcCmd As OdbcCommand
+        If TypeOf Source Is Command Then
+            ActiveConnection = DirectCast(Source, Command).ActiveConnection
+            odbcCmd = DirectCast(ActiveConnection, Connection).NewCommand(DirectCast(Source, Command).CommandText, DirectCast(Source, Command).Parameters)
+        Else
+            odbcCmd = DirectCast(ActiveConnection, Connection).NewCommand(CStr(Source))
+        End If
+        Using cmd As OdbcCommand = odbcCmd
             Using adapter As New OdbcDataAdapter(cmd)
                 adapter.Fill(newTable)
             End Using

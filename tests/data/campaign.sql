@@ -114,6 +114,21 @@ INSERT INTO Object_Specifications (Object_Type, Object_Class, Nationality, Mobil
   ('KI_27_KO', 'PFI', 'n', 'air.KI_27_KO', 300, 1, 0), ('YAK_15', 'PFI', 'n', 'air.YAK_15', 300, 1, 0),
   ('A6M2N', 'PFI', 'n', 'air.A6M2N', 300, 1, 0), ('RadarControlChainHome', 'PFI', 'n', 'air.RadarControlChainHome', 0, 1, 0),
   ('RadarControlChainHome_Late', 'PFI', 'n', 'air.RadarControlChainHome_Late', 0, 1, 0);
+-- A vehicle column ('Column' in the type makes it a combined unit) and its members, each known
+-- by its Stationary class; the column tests park one in a copy of the template.
+INSERT INTO Object_Specifications (Object_Type, Object_Class, Nationality, Number_Name, Mobile, Verbose_Names_Allies,
+  Verbose_Names_Axis, Control, Inactive, Stationary, Command_Control, Morale_Influence, Fuel_Capacity, `Range`,
+  Engagement_Range, FPS_Range, Speed, Transport_Capacity, Recon_Capacity, Normal_Group_Strength, Refueling_Time,
+  RadioSilence, Parachutes)
+  VALUES ('TruckColumn', 'VTR', 'r', '', 'vehicles.stationary.Stationary$TruckColumn', 'truck column', 'Lkw-Kolonne', 'AI',
+  'vehicles.stationary.Stationary$TruckColumn', 'vehicles.stationary.Stationary$TruckColumn', 0, 0, 300, 300, 0, 0, 40000, 0, 0, 1, 0, 0, 0),
+  ('GAZ_AA', 'VTR', 'r', '', 'vehicles.stationary.Stationary$GAZ_AA', 'GAZ-AA truck', 'GAZ-AA', 'AI',
+  'vehicles.stationary.Stationary$GAZ_AA_Broken', 'vehicles.stationary.Stationary$GAZ_AA', 0, 0, 100, 300, 0, 0, 40000, 0, 0, 1, 0, 0, 0),
+  ('ZIS5', 'VTR', 'r', '', 'vehicles.stationary.Stationary$ZIS5', 'ZIS-5 truck', 'ZIS-5', 'AI',
+  'vehicles.stationary.Stationary$ZIS5_Broken', 'vehicles.stationary.Stationary$ZIS5', 0, 0, 100, 300, 0, 0, 40000, 0, 0, 1, 0, 0, 0);
+INSERT INTO Convoys_Vehicles (ObjType, History_SFX, Number_Vehicles, Stationary_Member_1, Stationary_Member_2, Stationary_Member_3)
+  VALUES ('TruckColumn', 0, 3, 'Stationary$GAZ_AA', 'Stationary$ZIS5', 'Stationary$ZIS5');
+INSERT INTO Object_Roles (Unit_Class, Role_Description) VALUES ('VTR', 'Trucks');
 INSERT INTO Object_Roles (Unit_Class, Role_Description) VALUES ('PFI', 'Fighter');
 INSERT INTO Object_Roles (Unit_Class, Role_Description) VALUES ('T', 'Tank');
 INSERT INTO Object_Roles (Unit_Class, Role_Description) VALUES ('AAA', 'Anti-aircraft artillery');

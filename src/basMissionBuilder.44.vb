@@ -8,15 +8,16 @@ Partial Module basMissionBuilder
 #Region "Object specifications"
 
     ''' <summary>
-    ''' Returns the named Object_Specifications fields of one object type joined by "|", or ""
-    ''' when the type has no row. A null field gives an empty entry.
+    ''' Returns the Object_Specifications fields named in strFields ("Mobile|Number_Name") of one
+    ''' object type joined by "|", or "" when the type has no row. A null field gives an empty entry.
     ''' </summary>
-    Private Function strSpecificationFields(ByVal item As Integer, ByVal strObjectType As String, ByVal ParamArray astrFields() As String) As String
+    Private Function strSpecificationFields(ByVal item As Integer, ByVal strObjectType As String, ByVal strFields As String) As String
         Dim rs As New ADODB.Recordset
+        Dim astrFields() As String = Split(strFields, "|")
         Dim strResult As String = ""
         Dim i As Integer
         Try
-            modDB.openDBRecordset(item, rs, "SELECT * FROM Object_Specifications WHERE Object_Type = '" & modDB.strSQLquote(strObjectType & "") & "';")
+            modDB.openDBRecordset(item, rs, "SELECT * FROM Object_Specifications WHERE Object_Type = ?;", New Object() {strObjectType & ""})
             If Not rs.EOF Then
                 For i = 0 To astrFields.GetUpperBound(0)
                     If i > 0 Then strResult = strResult & "|"
@@ -53,14 +54,14 @@ Partial Module basMissionBuilder
     ''' "Mobile|Number_Name|Object_Class" of a combined unit member's object type.
     ''' </summary>
     Public Function strMobileData(ByVal item As Integer, ByVal strMember As String) As String
-        Return strSpecificationFields(item, strMember, "Mobile", "Number_Name", "Object_Class")
+        Return strSpecificationFields(item, strMember, "Mobile|Number_Name|Object_Class")
     End Function
 
     ''' <summary>
     ''' "Stationary|Inactive|Object_Class" of a combined unit member's object type.
     ''' </summary>
     Public Function strStationaryData(ByVal item As Integer, ByVal strMember As String) As String
-        Return strSpecificationFields(item, strMember, "Stationary", "Inactive", "Object_Class")
+        Return strSpecificationFields(item, strMember, "Stationary|Inactive|Object_Class")
     End Function
 
     ''' <summary>
@@ -70,7 +71,7 @@ Partial Module basMissionBuilder
         Dim rs As New ADODB.Recordset
         Dim intCost As Integer = 0
         Try
-            modDB.openDBRecordset(item, rs, "SELECT Purchase_Cost FROM Object_Costs WHERE Object_Type = '" & modDB.strSQLquote(strObjectType & "") & "';")
+            modDB.openDBRecordset(item, rs, "SELECT Purchase_Cost FROM Object_Costs WHERE Object_Type = ?;", New Object() {strObjectType & ""})
             If Not rs.EOF Then intCost = CInt(rs.Fields("Purchase_Cost").Value)
             rs.Close()
         Catch ex As Exception
@@ -102,7 +103,7 @@ Partial Module basMissionBuilder
         Dim rs As New ADODB.Recordset
         Dim blnValid As Boolean = False
         Try
-            modDB.openDBRecordset(item, rs, "SELECT Supply_Point FROM Resupply_Points WHERE Map = '" & modDB.strSQLquote(strMap & "") & "' AND Supply_Point = '" & modDB.strSQLquote(strSupplyPoint & "") & "';")
+            modDB.openDBRecordset(item, rs, "SELECT Supply_Point FROM Resupply_Points WHERE Map = ? AND Supply_Point = ?;", New Object() {strMap & "", strSupplyPoint & ""})
             blnValid = Not rs.EOF
             rs.Close()
         Catch ex As Exception
@@ -146,7 +147,7 @@ Partial Module basMissionBuilder
         Dim rs As New ADODB.Recordset
         Dim strFreight As String = ""
         Try
-            modDB.openDBRecordset(item, rs, "SELECT Obj_Group_Name FROM ObjMissionData WHERE Mission_Name = '" & modDB.strSQLquote(strLastMissionName) & "' AND Transporting_Group = '" & modDB.strSQLquote(strTransportGroup & "") & "' AND Quantity > 0;")
+            modDB.openDBRecordset(item, rs, "SELECT Obj_Group_Name FROM ObjMissionData WHERE Mission_Name = ? AND Transporting_Group = ? AND Quantity > 0;", New Object() {strLastMissionName, strTransportGroup & ""})
             Do Until rs.EOF
                 strFreight = strFreight & rs.Fields("Obj_Group_Name").Value & "|"
                 rs.MoveNext()
@@ -167,7 +168,7 @@ Partial Module basMissionBuilder
         Dim strRank As String = ""
         Try
             strTaskForce = ""
-            modDB.openDBRecordset(item, rs, "SELECT Task_Force_Name, Task_Force_Rank FROM Task_Forces WHERE Unit_Group_Name = '" & modDB.strSQLquote(strGroup & "") & "' AND Mission_Sequence = '" & modDB.strSQLquote(strSequence & "") & "' AND Map = '" & modDB.strSQLquote(strThisMissionMap) & "';")
+            modDB.openDBRecordset(item, rs, "SELECT Task_Force_Name, Task_Force_Rank FROM Task_Forces WHERE Unit_Group_Name = ? AND Mission_Sequence = ? AND Map = ?;", New Object() {strGroup & "", strSequence & "", strThisMissionMap})
             If Not rs.EOF Then
                 strTaskForce = rs.Fields("Task_Force_Name").Value & ""
                 strRank = rs.Fields("Task_Force_Rank").Value & ""
@@ -222,7 +223,7 @@ Partial Module basMissionBuilder
         Dim rs As New ADODB.Recordset
         Dim blnCarrier As Boolean = False
         Try
-            modDB.openDBRecordset(item, rs, "SELECT Obj_Group_Name FROM ObjMissionData, Object_Specifications WHERE ObjMissionData.Mission_Name = '" & modDB.strSQLquote(strMissionName & "") & "' AND ObjMissionData.Obj_Group_Name = '" & modDB.strSQLquote(strGroup & "") & "' AND ObjMissionData.Obj_Type = Object_Specifications.Object_Type AND Object_Specifications.Object_Class LIKE 'SAC%';")
+            modDB.openDBRecordset(item, rs, "SELECT Obj_Group_Name FROM ObjMissionData, Object_Specifications WHERE ObjMissionData.Mission_Name = ? AND ObjMissionData.Obj_Group_Name = ? AND ObjMissionData.Obj_Type = Object_Specifications.Object_Type AND Object_Specifications.Object_Class LIKE 'SAC%';", New Object() {strMissionName & "", strGroup & ""})
             blnCarrier = Not rs.EOF
             rs.Close()
         Catch ex As Exception
@@ -243,26 +244,22 @@ Partial Module basMissionBuilder
         Dim intQuantity As Integer
         Dim intRemaining As Integer
         Dim i As Integer
-        Dim strSQL As String
         Try
-            strSQL = "SELECT * FROM ObjMissionData, Object_Specifications WHERE ObjMissionData.Mission_Name = '" & modDB.strSQLquote(strMissionName & "") & "' AND ObjMissionData.Obj_Type = Object_Specifications.Object_Type AND ObjMissionData.Transporting_Group = '" & modDB.strSQLquote(strTransporter & "") & "' AND ObjMissionData.Quantity > 0 AND Object_Specifications.Object_Class <> 'SAC' AND Object_Specifications.Object_Class <> 'SACE';"
-            modDB.openDBRecordset(item, rs, strSQL)
+            modDB.openDBRecordset(item, rs, "SELECT * FROM ObjMissionData, Object_Specifications WHERE ObjMissionData.Mission_Name = ? AND ObjMissionData.Obj_Type = Object_Specifications.Object_Type AND ObjMissionData.Transporting_Group = ? AND ObjMissionData.Quantity > 0 AND Object_Specifications.Object_Class <> 'SAC' AND Object_Specifications.Object_Class <> 'SACE';", _
+                New Object() {strMissionName & "", strTransporter & ""})
             Do Until rs.EOF
                 strGroup = rs.Fields("Obj_Group_Name").Value & ""
                 intQuantity = CInt(rs.Fields("Quantity").Value)
                 intRemaining = CInt(Math.Floor(intQuantity * (1 - Math.Min(1, Math.Max(0, dblFraction))) + 0.000001))
                 For i = intRemaining To intQuantity - 1
-                    strSQL = "INSERT INTO ActionData (Obj1, Obj1Group, Event, Obj2, Obj2Group, Mission, X_Axis, Y_Axis, EventTime) VALUES ('" & modDB.strSQLquote(strGroup & i) & "', '" & modDB.strSQLquote(strGroup) & "', '" & modDB.strSQLquote(strEvent & "") & "', '" & modDB.strSQLquote(strAttacker & "") & "', '" & modDB.strSQLquote(strAttacker & "") & "', '" & modDB.strSQLquote(strMissionName & "") & "', '" & CInt(dblX) & "', '" & CInt(dblY) & "', '" & modDB.strSQLquote(strEventTime & "") & "')"
-                    modDB.ExecuteDBCommand(item, strSQL, True)
+                    modDB.ExecuteDBCommand(item, "INSERT INTO ActionData (Obj1, Obj1Group, Event, Obj2, Obj2Group, Mission, X_Axis, Y_Axis, EventTime) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?)", _
+                        New Object() {strGroup & i, strGroup, strEvent & "", strAttacker & "", strAttacker & "", strMissionName & "", CInt(dblX), CInt(dblY), strEventTime & ""})
                 Next
                 If intRemaining = 0 Then
-                    strSQL = "UPDATE ObjMissionData SET Quantity = 0, Fuel = 0, Fuel_Freight = 0, Start_X_Axis = " & CStr(dblX) & ", Start_Y_Axis = " & CStr(dblY) & ", Transporting_Group = 'Independent'"
-                Else
-                    strSQL = "UPDATE ObjMissionData SET Quantity = " & intRemaining
-                End If
-                If intRemaining < intQuantity Then
-                    strSQL = strSQL & " WHERE Mission_Name = '" & modDB.strSQLquote(strMissionName & "") & "' AND Obj_Group_Name = '" & modDB.strSQLquote(strGroup) & "';"
-                    modDB.ExecuteDBCommand(item, strSQL, True)
+                    modDB.ExecuteDBCommand(item, "UPDATE ObjMissionData SET Quantity = 0, Fuel = 0, Fuel_Freight = 0, Start_X_Axis = ?, Start_Y_Axis = ?, Transporting_Group = 'Independent' WHERE Mission_Name = ? AND Obj_Group_Name = ?;", _
+                        New Object() {dblX, dblY, strMissionName & "", strGroup})
+                ElseIf intRemaining < intQuantity Then
+                    modDB.ExecuteDBCommand(item, "UPDATE ObjMissionData SET Quantity = ? WHERE Mission_Name = ? AND Obj_Group_Name = ?;", New Object() {intRemaining, strMissionName & "", strGroup})
                 End If
                 rs.MoveNext()
             Loop
@@ -278,7 +275,8 @@ Partial Module basMissionBuilder
     ''' </summary>
     Public Sub subUnloadFreight(ByVal item As Integer, ByVal strTransporter As String, ByVal strMissionName As String, ByVal dblX As Double, ByVal dblY As Double, ByVal dblFraction As Double)
         Try
-            modDB.ExecuteDBCommand(item, "UPDATE ObjMissionData SET Transporting_Group = 'Disembark', Start_X_Axis = " & CStr(dblX) & ", Start_Y_Axis = " & CStr(dblY) & " WHERE Mission_Name = '" & modDB.strSQLquote(strMissionName & "") & "' AND Transporting_Group = '" & modDB.strSQLquote(strTransporter & "") & "' AND Quantity > 0;", True)
+            modDB.ExecuteDBCommand(item, "UPDATE ObjMissionData SET Transporting_Group = 'Disembark', Start_X_Axis = ?, Start_Y_Axis = ? WHERE Mission_Name = ? AND Transporting_Group = ? AND Quantity > 0;", _
+                New Object() {dblX, dblY, strMissionName & "", strTransporter & ""})
         Catch ex As Exception
             basMess.MessageBox("basMissionBuilder.subUnloadFreight: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try
@@ -292,11 +290,12 @@ Partial Module basMissionBuilder
     ''' </summary>
     Public Sub loadVehicleConvoys(ByVal item As Integer)
         Dim rs As New ADODB.Recordset
-        Dim strMission As String = modDB.strSQLquote(strLastMissionName)
         Try
-            modDB.openDBRecordset(item, rs, "SELECT DISTINCT ObjMissionData.Obj_Group_Name, ObjMissionData.Start_X_Axis, ObjMissionData.Start_Y_Axis, ObjMissionData.Start_Orientation FROM ObjMissionData, Object_Specifications, Waypoints WHERE ObjMissionData.Mission_Name = '" & strMission & "' AND ObjMissionData.Obj_Type = Object_Specifications.Object_Type AND Object_Specifications.Object_Class LIKE 'V%' AND ObjMissionData.Quantity > 0 AND Waypoints.Mission_Name = ObjMissionData.Mission_Name AND Waypoints.Unit_Group = ObjMissionData.Obj_Group_Name;")
+            modDB.openDBRecordset(item, rs, "SELECT DISTINCT ObjMissionData.Obj_Group_Name, ObjMissionData.Start_X_Axis, ObjMissionData.Start_Y_Axis, ObjMissionData.Start_Orientation FROM ObjMissionData, Object_Specifications, Waypoints WHERE ObjMissionData.Mission_Name = ? AND ObjMissionData.Obj_Type = Object_Specifications.Object_Type AND Object_Specifications.Object_Class LIKE 'V%' AND ObjMissionData.Quantity > 0 AND Waypoints.Mission_Name = ObjMissionData.Mission_Name AND Waypoints.Unit_Group = ObjMissionData.Obj_Group_Name;", _
+                New Object() {strLastMissionName})
             Do Until rs.EOF
-                modDB.ExecuteDBCommand(item, "UPDATE ObjMissionData SET Start_X_Axis = " & CStr(rs.Fields("Start_X_Axis").Value) & ", Start_Y_Axis = " & CStr(rs.Fields("Start_Y_Axis").Value) & ", Start_Orientation = " & CStr(rs.Fields("Start_Orientation").Value) & " WHERE Mission_Name = '" & strMission & "' AND Transporting_Group = '" & modDB.strSQLquote(rs.Fields("Obj_Group_Name").Value & "") & "' AND Quantity > 0;", True)
+                modDB.ExecuteDBCommand(item, "UPDATE ObjMissionData SET Start_X_Axis = ?, Start_Y_Axis = ?, Start_Orientation = ? WHERE Mission_Name = ? AND Transporting_Group = ? AND Quantity > 0;", _
+                    New Object() {rs.Fields("Start_X_Axis").Value, rs.Fields("Start_Y_Axis").Value, rs.Fields("Start_Orientation").Value, strLastMissionName, rs.Fields("Obj_Group_Name").Value & ""})
                 rs.MoveNext()
             Loop
             rs.Close()
@@ -569,7 +568,7 @@ Partial Module basMissionBuilder
         Dim rs As New ADODB.Recordset
         Try
             intDuration = 0
-            modDB.openDBRecordset(item, rs, "SELECT * FROM MissionData WHERE Mission_Name = '" & modDB.strSQLquote(strLastMissionName) & "';")
+            modDB.openDBRecordset(item, rs, "SELECT * FROM MissionData WHERE Mission_Name = ?;", New Object() {strLastMissionName})
             If rs.EOF Then
                 basMess.MessageBox("basMissionBuilder.subMissionTimes: no previous mission?", MsgBoxStyle.Information)
             Else

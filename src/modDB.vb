@@ -308,12 +308,13 @@ Module modDB
     End Function
 
     ''' <summary>
-    ''' A Command on the profile's connection with one input parameter for each value: text,
-    ''' a date, a whole number or any other number.
+    ''' A Command on the profile's connection with one input parameter for each value: text, a
+    ''' date, a whole number, the bytes of a file or any other number.
     ''' </summary>
     Private Function cmdDBCommand(ByVal item As Integer, ByVal strSQL As String, ByVal avarValues() As Object) As ADODB.Command
         Dim cmd As New ADODB.Command
         Dim intType As DataTypeEnum
+        Dim intSize As Integer
         Dim i As Integer
 
         If User(item).DatabaseProvider = DB_MS_PROVIDER Then
@@ -323,17 +324,22 @@ Module modDB
         End If
         cmd.CommandText = strSQL
         For i = 0 To avarValues.GetUpperBound(0)
+            intSize = 0
             Select Case VarType(avarValues(i))
                 Case VariantType.String
                     intType = DataTypeEnum.adVarWChar
+                    intSize = Math.Max(1, Len(avarValues(i)))
                 Case VariantType.Date
                     intType = DataTypeEnum.adDate
                 Case VariantType.Integer, VariantType.Short, VariantType.Byte
                     intType = DataTypeEnum.adInteger
+                Case VariantType.Array Or VariantType.Byte
+                    intType = DataTypeEnum.adLongVarBinary
+                    intSize = Math.Max(1, avarValues(i).Length)
                 Case Else
                     intType = DataTypeEnum.adDouble
             End Select
-            cmd.Parameters.Append(cmd.CreateParameter("p" & i, intType, ParameterDirectionEnum.adParamInput, Math.Max(1, Len(avarValues(i) & "")), avarValues(i)))
+            cmd.Parameters.Append(cmd.CreateParameter("p" & i, intType, ParameterDirectionEnum.adParamInput, intSize, avarValues(i)))
         Next
         Return cmd
     End Function

@@ -122,7 +122,7 @@ Partial Module modMissionAnalyzer
         Try
             hashCombinedUnitDefinition.Clear()
 
-            openDBRecordset(item, rs, "SELECT DISTINCT ObjType FROM Convoys_Vehicles WHERE History_SFX=" & CS_HSFX_Mod & ";")
+            openDBRecordset(item, rs, "SELECT DISTINCT ObjType FROM Convoys_Vehicles WHERE History_SFX = ?;", New Object() {CS_HSFX_Mod})
             Do While Not rs.EOF
                 strType = rs.Fields("ObjType").Value & ""
                 setCombinedUnitDefault(udtDefinition)
@@ -355,40 +355,13 @@ Partial Module modMissionAnalyzer
 #Region "Airbases"
 
     ''' <summary>
-    ''' Name of the airbase of the map nearest to (X, Y) whose runway midpoint lies within
-    ''' CS_Control_Radius * 100, with its landing point; NOMATCHINGBASE when there is none.
-    ''' </summary>
-    Private Function strNearestAirbase(ByVal item As Integer, ByVal strMap As String, ByVal dblX As Double, ByVal dblY As Double, _
-        ByRef dblLandingX As Double, ByRef dblLandingY As Double) As String
-
-        Dim rs As New ADODB.Recordset
-        Dim dblDistance As Double
-        Dim dblNearest As Double = CS_Control_Radius * 100
-
-        strNearestAirbase = CStr(NOMATCHINGBASE)
-        openDBRecordset(item, rs, "SELECT Airbase_Name, Takeoff_X, Takeoff_Y, Landing_X, Landing_Y FROM Airbases WHERE Map = '" & strSQLquote(strMap) & "';")
-        Do While Not rs.EOF
-            dblDistance = modUtilities.dblGetDistance(dblX, dblY, (rs.Fields("Takeoff_X").Value + rs.Fields("Landing_X").Value) / 2, _
-                (rs.Fields("Takeoff_Y").Value + rs.Fields("Landing_Y").Value) / 2)
-            If dblDistance <= dblNearest Then
-                dblNearest = dblDistance
-                strNearestAirbase = rs.Fields("Airbase_Name").Value & ""
-                dblLandingX = rs.Fields("Landing_X").Value
-                dblLandingY = rs.Fields("Landing_Y").Value
-            End If
-            rs.MoveNext()
-        Loop
-        rs.Close()
-    End Function
-
-    ''' <summary>
     ''' A seaplane is in transit when its flight ends away from every airbase of the map.
     ''' </summary>
     Private Function isSeaplaneTransit(ByVal item As Integer, ByVal strMap As String, ByVal dblX As Double, ByVal dblY As Double) As Boolean
-        Dim dblLandingX, dblLandingY As Double
+        Dim intBaseType As Integer
 
         Try
-            isSeaplaneTransit = (strNearestAirbase(item, strMap, dblX, dblY, dblLandingX, dblLandingY) = CStr(NOMATCHINGBASE))
+            isSeaplaneTransit = (modUtilities.strAirbaseName(item, strMap, dblX, dblY, intBaseType) = CStr(NOMATCHINGBASE))
         Catch ex As Exception
             MessageBox("modMissionAnalyzer.isSeaplaneTransit: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try
@@ -400,9 +373,10 @@ Partial Module modMissionAnalyzer
     ''' </summary>
     Private Function strAirbaseLandingCoord(ByVal item As Integer, ByVal strMap As String, ByRef dblX As Double, ByRef dblY As Double) As String
         Dim dblLandingX, dblLandingY As Double
+        Dim intBaseType As Integer
 
         Try
-            strAirbaseLandingCoord = strNearestAirbase(item, strMap, dblX, dblY, dblLandingX, dblLandingY)
+            strAirbaseLandingCoord = modUtilities.strAirbaseName(item, strMap, dblX, dblY, intBaseType, dblLandingX, dblLandingY)
             If strAirbaseLandingCoord <> CStr(NOMATCHINGBASE) Then
                 dblX = dblLandingX
                 dblY = dblLandingY
@@ -422,11 +396,14 @@ Partial Module modMissionAnalyzer
     Private Function strStoredNationality(ByVal item As Integer, ByVal strGroup As String) As String
         Dim rs As New ADODB.Recordset
 
-        strStoredNationality = ""
-        openDBRecordset(item, rs, "SELECT Obj_Nationality FROM ObjMissionData WHERE Mission_Name = '" & strSQLquote(StrMissionName) & _
-            "' AND Obj_Group_Name = '" & strSQLquote(strGroup) & "';")
-        If Not rs.EOF Then strStoredNationality = rs.Fields("Obj_Nationality").Value & ""
-        rs.Close()
+        Try
+            strStoredNationality = ""
+            openDBRecordset(item, rs, "SELECT Obj_Nationality FROM ObjMissionData WHERE Mission_Name = ? AND Obj_Group_Name = ?;", New Object() {StrMissionName, strGroup})
+            If Not rs.EOF Then strStoredNationality = rs.Fields("Obj_Nationality").Value & ""
+            rs.Close()
+        Catch ex As Exception
+            MessageBox("modMissionAnalyzer.strStoredNationality: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        End Try
     End Function
 
     ''' <summary>
@@ -532,14 +509,17 @@ Partial Module modMissionAnalyzer
     Private Function isStationaryRow(ByVal item As Integer, ByVal strTypePath As String, ByRef strObjType As String, ByRef strObjClass As String) As Boolean
         Dim rs As New ADODB.Recordset
 
-        openDBRecordset(item, rs, "SELECT Object_Type, Object_Class FROM Object_Specifications WHERE Stationary = '" & strSQLquote(strTypePath) & _
-            "' OR Object_Type = '" & strSQLquote(strTypePath) & "';")
-        isStationaryRow = Not rs.EOF
-        If isStationaryRow Then
-            strObjType = rs.Fields("Object_Type").Value & ""
-            strObjClass = rs.Fields("Object_Class").Value & ""
-        End If
-        rs.Close()
+        Try
+            openDBRecordset(item, rs, "SELECT Object_Type, Object_Class FROM Object_Specifications WHERE Stationary = ? OR Object_Type = ?;", New Object() {strTypePath, strTypePath})
+            isStationaryRow = Not rs.EOF
+            If isStationaryRow Then
+                strObjType = rs.Fields("Object_Type").Value & ""
+                strObjClass = rs.Fields("Object_Class").Value & ""
+            End If
+            rs.Close()
+        Catch ex As Exception
+            MessageBox("modMissionAnalyzer.isStationaryRow: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        End Try
     End Function
 
     ''' <summary>
@@ -551,9 +531,7 @@ Partial Module modMissionAnalyzer
 
         Try
             getSupplyName = ""
-            openDBRecordset(item, rs, "SELECT Supply_Point FROM Resupply_Points WHERE Map = '" & strSQLquote(strThisMap) & _
-                "' AND Point_X=" & Val(varX & "").ToString(System.Globalization.CultureInfo.InvariantCulture) & _
-                " AND Point_Y=" & Val(varY & "").ToString(System.Globalization.CultureInfo.InvariantCulture) & ";")
+            openDBRecordset(item, rs, "SELECT Supply_Point FROM Resupply_Points WHERE Map = ? AND Point_X = ? AND Point_Y = ?;", New Object() {strThisMap, Val(varX & ""), Val(varY & "")})
             If Not rs.EOF Then getSupplyName = rs.Fields("Supply_Point").Value & ""
             rs.Close()
 

@@ -18,7 +18,7 @@ Partial Module modSupply
                 udtCU = hashCombinedUnit(strGroup)
                 If udtCU.MaxStrength > 0 Then dblCUStrength = udtCU.CurrentStrength / udtCU.MaxStrength
             ElseIf hashCombinedUnit.Count = 0 Then
-                openDBRecordset(item, rsCU, "SELECT Max_Strength, Current_Strength FROM Combined_Unit_Status WHERE Mission = '" & strSQLquote(strLastMissionName) & "' AND Unit_Group = '" & strSQLquote(strGroup) & "'")
+                openDBRecordset(item, rsCU, "SELECT Max_Strength, Current_Strength FROM Combined_Unit_Status WHERE Mission = ? AND Unit_Group = ?", New Object() {strLastMissionName, strGroup})
                 If Not rsCU.EOF Then
                     If rsCU.Fields("Max_Strength").Value > 0 Then dblCUStrength = rsCU.Fields("Current_Strength").Value / rsCU.Fields("Max_Strength").Value
                 End If
@@ -85,7 +85,7 @@ Partial Module modSupply
         Dim strMission As String = ""
         Try
             GetAnalyzedMission(item, strMission)
-            ExecuteDBCommand(item, "DELETE " & strSQLglob(item) & " FROM Waypoints WHERE Mission_Name = '" & strSQLquote(strMission) & "' AND Reached = 0;", True)
+            ExecuteDBCommand(item, "DELETE " & strSQLglob(item) & " FROM Waypoints WHERE Mission_Name = ? AND Reached = 0;", New Object() {strMission})
         Catch ex As Exception
             basMess.MessageBox("modSupply.subFlushIP: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try

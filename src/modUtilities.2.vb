@@ -136,7 +136,7 @@ Partial Module modUtilities
             intHyphen = InStr(strObjType, "-")
             If intHyphen > 1 AndAlso IsNumeric(Left(strObjType, intHyphen - 1)) Then strObjType = Mid(strObjType, intHyphen + 1)
 
-            modDB.openDBRecordset(item, rs, "SELECT Fuel_Capacity FROM Object_Specifications WHERE Object_Type = '" & modDB.strSQLquote(strObjType) & "';")
+            modDB.openDBRecordset(item, rs, "SELECT Fuel_Capacity FROM Object_Specifications WHERE Object_Type = ?;", New Object() {strObjType})
             If Not rs.EOF Then intFuelCapacity = Val(rs.Fields("Fuel_Capacity").Value & "")
             rs.Close()
 
@@ -155,7 +155,7 @@ Partial Module modUtilities
 
         Try
             hashAirRegiment.Clear()
-            modDB.openDBRecordset(item, rs, "SELECT Regiment_Code, Alignment FROM Airforce_Units WHERE HistorySFX <= " & CStr(CS_HSFX_Mod) & ";")
+            modDB.openDBRecordset(item, rs, "SELECT Regiment_Code, Alignment FROM Airforce_Units WHERE HistorySFX <= ?;", New Object() {CS_HSFX_Mod})
             Do While Not rs.EOF
                 udtRegiment = New Air_Regiment
                 udtRegiment.Name = rs.Fields("Regiment_Code").Value & ""

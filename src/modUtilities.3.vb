@@ -85,30 +85,25 @@ Partial Module modUtilities
     ''' </summary>
     Public Sub subUpdateCampaignSettings(ByVal item As Integer)
         Dim rs As New ADODB.Recordset
+        Dim afiSettings() As Reflection.FieldInfo = GetType(modCS).GetFields()
+        Dim avarValues(afiSettings.GetUpperBound(0)) As Object
         Dim strNames As String = ""
-        Dim strValues As String = ""
+        Dim strMarks As String = ""
         Dim strSet As String = ""
-        Dim strValue As String
+        Dim i As Integer
         Try
             If Not blnCampaignSettingsConnected(item) Then Exit Sub
-            For Each fi As Reflection.FieldInfo In GetType(modCS).GetFields()
-                If fi.FieldType Is GetType(String) Then
-                    strValue = strSQLquote(CStr(fi.GetValue(Nothing)))
-                    ' MySQL reads a backslash in a literal as an escape; folders are full of them.
-                    If User(item).DatabaseProvider = DB_SQL_PROVIDER Then strValue = Replace(strValue, "\", "\\")
-                    strValue = "'" & strValue & "'"
-                Else
-                    strValue = Convert.ToString(fi.GetValue(Nothing), Globalization.CultureInfo.InvariantCulture)
-                End If
-                strNames &= ", " & Mid(fi.Name, 4)
-                strValues &= ", " & strValue
-                strSet &= ", " & Mid(fi.Name, 4) & " = " & strValue
+            For i = 0 To afiSettings.GetUpperBound(0)
+                avarValues(i) = afiSettings(i).GetValue(Nothing)
+                strNames &= ", " & Mid(afiSettings(i).Name, 4)
+                strMarks &= ", ?"
+                strSet &= ", " & Mid(afiSettings(i).Name, 4) & " = ?"
             Next
             If Not modDB.openDBRecordset(item, rs, "SELECT Campaign_ID FROM Commander_System") Then Exit Sub
             If rs.EOF Then
-                Call modDB.ExecuteDBCommand(item, "INSERT INTO Commander_System (" & Mid(strNames, 3) & ") VALUES (" & Mid(strValues, 3) & ")")
+                Call modDB.ExecuteDBCommand(item, "INSERT INTO Commander_System (" & Mid(strNames, 3) & ") VALUES (" & Mid(strMarks, 3) & ")", avarValues)
             Else
-                Call modDB.ExecuteDBCommand(item, "UPDATE Commander_System SET " & Mid(strSet, 3))
+                Call modDB.ExecuteDBCommand(item, "UPDATE Commander_System SET " & Mid(strSet, 3), avarValues)
             End If
             rs.Close()
         Catch ex As Exception

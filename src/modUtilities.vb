@@ -262,7 +262,7 @@ Partial Module modUtilities
         Dim rs As New ADODB.Recordset
         Try
             Affiliation = strGroup
-            modDB.openDBRecordset(item, rs, "SELECT Unit_Name FROM ObjMissionData WHERE Obj_Group_Name = '" & modDB.strSQLquote(strGroup) & "' AND Unit_Name <> ''")
+            modDB.openDBRecordset(item, rs, "SELECT Unit_Name FROM ObjMissionData WHERE Obj_Group_Name = ? AND Unit_Name <> ''", New Object() {strGroup})
             If Not rs.EOF Then Affiliation = strEncodeQ(rs.Fields("Unit_Name").Value & "")
             rs.Close()
         Catch ex As Exception
@@ -280,23 +280,27 @@ Partial Module modUtilities
 
     ''' <summary>
     ''' The airbase of the map nearest to (X, Y) whose runway midpoint lies within the control
-    ''' radius (CS_Control_Radius tenths of a km). intBaseType gets its Airbase_Type. With none,
-    ''' the result is NOMATCHINGBASE and intBaseType -99.
+    ''' radius (CS_Control_Radius tenths of a km). intBaseType gets its Airbase_Type, and
+    ''' dblLandingX and dblLandingY its landing point. With none, the result is NOMATCHINGBASE and
+    ''' intBaseType -99.
     ''' </summary>
-    Public Function strAirbaseName(ByVal item As Integer, ByVal strMap As String, ByVal dblX As Double, ByVal dblY As Double, ByRef intBaseType As Integer) As String
+    Public Function strAirbaseName(ByVal item As Integer, ByVal strMap As String, ByVal dblX As Double, ByVal dblY As Double, ByRef intBaseType As Integer, _
+        Optional ByRef dblLandingX As Double = 0, Optional ByRef dblLandingY As Double = 0) As String
         Dim rs As New ADODB.Recordset
         Dim dblDistance As Double
         Dim dblNearest As Double = CS_Control_Radius * 100
         Try
             strAirbaseName = NOMATCHINGBASE
             intBaseType = -99
-            modDB.openDBRecordset(item, rs, "SELECT Airbase_Name, Airbase_Type, Takeoff_X, Takeoff_Y, Landing_X, Landing_Y FROM Airbases WHERE Map = '" & modDB.strSQLquote(strMap) & "'")
+            modDB.openDBRecordset(item, rs, "SELECT Airbase_Name, Airbase_Type, Takeoff_X, Takeoff_Y, Landing_X, Landing_Y FROM Airbases WHERE Map = ?", New Object() {strMap})
             Do Until rs.EOF
                 dblDistance = dblGetDistance((rs.Fields("Takeoff_X").Value + rs.Fields("Landing_X").Value) / 2, (rs.Fields("Takeoff_Y").Value + rs.Fields("Landing_Y").Value) / 2, dblX, dblY)
                 If dblDistance < dblNearest Then
                     dblNearest = dblDistance
                     strAirbaseName = rs.Fields("Airbase_Name").Value
                     intBaseType = rs.Fields("Airbase_Type").Value
+                    dblLandingX = rs.Fields("Landing_X").Value
+                    dblLandingY = rs.Fields("Landing_Y").Value
                 End If
                 rs.MoveNext()
             Loop
@@ -320,11 +324,11 @@ Partial Module modUtilities
             getControlState = strControl
             strSQL = "SELECT ObjMissionData.Start_X_Axis AS X, ObjMissionData.Start_Y_Axis AS Y, ObjMissionData.Obj_Nationality AS Nation" & _
                 " FROM ObjMissionData, Object_Specifications" & _
-                " WHERE ObjMissionData.Mission_Name = '" & modDB.strSQLquote(strLastMissionName) & "'" & _
+                " WHERE ObjMissionData.Mission_Name = ?" & _
                 " AND ObjMissionData.Obj_Type = Object_Specifications.Object_Type AND ObjMissionData.Quantity > 0" & _
                 " AND (Object_Specifications.Object_Class LIKE 'T%' OR Object_Specifications.Object_Class LIKE 'A%' OR Object_Specifications.Object_Class = 'VMI'"
             If isSeaBase Then strSQL = strSQL & " OR Object_Specifications.Object_Class LIKE 'S%'"
-            modDB.openDBRecordset(item, rs, strSQL & ")")
+            modDB.openDBRecordset(item, rs, strSQL & ")", New Object() {strLastMissionName})
             Do Until rs.EOF
                 If dblGetDistance(rs.Fields("X").Value, rs.Fields("Y").Value, strX, strY) < CS_Control_Radius * 100 Then
                     Select Case UCase(rs.Fields("Nation").Value & "")
@@ -364,7 +368,7 @@ Partial Module modUtilities
                 strFlightAliasMission = strThisMissionName
             End If
 
-            modDB.openDBRecordset(item, rs, "SELECT Regiment_Code FROM Airforce_Units WHERE Alignment = '" & strAlignment(strNation) & "' AND HistorySFX <= " & CStr(CS_HSFX_Mod) & " AND Campaign_Sector = '" & modDB.strSQLquote(strThisMissionMap) & "'")
+            modDB.openDBRecordset(item, rs, "SELECT Regiment_Code FROM Airforce_Units WHERE Alignment = ? AND HistorySFX <= ? AND Campaign_Sector = ?", New Object() {strAlignment(strNation), CS_HSFX_Mod, strThisMissionMap})
             Do Until rs.EOF
                 strWings = strWings & rs.Fields("Regiment_Code").Value & "|"
                 rs.MoveNext()
@@ -372,7 +376,7 @@ Partial Module modUtilities
             rs.Close()
             strWings = strWings & LCase(Trim(strNation)) & "01"
 
-            modDB.openDBRecordset(item, rs, "SELECT InGame_Name FROM Unit_Name_Mapping WHERE Mission = '" & modDB.strSQLquote(strThisMissionName & ".mis") & "'")
+            modDB.openDBRecordset(item, rs, "SELECT InGame_Name FROM Unit_Name_Mapping WHERE Mission = ?", New Object() {strThisMissionName & ".mis"})
             Do Until rs.EOF
                 strTaken = strTaken & rs.Fields("InGame_Name").Value & "|"
                 rs.MoveNext()
@@ -406,8 +410,8 @@ Partial Module modUtilities
         Try
             If User(item).IsCampaignInitialized Then
                 strMakeProperName = strInGameName
-                modDB.openDBRecordset(item, rs, "SELECT Unit_Name FROM Unit_Name_Mapping WHERE InGame_Name = '" & modDB.strSQLquote(strInGameName) & _
-                    "' AND Theatre = '" & modDB.strSQLquote(User(item).TxtTheatre) & "' AND Mission = '" & modDB.strSQLquote(StrMissionName) & "'")
+                modDB.openDBRecordset(item, rs, "SELECT Unit_Name FROM Unit_Name_Mapping WHERE InGame_Name = ? AND Theatre = ? AND Mission = ?", _
+                    New Object() {strInGameName, User(item).TxtTheatre, StrMissionName})
                 If Not rs.EOF Then strMakeProperName = rs.Fields("Unit_Name").Value
                 rs.Close()
             ElseIf UCase(strClass) = "INF" Then
@@ -510,9 +514,8 @@ Partial Module modUtilities
     Public Sub subCampaignNotice(ByVal item As Integer, ByVal strMap As String, ByVal strSequence As String, ByVal strNation As String, ByVal strNotice As String)
         Try
             If Len(strNotice) = 0 Then Exit Sub
-            modDB.ExecuteDBCommand(item, "INSERT INTO Campaign_Notices (Map, Sequence_Number, Nationality, Notice) VALUES ('" & _
-                modDB.strSQLquote(strMap) & "', '" & modDB.strSQLquote(strSequence) & "', '" & modDB.strSQLquote(strNation) & "', '" & _
-                modDB.strSQLquote(strNotice) & "')", True)
+            modDB.ExecuteDBCommand(item, "INSERT INTO Campaign_Notices (Map, Sequence_Number, Nationality, Notice) VALUES (?, ?, ?, ?)", _
+                New Object() {strMap, strSequence, strNation, strNotice})
         Catch ex As Exception
             basMess.MessageBox("modUtilities.subCampaignNotice: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try
@@ -553,8 +556,8 @@ Partial Module modUtilities
     ''' </summary>
     Public Sub subUpdateCampaignStatus(ByVal item As Integer, ByVal strMap As String, ByVal strStatus As String, ByVal strSequence As String, ByVal strFilename As String, ByVal intSeconds As Integer)
         Try
-            modDB.ExecuteDBCommand(item, "INSERT INTO Sector_Status (Campaign_Sequence, Campaign_Status, Filename) VALUES ('" & _
-                modDB.strSQLquote(strSequence) & "', '" & modDB.strSQLquote(strStatus) & "', '" & modDB.strSQLquote(strFilename) & "')", True)
+            modDB.ExecuteDBCommand(item, "INSERT INTO Sector_Status (Campaign_Sequence, Campaign_Status, Filename) VALUES (?, ?, ?)", _
+                New Object() {strSequence, strStatus, strFilename})
             User(item).StrCycleStatus = strStatus
         Catch ex As Exception
             basMess.MessageBox("modUtilities.subUpdateCampaignStatus: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
@@ -569,21 +572,17 @@ Partial Module modUtilities
     ''' </summary>
     Public Sub subUploadFile(ByVal item As Integer, ByVal strPath As String, ByVal strMap As String, ByVal strSequence As String)
         Dim bytFile() As Byte
-        Dim strData As String
         Dim strFile As String
         Dim strFolder As String
         Try
             If CS_Upload_Files <> 1 Or User(item).DatabaseProvider <> DB_SQL_PROVIDER Then Exit Sub
             If Not IO.File.Exists(strPath) Then Exit Sub
 
-            strFile = modDB.strSQLquote(IO.Path.GetFileName(strPath))
+            strFile = IO.Path.GetFileName(strPath)
             bytFile = IO.File.ReadAllBytes(strPath)
-            ' A hex literal carries the bytes unchanged; an empty file is an empty string.
-            strData = "''"
-            If bytFile.Length > 0 Then strData = "0x" & BitConverter.ToString(bytFile).Replace("-", "")
-            modDB.ExecuteDBCommand(item, "DELETE FROM SE_File_Buffer WHERE Filename = '" & strFile & "'", True)
-            modDB.ExecuteDBCommand(item, "INSERT INTO SE_File_Buffer (Filename, Map, Sequence_Number, File_Data) VALUES ('" & _
-                strFile & "', '" & modDB.strSQLquote(strMap) & "', '" & modDB.strSQLquote(strSequence) & "', " & strData & ")", True)
+            modDB.ExecuteDBCommand(item, "DELETE FROM SE_File_Buffer WHERE Filename = ?", New Object() {strFile})
+            modDB.ExecuteDBCommand(item, "INSERT INTO SE_File_Buffer (Filename, Map, Sequence_Number, File_Data) VALUES (?, ?, ?, ?)", _
+                New Object() {strFile, strMap, strSequence, bytFile})
 
             ' "undefined" or empty: no FILE operation.
             If Len(Trim(Replace(CS_Auto_Archive_Folder, "undefined", ""))) = 0 Then Exit Sub
@@ -595,8 +594,9 @@ Partial Module modUtilities
             strFolder = Replace(strFolder, "$SEDB", Replace(User(item).txtMySQLDatabase, " ", ""))
             strFolder = Replace(strFolder, "$SEVERSION", Replace(StrSEVersion, " ", ""))
             If Right(strFolder, 1) <> "/" Then strFolder = strFolder & "/"
-            modDB.ExecuteDBCommand(item, "SELECT File_Data FROM SE_File_Buffer WHERE Filename = '" & strFile & "' INTO DUMPFILE '" & _
-                modDB.strSQLquote(strFolder) & strFile & "'", True)
+            ' The server takes no parameter for the file it writes.
+            modDB.ExecuteDBCommand(item, "SELECT File_Data FROM SE_File_Buffer WHERE Filename = ? INTO DUMPFILE '" & _
+                modDB.strSQLquote(strFolder & strFile) & "'", New Object() {strFile})
         Catch ex As Exception
             basMess.MessageBox("modUtilities.subUploadFile: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try

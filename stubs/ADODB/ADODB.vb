@@ -26,6 +26,7 @@ Public Enum DataTypeEnum
     adDouble = 5
     adDate = 7
     adVarWChar = 202
+    adLongVarBinary = 205
 End Enum
 
 Public Enum ParameterDirectionEnum

@@ -27,7 +27,7 @@ Partial Public Class frmMain
 			str = Replace(str, c, "")
 		Next
 		' Replace gives Nothing for an empty text; under Mono a TextBox set to Nothing raises TextChanged again.
-		Return If(str, "")
+		Return str & ""
 	End Function
 
 	''' <summary>

@@ -15,7 +15,7 @@ Public Class CampaignSettingsTests
                    main.scrollArtilleryRange.Value = 60
                    main.chkFogOfWar.Checked = True
                    main.domainHostAircraft.SelectedIndex = main.domainHostAircraft.Items.IndexOf(frmMain.HOST_AIRCRAFT_VERBOSE_Radar_Late)
-                   main.txtAutoArchiveFolder.Text = "C:\Archive"
+                   main.txtAutoArchiveFolder.Text = "C:\Pilots' Archive"
                    main.txtWebService.Text = "http://127.0.0.1:8080/report"
                    main.TreeView.SelectedNode = main.TreeView.Nodes(1)
                    main.TreeView.SelectedNode = main.TreeView.Nodes(0)
@@ -23,7 +23,7 @@ Public Class CampaignSettingsTests
             Assert.Equal(0, CInt(Scalar("SELECT Takeoff_Under_Fire FROM Commander_System")))
             Assert.Equal(60, CInt(Scalar("SELECT Artillery_Range FROM Commander_System")))
             Assert.Equal(frmMain.HOST_AIRCRAFT_Radar_Late, Scalar("SELECT Host_Aircraft FROM Commander_System"))
-            Assert.Equal("C:\Archive", Scalar("SELECT Auto_Archive_Folder FROM Commander_System"))
+            Assert.Equal("C:\Pilots' Archive", Scalar("SELECT Auto_Archive_Folder FROM Commander_System"))
             Assert.Empty(Messages)
             QuitProgram()
             main = StartProgram()
@@ -33,7 +33,7 @@ Public Class CampaignSettingsTests
                    Assert.Equal(frmMain.HOST_AIRCRAFT_VERBOSE_Radar_Late, main.domainHostAircraft.SelectedItem)
                    Assert.True(User(0).chkFogOfWar)
                    ' what subPurge and isExecuteWebService read
-                   Assert.Equal("C:\Archive", CS_Auto_Archive_Folder)
+                   Assert.Equal("C:\Pilots' Archive", CS_Auto_Archive_Folder)
                    Assert.Equal("http://127.0.0.1:8080/report", CS_Web_Service_URL)
                End Sub)
             Assert.Empty(Messages)

@@ -153,7 +153,6 @@ Partial Module modMissionAnalyzer
                     ShipSpeed.strY = "0"
                     hashShipSpeedProfile.Item(strObjGroupName) = ShipSpeed
                 End If
-                Call subParseArmour(strGroupNameOurs, Unit.Object_Type, Unit.Quantity)
 
                 ' The full-strength setting replaces the quantity parsed from the type string.
                 If modCfg.User(item).IsCampaignInitialized = False And modCS.CS_Load_At_Full_Strength = 1 Then

@@ -4,7 +4,6 @@
 ''' </summary>
 <Collection("program")>
 Public Class AccessTests
-    Private Shared ReadOnly ConfigFile As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "SEOW-DCS-V3.3.10.exe.config")
     Private Shared ReadOnly Mdb As String = IO.Path.Combine(IO.Path.GetTempPath(), "solvonex-access-test.mdb")
 
     ''' <summary>Runs SQL text, then files, on the stand-in file with the sqlite3 client.</summary>
@@ -43,6 +42,7 @@ Public Class AccessTests
             Ui(Sub() main.cmdMSAccessDBFolder.PerformClick())
             Ui(Sub()
                    main.cmdDatabaseConnection.PerformClick()
+                   Assert.Equal("Testing MSAccess/ADO connection: opening ... reading ... writing ... deleting ... closing ... successful!", main.labelConnectionResult.Text)
                    main.TabCO.SelectedIndex = 0       ' the job buttons' tab
                    main.txtHost.Text = "TestHost"
                    main.txtTheatre.Text = "TestTheatre"

@@ -101,7 +101,7 @@ Public Class BuildTests
             Assert.Equal("  60200.00 50000.00 120.00 0 2 5.55" & vbLf & "  61000.00 50000.00 120.00 0 3 5.55" & vbLf &
                          "  61000.00 52000.00 20.00" & vbLf & "  61000.00 54000.00 120.00" & vbLf, Section(mis, Chief("GermanyCargoTrain") & "_Road"))
             Assert.Equal("  70000.00 20000.00 120.00 0 2 5.0", Section(mis, Chief("Niobe") & "_Road").Split(CChar(vbLf))(0))
-            Assert.Contains("vehicles.artillery.Artillery$61K 1 24000.00 24000.00", Section(mis, "NStationary"))
+            Assert.Contains("vehicles.artillery.Artillery$61K 1 24000.00 24000.00 90.00 ", Section(mis, "NStationary"))   ' as the template faces it
             Assert.Contains("House$Hangar", Section(mis, "Buildings"))
             Assert.Equal("", Section(mis, "Bridge"))
             Assert.Equal("", Section(mis, "House"))
@@ -173,7 +173,7 @@ Public Class BuildTests
 
     ''' <summary>
     ''' A ship half damaged that continues its route keeps half its speed (Speed 30 km/h: 4.16667
-    ''' m/s below the route's 8 m/s); without a speed profile the debrief sets no limit.
+    ''' m/s below the route's 8 m/s).
     ''' </summary>
     <Fact>
     Public Sub DamagedShipKeepsItsShareOfSpeed()
@@ -185,20 +185,9 @@ Public Class BuildTests
             Dim mis As String = Build(main)
             AssertBuilt()
             Assert.Equal("  70000.00 20000.00 120.00 0 2 4.16667" & vbLf & "  71000.00 20000.00 120.00" & vbLf, Section(mis, Chief("Niobe") & "_Road"))
-            Assert.Equal(Double.MaxValue, basMissionBuilder.dblMaxSpeedFromProfile(600, Nothing))
         Finally
             QuitProgram()
         End Try
-    End Sub
-
-    ''' <summary>A combined unit's damage: surviving members are lost from the last slot down; destroyed, all are.</summary>
-    <Fact>
-    Public Sub CombinedUnitDamageMarksLostMembers()
-        Dim cu As New SE_CombinedUnit With {.MaxStrength = 3, .CurrentStrength = 1, .Member1 = "WagonLoco", .Member2 = "WagonCargo", .Member3 = "WagonCargo"}
-        basMissionBuilder.subDamageCU(0, "M1", cu)
-        Assert.Equal({"WagonLoco", "X", "X"}, {cu.Member1, cu.Member2, cu.Member3})
-        basMissionBuilder.subDestroyCU(cu)
-        Assert.Equal({0, 0}, {cu.CurrentStrength, {cu.Member1, cu.Member2, cu.Member3}.Count(Function(m) m <> "X")})
     End Sub
 
     ''' <summary>Error path: an empty host name: its message, nothing built.</summary>

@@ -1,7 +1,6 @@
 ''' <summary>Issue "Campaign settings: load, save and factory defaults".</summary>
 <Collection("program")>
 Public Class CampaignSettingsTests
-    Private Shared ReadOnly ConfigFile As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "SEOW-DCS-V3.3.10.exe.config")
 
     <Fact>
     Public Sub SettingChangedOnScreenIsSavedBySwitchingProfilesAndSurvivesARestart()

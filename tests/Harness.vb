@@ -77,10 +77,13 @@ Public Module Harness
         Return IO.Path.Combine(dir, relative)
     End Function
 
+    ''' <summary>The settings file beside the exe (basCfg.CONFIG_FILE_NAME).</summary>
+    Public ReadOnly ConfigFile As String = IO.Path.GetDirectoryName(GetType(frmMain).Assembly.Location) & basCfg.CONFIG_FILE_NAME.Replace("\", "/")
+
     ''' <summary>A key of the first profile in the settings file beside the exe.</summary>
     Public Function ProfileSetting(ByVal key As String) As String
         Dim doc As New Xml.XmlDocument()
-        doc.Load(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "SEOW-DCS-V3.3.10.exe.config"))
+        doc.Load(ConfigFile)
         Return doc.SelectSingleNode("//DB01/" & key).InnerText
     End Function
 

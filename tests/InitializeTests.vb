@@ -52,6 +52,23 @@ Public Class InitializeTests
         End Try
     End Sub
 
+    ''' <summary>File > Change Host Name: the host box, locked once the campaign is initialized, opens again.</summary>
+    <Fact>
+    Public Sub ChangeHostNameUnlocksTheHostBox()
+        ResetDatabase("tests/data/campaign.sql")
+        Dim main As frmMain = Import(RepoPath("tests/data/template/TestCampaign.mis"))
+        Try
+            Ui(Sub()
+                   Assert.True(main.txtHost.ReadOnly)
+                   main.MenuHostName.PerformClick()
+                   Assert.False(main.txtHost.ReadOnly)
+                   Assert.True(main.txtHost.Focused)
+               End Sub)
+        Finally
+            QuitProgram()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub UnknownAircraftTypeFlushesTheDatabase()
         ResetDatabase("tests/data/campaign.sql")

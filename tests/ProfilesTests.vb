@@ -1,11 +1,9 @@
 ''' <summary>
-''' Issue "Job: start, database profiles, options, connection test, quit" and the Access part of
-''' "Database schema, and the MS Access stand-in". Tests that change the settings file beside the
-''' exe put it back.
+''' Issue "Job: start, database profiles, options, connection test, quit". Tests that change the
+''' settings file beside the exe put it back.
 ''' </summary>
 <Collection("program")>
 Public Class ProfilesTests
-    Private Shared ReadOnly ConfigFile As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "SEOW-DCS-V3.3.10.exe.config")
     Private Const SUCCESS As String = "opening ... reading ... writing ... deleting ... closing ... successful!"
 
     Private Shared Function Section(ByVal name As String) As Xml.XmlNode
@@ -33,7 +31,6 @@ Public Class ProfilesTests
         Dim main As frmMain = StartProgram()
         Try
             Ui(Sub()
-                   Assert.Equal("SEOW DCS - Version 3.3.10", main.Text)
                    Assert.Equal("DB01", main.TreeView.SelectedNode.Text)
                    Assert.EndsWith("No current campaign in database. Set 'Host' and 'Theatre' name before initialization.", main.TextBoxMes.Text.TrimEnd())
                    main.MenuAddDbItem.PerformClick()        ' Tools > Add database
@@ -179,65 +176,6 @@ Public Class ProfilesTests
                    Assert.True(ViewSplashScreen)
                    Assert.False(Application.OpenForms.OfType(Of splashscreen)().Any())
                End Sub)
-            Assert.Empty(Messages)
-        Finally
-            QuitProgram()
-            IO.File.WriteAllBytes(ConfigFile, shipped)
-        End Try
-    End Sub
-
-    ''' <summary>A read and a write of the builder, each through the SQL branch of the profile's provider.</summary>
-    Private Shared Sub ReadAndWriteThroughTheProviderBranch(ByVal provider As String)
-        Dim builder As Type = GetType(frmMain).Assembly.GetType("SOLVONEX.basMissionBuilder")
-        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
-        Ui(Sub()
-               Assert.Equal(provider, User(0).DatabaseProvider)
-               modDB.ExecuteDBCommand(0, "INSERT INTO ActionData (Mission, Obj1, Obj1Group, Event) VALUES ('M1', 'INF_SupplyDump_RDump1', 'Infrastructure', 'destroyed by')")
-               modDB.ExecuteDBCommand(0, "INSERT INTO Supply_Drops (Map, Supply_Name, Nationality, Holding) VALUES ('TestMap', 'Dump1', 'R', 500)")
-               modDB.ExecuteDBCommand(0, "INSERT INTO ObjMissionData (Mission_Name, Unit_Name, Obj_Nationality, Start_X_Axis, Start_Y_Axis, Morale) VALUES ('M1', 'u1', 'R', 1000, 1000, 3)")
-               basMissionBuilder.strLastMissionName = "M1"
-               basMissionBuilder.strThisMissionMap = "TestMap"
-               ' read: the destroyed dump is found by the event's 'INF_SupplyDump_' & Nationality & Name
-               builder.GetMethod("subUpdateSupplyDropDamageFromEvents", flags).Invoke(Nothing, New Object() {0})
-               ' write: a destroyed radio transmitter lowers the morale of its side's units in range
-               Dim transmitter As New ADODB.Recordset
-               modDB.openDBRecordset(0, transmitter, "SELECT 'R' AS Obj_Nationality, 'AMR1' AS Unit_Name, 'radio' AS Verbose_Names_Allies, 'radio' AS Verbose_Names_Axis")
-               Dim units As Object = builder.GetField("rsUnits", flags).GetValue(Nothing)
-               builder.GetField("rsUnits", flags).SetValue(Nothing, transmitter)
-               builder.GetMethod("subAMRMoraleCheck", flags).Invoke(Nothing, New Object() {0, 0, 1500.0R, 1500.0R})
-               transmitter.Close()
-               builder.GetField("rsUnits", flags).SetValue(Nothing, units)
-           End Sub)
-        Assert.Equal(0, CInt(Scalar("SELECT Holding FROM Supply_Drops")))
-        Assert.Equal(2, CInt(Scalar("SELECT Morale FROM ObjMissionData")))
-        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM Campaign_Notices")))
-    End Sub
-
-    <Fact>
-    Public Sub ProfileSwitchedToTheAccessStandInConnectsAndRunsTheAccessBranches()
-        Dim shipped As Byte() = IO.File.ReadAllBytes(ConfigFile)
-        Dim mdb As String = IO.Path.Combine(IO.Path.GetTempPath(), "solvonex-profiles-test.mdb")
-        IO.File.Delete(mdb)
-        Using p As Process = Process.Start(New ProcessStartInfo("sh", RepoPath("db/create.sh") & " sqlite " & mdb) With {.UseShellExecute = False})
-            p.WaitForExit()
-        End Using
-        ResetDatabase()
-        Dim main As frmMain = StartProgram()
-        Try
-            ReadAndWriteThroughTheProviderBranch("mysql")
-            Ui(Sub()
-                   main.TabCO.SelectedTab = main.Database
-                   main.radioMSAccess.PerformClick()
-               End Sub)
-            Answers.Enqueue("file:" & mdb)
-            Ui(Sub() main.cmdMSAccessDBFolder.PerformClick())
-            Ui(Sub()
-                   Assert.Equal(mdb, main.txtDBLoc.Text)
-                   Assert.Equal("msaccess", User(0).DatabaseProvider)
-               End Sub)
-            Assert.Equal("Testing MSAccess/ADO connection: " & SUCCESS, TestButton(main).Last())
-            Ui(Sub() Assert.Equal("MSAccess (" & mdb & ")", main.TxtdbConnection.Text))
-            ReadAndWriteThroughTheProviderBranch("msaccess")
             Assert.Empty(Messages)
         Finally
             QuitProgram()

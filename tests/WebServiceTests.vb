@@ -47,7 +47,7 @@ Public Class WebServiceTests
                 Assert.Equal(Fields, post.Split(CChar(vbLf)).Select(Function(l) l.Split("="c)(0)).ToArray())
             Next
             Assert.Contains("CYCLE=Initialized" & vbLf, p(0))
-            Assert.StartsWith("SE_VERSION=3.3.10" & vbLf & "HOST=TestHost" & vbLf & "THEATRE=TestTheatre" & vbLf &
+            Assert.StartsWith("SE_VERSION=" & StrSEVersion & vbLf & "HOST=TestHost" & vbLf & "THEATRE=TestTheatre" & vbLf &
                               "SECTOR=TestMap" & vbLf & "CYCLE=Built" & vbLf & "SEQUENCE=194206151200" & vbLf, p(1))
             Assert.EndsWith("MISSIONFOLDER=" & User(0).txtMissionFolder & vbLf & "EXCEPTION=", p(1))
             ' Each step's reply (the fields sent) is shown after the step's own message.
@@ -72,7 +72,7 @@ Public Class WebServiceTests
             IO.File.Copy(RepoPath("tests/data/template/TestCampaign.properties"), IO.Path.ChangeExtension(template, "properties"), True)
             Import(main, template)
             Assert.Empty(Messages)
-            Assert.Contains("SE_VERSION=3.3.10" & vbLf & "HOST=TestHost" & vbLf & "THEATRE=TestTheatre" & vbLf &
+            Assert.Contains("SE_VERSION=" & StrSEVersion & vbLf & "HOST=TestHost" & vbLf & "THEATRE=TestTheatre" & vbLf &
                             "EXCEPTION=Sector Nowhere is not supported in this database. Template initialization ceasing.", Posts()(0))
         Finally
             QuitProgram()
@@ -88,6 +88,15 @@ Public Class WebServiceTests
         Environment.SetEnvironmentVariable("XDG_OPEN_RECORD", browser)
         Environment.SetEnvironmentVariable("PATH", RepoPath("stubs/bin") & ":" & Environment.GetEnvironmentVariable("PATH"))
         ResetDatabase("tests/data/campaign.sql")
+        ' three links the menus can't mix up, in the settings file the program reads at its start
+        Dim shipped As Byte() = IO.File.ReadAllBytes(ConfigFile)
+        Dim links As String() = {"http://127.0.0.1/help", "http://127.0.0.1/faq", "http://127.0.0.1/forums"}
+        Dim doc As New Xml.XmlDocument()
+        doc.Load(ConfigFile)
+        doc.SelectSingleNode("//general/StrHelpIP").InnerText = links(0)
+        doc.SelectSingleNode("//general/StrFAQIP").InnerText = links(1)
+        doc.SelectSingleNode("//general/StrForumsIP").InnerText = links(2)
+        doc.Save(ConfigFile)
         Dim main As frmMain = StartProgram()
         Try
             Ui(Sub()
@@ -102,10 +111,11 @@ Public Class WebServiceTests
                 If IO.File.Exists(browser) AndAlso IO.File.ReadAllLines(browser).Length = 3 Then Exit For
                 Thread.Sleep(100)
             Next
-            Assert.Equal({StrHelpIP, StrFAQIP, StrForumsIP}, IO.File.ReadAllLines(browser))
+            Assert.Equal(links, IO.File.ReadAllLines(browser))
             Assert.Empty(Messages)
         Finally
             QuitProgram()
+            IO.File.WriteAllBytes(ConfigFile, shipped)
         End Try
     End Sub
 End Class

@@ -24,7 +24,6 @@ Public Class AccessTests
     ''' <summary>Initialize Campaign, the orders, then Build Next Mission, as BuildTests does on MariaDB.</summary>
     <Fact>
     Public Sub InitializeAndBuildOnTheAccessStandIn()
-        Dim shipped As Byte() = IO.File.ReadAllBytes(ConfigFile)
         IO.File.Delete(Mdb)
         Sqlite("INSERT INTO Commander_System (Campaign_ID, Informationals, Track_Fuel_Consumption, Allied_AI_Skill, Axis_AI_Skill, " &
                "Initial_Allied_Unit_Fuel_Load, Initial_Axis_Unit_Fuel_Load, Initial_Allied_Infrastructure_Fuel_Load, Initial_Axis_Infrastructure_Fuel_Load, Initial_Allied_Fuel_Reserves, Initial_Axis_Fuel_Reserves, " &
@@ -61,7 +60,6 @@ Public Class AccessTests
             Assert.Equal(7, CInt(Scalar("SELECT COUNT(*) FROM ObjMissionData")))
         Finally
             QuitProgram()
-            IO.File.WriteAllBytes(ConfigFile, shipped)
         End Try
     End Sub
 End Class

@@ -74,7 +74,6 @@ Public Class AnalyzeTests
             Ui(Sub() mis = IO.File.ReadAllText(IO.Path.Combine(User(0).txtMissionFolder, "SE-TestTheatre-194206151400.mis")))
             Assert.Equal(2, Text.RegularExpressions.Regex.Matches(mis, "Stationary\$BT7 1 36000").Count)
         Finally
-            Ui(Sub() main.chkUploadFiles.Checked = False)   ' the profile's setting is saved beside the exe
             QuitProgram()
         End Try
     End Sub
@@ -160,7 +159,6 @@ Public Class AnalyzeTests
             Assert.Equal(1, Rows("Campaign_Notices WHERE Notice LIKE '%(g0100) successfully dropped supply (100 litres) at time 13:05:00%'"))
             Assert.True(IO.File.Exists(IO.Path.ChangeExtension(log, "old")))
         Finally
-            Ui(Sub() main.chkOverWriteLog.Checked = False)
             QuitProgram()
         End Try
     End Sub

@@ -116,10 +116,6 @@ Public Class BuildTests
             Assert.Equal(mis, IO.File.ReadAllText(IO.Path.Combine(server, Mission & ".mis")).Replace(vbCrLf, vbLf))
             Assert.Equal(props, IO.File.ReadAllText(IO.Path.Combine(server, Mission & ".properties")))
         Finally
-            Ui(Sub()
-                   main.chkRUProperties.Checked = False
-                   main.chkUploadFiles.Checked = False
-               End Sub)
             QuitProgram()
             IO.Directory.Delete(server, True)
         End Try
@@ -148,7 +144,6 @@ Public Class BuildTests
             Assert.DoesNotContain("BT7", mis)
             Assert.DoesNotContain("61K", mis)
         Finally
-            Ui(Sub() main.chkFogOfWar.Checked = False)
             QuitProgram()
         End Try
     End Sub

@@ -4,7 +4,6 @@ Public Class CampaignSettingsTests
 
     <Fact>
     Public Sub SettingChangedOnScreenIsSavedBySwitchingProfilesAndSurvivesARestart()
-        Dim shipped As Byte() = IO.File.ReadAllBytes(ConfigFile)
         ResetDatabase("tests/data/campaign.sql")
         Dim main As frmMain = StartProgram()
         Try
@@ -38,7 +37,6 @@ Public Class CampaignSettingsTests
             Assert.Empty(Messages)
         Finally
             QuitProgram()
-            IO.File.WriteAllBytes(ConfigFile, shipped)
         End Try
     End Sub
 

@@ -79,6 +79,7 @@ Public Module Harness
 
     ''' <summary>The settings file beside the exe (basCfg.CONFIG_FILE_NAME).</summary>
     Public ReadOnly ConfigFile As String = IO.Path.GetDirectoryName(GetType(frmMain).Assembly.Location) & basCfg.CONFIG_FILE_NAME.Replace("\", "/")
+    Private ReadOnly ShippedSettings As Byte() = IO.File.ReadAllBytes(ConfigFile)
 
     ''' <summary>A key of the first profile in the settings file beside the exe.</summary>
     Public Function ProfileSetting(ByVal key As String) As String
@@ -109,8 +110,9 @@ Public Module Harness
         End Using
     End Sub
 
-    ''' <summary>Empties the database and the profile's folders and loads the schema, then the given data files.</summary>
+    ''' <summary>Puts back the shipped settings file, empties the database and the profile's folders and loads the schema, then the given data files.</summary>
     Public Sub ResetDatabase(ParamArray dataFiles As String())
+        IO.File.WriteAllBytes(ConfigFile, ShippedSettings)
         ' a new campaign also starts with empty mission and log folders
         For Each folder As String In {ProfileSetting("txtMissionFolder"), IO.Path.GetDirectoryName(ProfileSetting("txtLogFileLocation"))}
             If IO.Directory.Exists(folder) Then IO.Directory.Delete(folder, True)

@@ -1,6 +1,5 @@
 ''' <summary>
-''' Issue "Job: start, database profiles, options, connection test, quit". Tests that change the
-''' settings file beside the exe put it back.
+''' Issue "Job: start, database profiles, options, connection test, quit".
 ''' </summary>
 <Collection("program")>
 Public Class ProfilesTests
@@ -26,7 +25,6 @@ Public Class ProfilesTests
 
     <Fact>
     Public Sub AddedProfileGetsTheOptionDefaultsAndConnectsToMariaDB()
-        Dim shipped As Byte() = IO.File.ReadAllBytes(ConfigFile)
         ResetDatabase()
         Dim main As frmMain = StartProgram()
         Try
@@ -56,13 +54,11 @@ Public Class ProfilesTests
             Assert.Empty(Messages)
         Finally
             QuitProgram()
-            IO.File.WriteAllBytes(ConfigFile, shipped)
         End Try
     End Sub
 
     <Fact>
     Public Sub WrongPasswordFailsAndAnEmptyDatabaseNameIsRefusedBeforeConnecting()
-        Dim shipped As Byte() = IO.File.ReadAllBytes(ConfigFile)
         ResetDatabase()
         Dim main As frmMain = StartProgram()
         Try
@@ -85,7 +81,6 @@ Public Class ProfilesTests
             Assert.DoesNotContain(Messages, Function(m) m.StartsWith("Database operations failed"))
         Finally
             QuitProgram()
-            IO.File.WriteAllBytes(ConfigFile, shipped)
         End Try
     End Sub
 
@@ -103,7 +98,6 @@ Public Class ProfilesTests
 
     <Fact>
     Public Sub OptionsOkSavesApplyCopiesIntoTheProfileCancelAndCloseSaveNothing()
-        Dim shipped As Byte() = IO.File.ReadAllBytes(ConfigFile)
         ResetDatabase()
         Dim main As frmMain = StartProgram()
         Try
@@ -148,13 +142,11 @@ Public Class ProfilesTests
             Assert.Empty(Messages)
         Finally
             QuitProgram()
-            IO.File.WriteAllBytes(ConfigFile, shipped)
         End Try
     End Sub
 
     <Fact>
     Public Sub QuitSavesProfileOptionsAndCampaignSettings()
-        Dim shipped As Byte() = IO.File.ReadAllBytes(ConfigFile)
         ResetDatabase()
         Dim main As frmMain = StartProgram()
         Try
@@ -179,7 +171,6 @@ Public Class ProfilesTests
             Assert.Empty(Messages)
         Finally
             QuitProgram()
-            IO.File.WriteAllBytes(ConfigFile, shipped)
         End Try
     End Sub
 End Class

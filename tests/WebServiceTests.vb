@@ -89,7 +89,6 @@ Public Class WebServiceTests
         Environment.SetEnvironmentVariable("PATH", RepoPath("stubs/bin") & ":" & Environment.GetEnvironmentVariable("PATH"))
         ResetDatabase("tests/data/campaign.sql")
         ' three links the menus can't mix up, in the settings file the program reads at its start
-        Dim shipped As Byte() = IO.File.ReadAllBytes(ConfigFile)
         Dim links As String() = {"http://127.0.0.1/help", "http://127.0.0.1/faq", "http://127.0.0.1/forums"}
         Dim doc As New Xml.XmlDocument()
         doc.Load(ConfigFile)
@@ -115,7 +114,6 @@ Public Class WebServiceTests
             Assert.Empty(Messages)
         Finally
             QuitProgram()
-            IO.File.WriteAllBytes(ConfigFile, shipped)
         End Try
     End Sub
 End Class

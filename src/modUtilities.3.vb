@@ -10,13 +10,15 @@ Partial Module modUtilities
     ''' <summary>
     ''' The factory defaults: the initial setting of each one's control in the form designer (the
     ''' Value of a scroll bar or numeric box, 1 for a box that starts checked; Supply_Unit_Weight
-    ''' is the scroll position / 10). A setting not named here is 0 (an unchecked box, the first
-    ''' combo item, a scroll bar at 0) or, for text, empty (no host aircraft or alignment chosen).
+    ''' is the scroll position / 10; the host aircraft and alignment are their lists' first entries).
+    ''' A setting not named here is 0 (an unchecked box, the first combo item, a scroll bar at 0) or,
+    ''' for text, empty.
     ''' </summary>
     Private Const CS_FACTORY_DEFAULTS As String = _
         "Allied_AI_Skill=4;Axis_AI_Skill=4;Artillery_Range=100;Aircraft_Capture=1;Control_Radius=30;" & _
         "Control_Platoons=4;Control_Vehicles=10;Control_Infantry=6;Control_MechInfantry=6;Control_Armour=6;" & _
         "Control_Artillery=6;Naval_Rate_Of_Fire=10;Create_Host_Seat=1;Host_X=-40000;Host_Y=-40000;" & _
+        "Host_Aircraft=BF_109Z;Host_Alignment=Allied;" & _
         "Burning_Wreckage_Air=1;Burning_Wreckage_Ground=1;Burning_Wreckage_Sea=1;" & _
         "Burning_Wreckage_Infrastructure=1;Plane_Refit_Delays=1;Auto_Bridge_Repair=2;Bridge_Repair_Time=5;" & _
         "Auto_Industrial_Repair=1;Industrial_Repair_Time=5;Dynamic_Reconnaissance=1;" & _

@@ -28,7 +28,7 @@ Public Class AccessTests
         Sqlite("INSERT INTO Commander_System (Campaign_ID, Informationals, Track_Fuel_Consumption, Allied_AI_Skill, Axis_AI_Skill, " &
                "Initial_Allied_Unit_Fuel_Load, Initial_Axis_Unit_Fuel_Load, Initial_Allied_Infrastructure_Fuel_Load, Initial_Axis_Infrastructure_Fuel_Load, Initial_Allied_Fuel_Reserves, Initial_Axis_Fuel_Reserves, " &
                "Aircraft_Breakdown_Rate_Allied, Aircraft_Breakdown_Rate_Axis, Allied_Vehicle_Breakdown_Rate, Axis_Vehicle_Breakdown_Rate, " &
-               "Host_Aircraft, Host_Alignment, CGM_Armour_Allied) VALUES (1, 1, 1, 6, 6, 50, 75, 500, 750, 100000, 80000, 0, 0, 0, 0, 'P_11C', 'Allied', 3);",
+               "CGM_Armour_Allied) VALUES (1, 1, 1, 6, 6, 50, 75, 500, 750, 100000, 80000, 0, 0, 0, 0, 3);",
                "db/schema.sql", "tests/data/campaign.sql")
         ResetDatabase()
         Dim main As frmMain = StartProgram()

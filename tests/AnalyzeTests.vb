@@ -6,9 +6,9 @@ Public Class AnalyzeTests
     ''' <summary>The campaign of tests/data/README.md with its first mission built, as the program does it.</summary>
     Private Shared Function Built(Optional ByVal settings As String = "", Optional ByVal template As String = "tests/data/template/TestCampaign.mis") As frmMain
         ResetDatabase("tests/data/campaign.sql")
-        Mysql("INSERT INTO Commander_System (Campaign_ID, Informationals, Track_Fuel_Consumption, Global_Fuel_Consumption_Multiplier, Host_Aircraft, Host_Alignment, " &
+        Mysql("INSERT INTO Commander_System (Campaign_ID, Informationals, Track_Fuel_Consumption, Global_Fuel_Consumption_Multiplier, " &
               "Initial_Allied_Unit_Fuel_Load, Initial_Axis_Unit_Fuel_Load, Initial_Allied_Infrastructure_Fuel_Load, Initial_Axis_Infrastructure_Fuel_Load, " &
-              "Initial_Allied_Fuel_Reserves, Initial_Axis_Fuel_Reserves) VALUES (1, 1, 1, 10, 'P_11C', 'Allied', 50, 75, 500, 750, 100000, 80000);" & settings)
+              "Initial_Allied_Fuel_Reserves, Initial_Axis_Fuel_Reserves) VALUES (1, 1, 1, 10, 50, 75, 500, 750, 100000, 80000);" & settings)
         Dim main As frmMain = StartProgram()
         Ui(Sub()
                main.txtHost.Text = "TestHost"

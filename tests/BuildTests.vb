@@ -17,7 +17,7 @@ Public Class BuildTests
         Mysql("INSERT INTO Commander_System (Campaign_ID, Informationals, Track_Fuel_Consumption, Allied_AI_Skill, Axis_AI_Skill, " &
               "Initial_Allied_Unit_Fuel_Load, Initial_Axis_Unit_Fuel_Load, Initial_Allied_Infrastructure_Fuel_Load, Initial_Axis_Infrastructure_Fuel_Load, Initial_Allied_Fuel_Reserves, Initial_Axis_Fuel_Reserves, " &
               "Aircraft_Breakdown_Rate_Allied, Aircraft_Breakdown_Rate_Axis, Allied_Vehicle_Breakdown_Rate, Axis_Vehicle_Breakdown_Rate, " &
-              "Host_Aircraft, Host_Alignment, CGM_Armour_Allied) VALUES (1, 1, 1, 6, 6, 50, 75, 500, 750, 100000, 80000, 0, 0, 0, 0, 'P_11C', 'Allied', 3);")
+              "CGM_Armour_Allied) VALUES (1, 1, 1, 6, 6, 50, 75, 500, 750, 100000, 80000, 0, 0, 0, 0, 3);")
         Dim main As frmMain = StartProgram()
         Ui(Sub()
                main.txtHost.Text = "TestHost"
@@ -89,6 +89,7 @@ Public Class BuildTests
             Assert.Equal("  Year 1942" & vbLf & "  Month 6" & vbLf & "  Day 15" & vbLf, Section(mis, "SEASON"))
             Assert.Contains("  WindDirection ", Section(mis, "WEATHER"))
             Assert.Equal("  r0133" & vbLf & "  r0100" & vbLf & "  g0100" & vbLf, Section(mis, "WING"))
+            Assert.Contains("  Class air." & frmMain.HOST_AIRCRAFT_109Z & vbLf, Section(mis, "r0133"))   ' the factory default host seat
             Assert.Contains("  Planes 2" & vbLf & "  Skill 1" & vbLf & "  Class air.I_16TYPE24" & vbLf, Section(mis, "r0100"))
             Assert.Equal("  TAKEOFF 20000.00 20000.00 0.00 0 &0" & vbLf & "  NORMFLY 40000.00 30000.00 1500.00 350.00 &0" & vbLf &
                          "  NORMFLY 68000.00 22000.00 1500.00 350.00 &0" & vbLf & "  NORMFLY 40000.00 25000.00 1000.00 350.00 &0" & vbLf &

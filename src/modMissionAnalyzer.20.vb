@@ -17,7 +17,7 @@ Partial Module modMissionAnalyzer
         "OffMap_Supply_Reserves", "OffMap_Parking", "Withdrawals", "Mission_Recon", "Supply_Drop_Orders", _
         "Paratrooper_Assault_Orders", "Supply_Drops", "Urban_Damage", "Railway_Rolling_Stop", "Combined_Unit_Status", _
         "Combined_Unit_Losses", "Pilot_Scores", "PilotMissionData", "PilotMissionDisposition", "AI_Crew_Disposition", _
-        "Skill_Upgrades"}
+        "Skill_Upgrades", "Campaign_Notices"}
 
     ''' <summary>
     ''' Removes the campaign's rows so a new campaign can start, and marks the campaign as not

@@ -74,6 +74,7 @@ Public Class ClockTests
     Public Sub FlushDatabaseOnlyWhenConfirmed()
         Dim main As frmMain = Initialized()
         Try
+            Mysql("INSERT INTO Campaign_Notices (Map, Sequence_Number, Nationality, Notice) VALUES ('TestMap', '194206151200', 'r', 'A notice of this campaign.');")
             For Each answer As String In {"cmdCancel", "close"}
                 Ui(Sub()
                        Answers.Enqueue(answer)
@@ -90,7 +91,7 @@ Public Class ClockTests
                    Assert.Contains("No current campaign", main.TextBoxMes.Text)
                End Sub)
             Assert.Empty(Messages)
-            For Each table As String In {"MissionData", "ObjMissionData", "Waypoints", "Sector_Status", "Sector_Weather", "Control_Points"}
+            For Each table As String In {"MissionData", "ObjMissionData", "Waypoints", "Sector_Status", "Sector_Weather", "Control_Points", "Campaign_Notices"}
                 Assert.Equal(0, Count(table, "1=1"))
             Next
             Assert.NotEqual(0, Count("Object_Specifications", "1=1"))

@@ -1029,7 +1029,7 @@ Module basCfg
             ' Stays True when no other profile builds an identical string. The comparison is exact
             ' and case-sensitive.
             testUniqueConnections = True
-            For loop_item = 0 To (User.GetUpperBound(0) - 1)
+            For loop_item = 0 To User.GetUpperBound(0)
 
                 strTestBuildConnectionString2 = BuildConnectionString(loop_item)
 

@@ -50,7 +50,13 @@ Public Class ProfilesTests
             Ui(Sub()
                    Assert.Equal(1, main.TreeView.Nodes(1).StateImageIndex)
                    Assert.Equal("mysql://""solvonex""@localhost:3306/" & DatabaseName(), main.TxtdbConnection.Text)
+                   main.MenuAddDbItem.PerformClick()        ' a third profile on DB01's database
+                   main.TreeView.SelectedNode = main.TreeView.Nodes(2)
+                   main.radioMySQL.PerformClick()
+                   main.txtMySQLDatabase.Text = DatabaseName()
+                   main.TreeView.SelectedNode = main.TreeView.Nodes(0)
                End Sub)
+            Assert.StartsWith("This database connection is already defined for DB03.", TestButton(main).Last())   ' the last profile is checked too
             Assert.Empty(Messages)
         Finally
             QuitProgram()

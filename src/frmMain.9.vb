@@ -149,9 +149,7 @@ Partial Public Class frmMain
                 subLoadClimate(Me.TreeView.SelectedNode.Index, Sector(User(Me.TreeView.SelectedNode.Index).strLoadedSector))
                 SectorTakeoffVector = intTakeoffVector(TreeView.SelectedNode.Index, Sector(User(Me.TreeView.SelectedNode.Index).strLoadedSector))
 
-                ' Appends after the last stored row only, so no sequence number is written twice;
-                ' with no row at this hour there is nothing to extend.
-                isExtendWeather(Me.TreeView.SelectedNode.Index, Sector(User(Me.TreeView.SelectedNode.Index).strLoadedSector), dtCurrentMissionTime)
+                subIncrementWeather(Me.TreeView.SelectedNode.Index, Sector(User(Me.TreeView.SelectedNode.Index).strLoadedSector), dtCurrentMissionTime)
 
                 ProgressBarLabel("Building next day's weather ...")
 

@@ -6,7 +6,8 @@ Partial Public Module modWeather
 
     ''' <summary>
     ''' Extends a sector's weather by 24 hourly records past the last one stored after CampaignDate,
-    ''' then recomputes the four outlook strings for the first 24 hours after CampaignDate. Array
+    ''' unless the stored ones already reach 48 hours past CampaignDate, then recomputes the four
+    ''' outlook strings for the first 24 hours after CampaignDate. Array
     ''' slot i always stands for the hour CampaignDate + (i + 1). Each INSERT and UPDATE runs as its
     ''' own command, so rows written before a failure stay in the table.
     ''' </summary>
@@ -16,8 +17,8 @@ Partial Public Module modWeather
         'This Sub calculates subsequent weather records
         '**************************************************************
         Dim rsTempWeather As New ADODB.Recordset
-        ' Slots 0 to 71. At most 24 stored rows plus 24 generated rows fill indices 0 to 47, and
-        ' the outlook windows read up to index 46.
+        ' Slots 0 to 71. At most 48 stored rows, or 47 plus 24 generated rows, fill indices 0 to
+        ' 70, and the outlook windows read up to index 46.
         Dim strSeqNum(71) As String
         Dim strForeSequence As String
         Dim strSQL As String
@@ -143,10 +144,9 @@ Partial Public Module modWeather
             strSQL = "SELECT * FROM Sector_Weather WHERE Campaign_Sector = '" & strSectorSQL & "' AND Sequence_Number > '" & strForeSequence & "' ORDER BY Sequence_Number"
             Call openDBRecordset(item, rsTempWeather, strSQL)
             F = 0
-            ' Reads at most 24 rows, starting with the hour after CampaignDate. Any later stored
-            ' rows are ignored, and the new day is appended after the last row read, not after the
-            ' last row in the table.
-            Do Until rsTempWeather.EOF Or F > 23
+            ' Reads at most 48 rows, starting with the hour after CampaignDate. With fewer, the last
+            ' row read is the last row in the table, and the new day is appended after it.
+            Do Until rsTempWeather.EOF Or F > 47
                 strSeqNum(F) = rsTempWeather.Fields("Sequence_Number").Value
                 intVisibility(F) = rsTempWeather.Fields("Actual_Visibility").Value
                 intCloudBase(F) = rsTempWeather.Fields("Actual_CloudBase").Value
@@ -189,6 +189,8 @@ Partial Public Module modWeather
             ' Appends each generated hour directly after the stored ones. Example: 24 rows read
             ' gives intLastRecord = 23, so y = 0 goes to slot 24.
             For y = 0 To 23
+                ' 48 rows read reach the day after tomorrow already: no new day.
+                If F > 47 Then Exit For
                 ' The hour offset is the slot index plus one, which keeps the slot/hour rule.
                 ' Example: slot 24 gets CampaignDate + 25 hours.
                 strSeqNum(intLastRecord + y + 1) = DT2SN(DateAdd(DateInterval.Hour, intLastRecord + y + 2, CampaignDate))
@@ -212,7 +214,7 @@ Partial Public Module modWeather
                 AlliedWT(intLastRecord + y + 1) = NextAlliedWT(y)
                 ' New rows are saved with all four outlooks set to 'undefined'. The UPDATE loop
                 ' below only replaces outlooks for the first 24 hours after CampaignDate. Rows
-                ' beyond that keep 'undefined'.
+                ' beyond that keep 'undefined' until a later call reaches them.
                 strSQL = "INSERT INTO Sector_Weather (" _
                         & "Campaign_Sector, " _
                         & "Sequence_Number, " _
@@ -423,7 +425,7 @@ Partial Public Module modWeather
                 'full 24 hours*************************
                 For x = 0 To 23
                     ' The window covers slots y to y + 23, which reaches slot 46 at y = 23. Slots
-                    ' are filled through intLastRecord + 24. When fewer than 23 rows were read,
+                    ' are filled through slot 47 at least. When fewer than 23 rows were read,
                     ' the highest slots still hold the Integer default of 0, and that 0 enters the
                     ' sums and extremes.
                     dblAxisVisAverage24 = (dblAxisVisAverage24 + AxisVis(y + x))

@@ -140,31 +140,21 @@ Partial Public Module modWeather
     End Sub
 
     ''' <summary>
-    ''' False when the sector has no weather row at dtStart. Otherwise appends days after the last
-    ''' stored row until the rows reach 48 hours past dtStart, the reach the 23:00 step had in the
-    ''' design (the day after tomorrow). Appending after the last row never writes a sequence
-    ''' number twice.
+    ''' False when the sector has no weather row at dtStart. Otherwise subIncrementWeather extends
+    ''' the weather from dtStart, as the clock advance does from its 23:00 step.
     ''' </summary>
     Public Function isExtendWeather(ByVal item As Integer, ByVal strSector As String, ByVal dtStart As Date) As Boolean
         Dim rsWeather As New ADODB.Recordset
-        Dim dtLast As Date
         Try
             isExtendWeather = False
             openDBRecordset(item, rsWeather, "SELECT Sequence_Number FROM Sector_Weather WHERE Campaign_Sector = '" & strSQLquote(strSector) & "' AND Sequence_Number >= '" & DT2SN(dtStart) & "' ORDER BY Sequence_Number")
             If Not rsWeather.EOF Then
                 If CStr(rsWeather.Fields("Sequence_Number").Value) = DT2SN(dtStart) Then
                     isExtendWeather = True
-                    rsWeather.MoveLast()
-                    dtLast = SN2DT(CStr(rsWeather.Fields("Sequence_Number").Value))
                 End If
             End If
             rsWeather.Close()
-            ' subIncrementWeather, given the hour before the last row, reads that row alone and
-            ' appends the 24 hours after it.
-            Do While isExtendWeather AndAlso dtLast < DateAdd(DateInterval.Hour, 48, dtStart)
-                subIncrementWeather(item, strSector, DateAdd(DateInterval.Hour, -1, dtLast))
-                dtLast = DateAdd(DateInterval.Hour, 24, dtLast)
-            Loop
+            If isExtendWeather Then subIncrementWeather(item, strSector, dtStart)
         Catch ex As Exception
             basMess.MessageBox("modWeather.isExtendWeather: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try

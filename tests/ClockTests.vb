@@ -25,12 +25,14 @@ Public Class ClockTests
     Public Sub AdvanceTenThenThreeHoursOverMidnight()
         Dim main As frmMain = Initialized()
         Const NEXT_MISSION As String = "Mission_Name = 'SE-TestTheatre-194206160100.mis'"
+        Const UNDEFINED_16_JUN As String = "Sequence_Number LIKE '19420616%' AND 'undefined' IN (Axis_Outlook_6hr, Axis_Outlook_24hr, Allied_Outlook_6hr, Allied_Outlook_24hr)"
         Try
             ' The initialized mission (12:00) with a refitting flight, a damaged ship, a loss of a combined unit, a task force; the import stored the train.
             Mysql("UPDATE ObjMissionData SET Refueling = 3, Penalty = 12, Recon_Percent = 50 WHERE Obj_Group_Name = 'r0100';" &
                   "UPDATE Ship_Damage_Status SET Total_Damage = 0.5;" &
                   "INSERT INTO Combined_Unit_Losses (Map, Mission, Unit_Group, Object_Type, Nation, Member) VALUES ('TestMap', 'TestCampaign.mis', 'rT000', 'BT7', 'r', 'X');" &
                   "INSERT INTO Task_Forces VALUES ('TestMap', '194206151300', 'TF1', 'gSCR002', '1', 'g');")
+            Assert.Equal(24, Count("Sector_Weather", UNDEFINED_16_JUN))   ' the next day's outlooks come with the 23:00 step
             Ui(Sub()
                    main.chkUseExtendedInserts.Checked = False   ' as the shipped settings file has it
                    main.chkConsumeSupply.Checked = True
@@ -57,6 +59,7 @@ Public Class ClockTests
             ' The weather was extended over midnight once, without a sequence number written twice.
             Assert.Equal(0, Count("(SELECT Sequence_Number FROM Sector_Weather GROUP BY Sequence_Number HAVING COUNT(*) > 1) d", "1=1"))
             Assert.Equal("194206172300", CStr(Scalar("SELECT MAX(Sequence_Number) FROM Sector_Weather")))
+            Assert.Equal(0, Count("Sector_Weather", UNDEFINED_16_JUN))
 
             ' The next build starts one mission length after the new time; then the Clock tab does not open.
             Ui(Sub()

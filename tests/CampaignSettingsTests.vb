@@ -52,6 +52,7 @@ Public Class CampaignSettingsTests
                    main.cmdRestoreDefaults.PerformClick()
                    Assert.True(main.chkTOUnderFire.Checked)
                    Assert.Equal(10, main.scrollAircraftBreakdownAllied.Value)
+                   Assert.Equal(frmMain.HOST_AIRCRAFT_VERBOSE_109Z, main.domainHostAircraft.SelectedItem)   ' the list's first entry
                    Dim walk As Action(Of Control) = Nothing
                    walk = Sub(c As Control)
                               ' a scroll bar's reachable values end at Maximum - LargeChange + 1

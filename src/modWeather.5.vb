@@ -131,7 +131,7 @@ Partial Public Module modWeather
             dtStart = DateAdd(DateInterval.Hour, dblHour, dtDate.Date)
             If Not User(item).IsCampaignInitialized OrElse Not isExtendWeather(item, strSector, dtStart) Then
                 ' Rows left from an earlier run at or after the start would be written twice.
-                ExecuteDBCommand(item, "DELETE " & strSQLglob(item) & " FROM Sector_Weather WHERE Campaign_Sector = '" & strSQLquote(strSector) & "' AND Sequence_Number >= '" & DT2SN(dtStart) & "';", True)
+                ExecuteDBCommand(item, "DELETE " & strSQLglob(item) & " FROM Sector_Weather WHERE Campaign_Sector = ? AND Sequence_Number >= ?;", New Object() {strSector, DT2SN(dtStart)})
                 subInitializeWeather(item, strSector, dtStart, MISCLOUDTYPE, CStr(MISCLOUDHEIGHT), CInt(MISWINDSPEED), CStr(MISWINDDIRECTION), MISWINDGUST, MISWINDTURBULENCE)
             End If
         Catch ex As Exception
@@ -147,7 +147,7 @@ Partial Public Module modWeather
         Dim rsWeather As New ADODB.Recordset
         Try
             isExtendWeather = False
-            openDBRecordset(item, rsWeather, "SELECT Sequence_Number FROM Sector_Weather WHERE Campaign_Sector = '" & strSQLquote(strSector) & "' AND Sequence_Number >= '" & DT2SN(dtStart) & "' ORDER BY Sequence_Number")
+            openDBRecordset(item, rsWeather, "SELECT Sequence_Number FROM Sector_Weather WHERE Campaign_Sector = ? AND Sequence_Number >= ? ORDER BY Sequence_Number", New Object() {strSector, DT2SN(dtStart)})
             If Not rsWeather.EOF Then
                 If CStr(rsWeather.Fields("Sequence_Number").Value) = DT2SN(dtStart) Then
                     isExtendWeather = True

@@ -21,9 +21,12 @@ Public Class AccessTests
         End Using
     End Sub
 
-    ''' <summary>Initialize Campaign, the orders, then Build Next Mission, as BuildTests does on MariaDB.</summary>
+    ''' <summary>
+    ''' The campaign cycle on the stand-in file, as the tests on MariaDB run it: Initialize Campaign, the
+    ''' orders, Build Next Mission, Analyze Last Mission with the test log, Advance Clock, Flush Database.
+    ''' </summary>
     <Fact>
-    Public Sub InitializeAndBuildOnTheAccessStandIn()
+    Public Sub CampaignCycleOnTheAccessStandIn()
         IO.File.Delete(Mdb)
         Sqlite("INSERT INTO Commander_System (Campaign_ID, Informationals, Track_Fuel_Consumption, Allied_AI_Skill, Axis_AI_Skill, " &
                "Initial_Allied_Unit_Fuel_Load, Initial_Axis_Unit_Fuel_Load, Initial_Allied_Infrastructure_Fuel_Load, Initial_Axis_Infrastructure_Fuel_Load, Initial_Allied_Fuel_Reserves, Initial_Axis_Fuel_Reserves, " &
@@ -58,6 +61,25 @@ Public Class AccessTests
             Ui(Sub() Assert.Equal("MSAccess (" & Mdb & ")", main.TxtdbConnection.Text))
             Assert.Equal("Built", Scalar("SELECT Campaign_Status FROM Sector_Status WHERE Campaign_Sequence = '194206151300'"))
             Assert.Equal(7, CInt(Scalar("SELECT COUNT(*) FROM ObjMissionData")))
+            AnalyzeTests.WriteLog("SE-TestTheatre-194206151300")
+            Messages.Clear()
+            Ui(Sub() main.cmdAnalyzeLastMission.PerformClick())
+            Assert.Equal({"The latest campaign mission for Sector TestMap, Theatre 'TestTheatre' has been analyzed. There are 0 missions in progress. Check the situation map in the MP."}, Messages)
+            Assert.Equal("150", CStr(Scalar("SELECT Pilot_Score FROM Pilot_Scores WHERE Pilot_Name = 'TestPilot'")))
+            Ui(Sub()
+                   main.TabCO.SelectedTab = main.TabCO.TabPages("Clock")
+                   main.trkAdvanceClock.Value = 3
+                   main.cmdDoAdvanceClock.PerformClick()
+               End Sub)
+            Assert.Equal("ClockAdvance", Scalar("SELECT Campaign_Status FROM Sector_Status WHERE Campaign_Sequence = '194206151600'"))
+            Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM Combined_Unit_Status WHERE Mission = 'SE-TestTheatre-194206151600.mis'")))
+            Ui(Sub()
+                   Answers.Enqueue("cmdOK")
+                   main.cmdFlushDatabaseOK.PerformClick()
+               End Sub)
+            Assert.Equal(2, Messages.Count)
+            Assert.Equal("All campaign-related data has been removed. ", Messages(1))
+            Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM MissionData")))
         Finally
             QuitProgram()
         End Try

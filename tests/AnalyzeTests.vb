@@ -23,7 +23,7 @@ Public Class AnalyzeTests
     End Function
 
     ''' <summary>Writes the test log at the profile's log location, tokens replaced and extra lines before its END; returns its path.</summary>
-    Private Shared Function WriteLog(ByVal missionName As String, Optional ByVal extra As String = "") As String
+    Friend Shared Function WriteLog(ByVal missionName As String, Optional ByVal extra As String = "") As String
         Dim chief As Func(Of String, String) = Function(t) CStr(Scalar("SELECT InGame_Name FROM Unit_Name_Mapping, ObjMissionData WHERE Mission = '" & Mission & ".mis' AND Unit_Name_Mapping.Unit_Name = Obj_Group_Name AND Obj_Type = '" & t & "'"))
         Dim path As String = Nothing
         Ui(Sub() path = User(0).txtLogFileLocation)

@@ -90,6 +90,7 @@ Partial Module modMissionAnalyzer
             ' Ship damage must come after the unit loop, because it only updates units already in
             ' hashUnit.
             subLoadCombinedUnits(item, strPreviousMissionFileName, True)
+            ' The members' in-game names in the played mission, so a logged loss finds its slot.
             subLoadCombinedUnitNames(item, StrMissionName)
             subLoadShipDamageValues(item, strPreviousMissionFileName)
             subLoadInstallationDamageValues(item, strPreviousMissionFileName)

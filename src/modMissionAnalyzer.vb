@@ -682,6 +682,7 @@ RecordAnalysisAborted: ' Jump here if the mission analysis is exited early due t
             If Not isValid Then
                 Exit Sub
             End If
+            ' The combined units as this mission leaves them, which the next build reads.
             subStoreCombinedUnits(item, StrMissionName)
 
             basMess.StatusLabelTxt("Debriefing mission performance ...", False)

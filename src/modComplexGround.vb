@@ -20,21 +20,23 @@ Module modComplexGround
 
     Public CGM_Mode_Requested As String = ""    ' "ROAD" or "RAIL"
     Public CURRENT_CGM_VALUE As Integer = 0     ' 0 Simple, 1 Relaxed, 2 Normal, 3 Strict
-    Public CommanderGMO As New List(Of StructGMOWaypoint) ' the commander's ordered points, by Way_Nbr
+    Public CommanderGMO(-1) As StructGMOWaypoint ' the commander's ordered points, by Way_Nbr
     Public intMaxGMOWP As Integer = 0           ' most points of one chief road; 0 or less: no cap
 
-    ' The network: per node its position, Z (20 on a road or rail point, -(n+1) on bridge n) and links.
-    Private lstNodeX As New List(Of Double)
-    Private lstNodeY As New List(Of Double)
-    Private lstNodeZ As New List(Of Double)
-    Private lstNodeLinks As New List(Of List(Of Integer))
-    Private hashNodeKey As New Dictionary(Of String, Integer)
+    ' The network: nodes 0 to intNodes - 1 (the arrays grow in steps), each with its position, Z
+    ' (20 on a road or rail point, -(n+1) on bridge n) and the nodes it links to, in linking order.
+    Private intNodes As Integer = 0
+    Private adblNodeX(-1), adblNodeY(-1), adblNodeZ(-1) As Double
+    Private aintNodeLinks(-1)() As Integer
+    Private hashNodeKey As New Hashtable        ' "X|Y" in whole metres -> node
     Private strNetworkKey As String = ""        ' map|mode of the loaded network
     Private strBridgeNetworkKey As String = ""  ' the network the bridges were placed on
-    ' Bridges by Z code: destroyed or not, and position; loaded per map|mode|last mission.
+    ' Bridges by Z code, loaded per map|mode|last mission: destroyed or not, position, and the
+    ' codes in the order read (the order they are placed in).
     Private strBridgeKey As String = ""
-    Private hashBridgeDestroyed As New Dictionary(Of Integer, Boolean)
-    Private hashBridgeXY As New Dictionary(Of Integer, Double())
+    Private hashBridgeDestroyed As New Hashtable
+    Private hashBridgeXY As New Hashtable
+    Private aintBridgeCode(-1) As Integer
 
     ''' <summary>
     ''' The CGM value (0 Simple .. 3 Strict) set for the unit's category and side: Column (type
@@ -45,13 +47,13 @@ Module modComplexGround
         Try
             blnAllied = (UCase(strNationality) = "R")
             If InStr(strObjType, COMBINED_VEHICLE) > 0 Then
-                allocateCGMValue = If(blnAllied, CS_CGM_Column_Allied, CS_CGM_Column_Axis)
+                If blnAllied Then allocateCGMValue = CS_CGM_Column_Allied Else allocateCGMValue = CS_CGM_Column_Axis
             ElseIf UCase(Left(strObjClass, 1)) = "T" Or UCase(strObjClass) = "VMI" Then
-                allocateCGMValue = If(blnAllied, CS_CGM_Armour_Allied, CS_CGM_Armour_Axis)
+                If blnAllied Then allocateCGMValue = CS_CGM_Armour_Allied Else allocateCGMValue = CS_CGM_Armour_Axis
             ElseIf UCase(strObjClass) = "VRI" Then
-                allocateCGMValue = If(blnAllied, CS_CGM_Infantry_Allied, CS_CGM_Infantry_Axis)
+                If blnAllied Then allocateCGMValue = CS_CGM_Infantry_Allied Else allocateCGMValue = CS_CGM_Infantry_Axis
             Else
-                allocateCGMValue = If(blnAllied, CS_CGM_Other_Allied, CS_CGM_Other_Axis)
+                If blnAllied Then allocateCGMValue = CS_CGM_Other_Allied Else allocateCGMValue = CS_CGM_Other_Axis
             End If
         Catch ex As Exception
             basMess.MessageBox("modComplexGround.allocateCGMValue: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
@@ -64,7 +66,7 @@ Module modComplexGround
     ''' </summary>
     Public Function loadHighways(ByVal item As Integer) As Boolean
         Dim rs As New ADODB.Recordset
-        Dim hashJunction As New Dictionary(Of String, Integer)
+        Dim hashJunction As New Hashtable
         Dim strKey As String, strRoute As String, strFile As String, strLine As String, strField() As String
         Dim intNode As Integer, intLast As Integer
         Dim blnRoad As Boolean
@@ -75,13 +77,13 @@ Module modComplexGround
                 strNetworkKey = strThisMissionMap & "|" & CGM_Mode_Requested
                 If CGM_Mode_Requested = "RAIL" Then
                     ' The route points listed at an intersection all become the intersection's node.
-                    modDB.openDBRecordset(item, rs, "SELECT * FROM Railway_Intersections WHERE Map = '" & strSQLquote(strThisMissionMap) & "'")
+                    modDB.openDBRecordset(item, rs, "SELECT * FROM Railway_Intersections WHERE Map = ?", New Object() {strThisMissionMap})
                     Do While Not rs.EOF
                         hashJunction(rs.Fields("Route").Value & "|" & rs.Fields("Waypoint_Number").Value) = intAddNode(CDbl(rs.Fields("Intersection_X_Axis").Value), CDbl(rs.Fields("Intersection_Y_Axis").Value), 20)
                         rs.MoveNext()
                     Loop
                     rs.Close()
-                    modDB.openDBRecordset(item, rs, "SELECT * FROM Railway_Waypoints WHERE Map = '" & strSQLquote(strThisMissionMap) & "' ORDER BY Route, Waypoint_Number")
+                    modDB.openDBRecordset(item, rs, "SELECT * FROM Railway_Waypoints WHERE Map = ? ORDER BY Route, Waypoint_Number", New Object() {strThisMissionMap})
                     strRoute = ""
                     Do While Not rs.EOF
                         strKey = rs.Fields("Route").Value & "|" & rs.Fields("Waypoint_Number").Value
@@ -116,7 +118,7 @@ Module modComplexGround
                     End If
                 End If
             End If
-            loadHighways = lstNodeX.Count > 1
+            loadHighways = intNodes > 1
         Catch ex As Exception
             basMess.MessageBox("modComplexGround.loadHighways: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try
@@ -130,16 +132,22 @@ Module modComplexGround
     ''' </summary>
     Public Function loadBridges(ByVal item As Integer) As Boolean
         Dim rs As New ADODB.Recordset
-        Dim strKey As String, arrTokens() As String
+        Dim strKey As String, strType As String, arrTokens() As String
         Dim intCode As Integer, intStart As Integer, intStartH As Integer, intEvent As Integer
         Try
             strKey = strThisMissionMap & "|" & CGM_Mode_Requested & "|" & strLastMissionName
             If strBridgeKey <> strKey Then
                 hashBridgeDestroyed.Clear()
                 hashBridgeXY.Clear()
-                modDB.openDBRecordset(item, rs, "SELECT * FROM Bridges WHERE Map = '" & strSQLquote(strThisMissionMap) & "' AND Obj_Type = '" & If(CGM_Mode_Requested = "RAIL", "Railway Bridge", "Road Bridge") & "'")
+                ReDim aintBridgeCode(-1)
+                If CGM_Mode_Requested = "RAIL" Then strType = "Railway Bridge" Else strType = "Road Bridge"
+                modDB.openDBRecordset(item, rs, "SELECT * FROM Bridges WHERE Map = ? AND Obj_Type = ?", New Object() {strThisMissionMap, strType})
                 Do While Not rs.EOF
                     intCode = -CInt(rs.Fields("Obj_Name").Value) - 1
+                    If Not hashBridgeXY.ContainsKey(intCode) Then
+                        ReDim Preserve aintBridgeCode(aintBridgeCode.Length)
+                        aintBridgeCode(UBound(aintBridgeCode)) = intCode
+                    End If
                     hashBridgeDestroyed(intCode) = (rs.Fields("Obj_State").Value > 0)
                     hashBridgeXY(intCode) = New Double() {CDbl(rs.Fields("X_Axis").Value), CDbl(rs.Fields("Y_Axis").Value)}
                     rs.MoveNext()
@@ -148,7 +156,7 @@ Module modComplexGround
                 arrTokens = Split(Format(dtLastMissionStart, "H:mm:ss"), ":")
                 intStart = 3600 * CInt(arrTokens(0)) + 60 * CInt(arrTokens(1)) + CInt(arrTokens(2))
                 intStartH = CInt(arrTokens(0))
-                modDB.openDBRecordset(item, rs, "SELECT Obj1, EventTime FROM ActionData WHERE Mission = '" & strSQLquote(strLastMissionName) & "' AND Obj1 LIKE 'Bridge%' ORDER BY EventTime")
+                modDB.openDBRecordset(item, rs, "SELECT Obj1, EventTime FROM ActionData WHERE Mission = ? AND Obj1 LIKE ? ORDER BY EventTime", New Object() {strLastMissionName, "Bridge%"})
                 Do While Not rs.EOF
                     intCode = -CInt(Val(Mid(rs.Fields("Obj1").Value, 7))) - 1
                     arrTokens = Split(rs.Fields("EventTime").Value, ":")
@@ -162,8 +170,8 @@ Module modComplexGround
                 strBridgeNetworkKey = ""
             End If
             If strBridgeNetworkKey <> strNetworkKey Then
-                For Each intCode In hashBridgeXY.Keys
-                    If Not lstNodeZ.Contains(intCode) Then subPlaceBridge(intCode, hashBridgeXY(intCode)(0), hashBridgeXY(intCode)(1))
+                For Each intCode In aintBridgeCode
+                    If Array.IndexOf(adblNodeZ, CDbl(intCode), 0, intNodes) < 0 Then subPlaceBridge(intCode, hashBridgeXY(intCode)(0), hashBridgeXY(intCode)(1))
                 Next
                 strBridgeNetworkKey = strNetworkKey
             End If
@@ -177,22 +185,26 @@ Module modComplexGround
     ''' Copies the unit's NewWaypoints rows into gmo, sorted by Way_Nbr, and leaves the recordset on
     ''' its first row. False when there is no leg to route.
     ''' </summary>
-    Public Function loadGMO(ByRef gmo As List(Of StructGMOWaypoint), ByVal rs As ADODB.Recordset) As Boolean
-        Dim udtPoint As StructGMOWaypoint
+    Public Function loadGMO(ByRef gmo() As StructGMOWaypoint, ByVal rs As ADODB.Recordset) As Boolean
+        Dim adblNbr(-1) As Double
+        Dim i As Integer
         Try
-            gmo = New List(Of StructGMOWaypoint)
+            ReDim gmo(-1)
             rs.MoveFirst()
             Do While Not rs.EOF
-                udtPoint.Nbr = CDbl(rs.Fields("Way_Nbr").Value)
-                udtPoint.X = CDbl(rs.Fields("Way_X_Axis").Value)
-                udtPoint.Y = CDbl(rs.Fields("Way_Y_Axis").Value)
-                udtPoint.Delay = CInt(Val(rs.Fields("Delay").Value & ""))
-                gmo.Add(udtPoint)
+                ReDim Preserve gmo(i)
+                ReDim Preserve adblNbr(i)
+                gmo(i).Nbr = CDbl(rs.Fields("Way_Nbr").Value)
+                gmo(i).X = CDbl(rs.Fields("Way_X_Axis").Value)
+                gmo(i).Y = CDbl(rs.Fields("Way_Y_Axis").Value)
+                gmo(i).Delay = CInt(Val(rs.Fields("Delay").Value & ""))
+                adblNbr(i) = gmo(i).Nbr
+                i = i + 1
                 rs.MoveNext()
             Loop
             rs.MoveFirst()
-            gmo.Sort(Function(a, b) a.Nbr.CompareTo(b.Nbr))
-            loadGMO = gmo.Count > 1
+            Array.Sort(adblNbr, gmo)
+            loadGMO = i > 1
         Catch ex As Exception
             basMess.MessageBox("modComplexGround.loadGMO: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try
@@ -207,11 +219,10 @@ Module modComplexGround
     ''' reached network point nearest to it. At most intMaxGMOWP points (set per side here).
     ''' </summary>
     Public Function isInitiateComplexGroundMission(ByVal strNumberName As String, ByRef strRoute As String, ByVal strNationality As String) As Boolean
-        Dim lstRows As New List(Of String())
-        Dim lstPath As List(Of Integer)
+        Dim astrRows(-1)() As String
+        Dim aintPath() As Integer
         Dim i As Integer, intNode As Integer, intFrom As Integer, intTo As Integer
         Dim blnStrict As Boolean
-        Dim strDelay As String
         Try
             If UCase(strNationality) = "R" Then
                 intMaxGMOWP = CS_CGM_Maximum_Waypoints_Allied
@@ -221,21 +232,20 @@ Module modComplexGround
             blnStrict = (CURRENT_CGM_VALUE >= 3)
             intFrom = intNearestNode(CommanderGMO(0).X, CommanderGMO(0).Y)
             If intFrom < 0 Then Exit Function
-            strDelay = CStr(CommanderGMO(0).Delay)
-            subAddRow(lstRows, intFrom, 0, False, strDelay, strNumberName)
-            For i = 1 To CommanderGMO.Count - 1
+            subAddRow(astrRows, intFrom, 0, False, CStr(CommanderGMO(0).Delay), strNumberName)
+            For i = 1 To UBound(CommanderGMO)
                 intTo = intNearestNode(CommanderGMO(i).X, CommanderGMO(i).Y)
-                lstPath = lstShortestPath(intFrom, intTo)
-                For Each intNode In lstPath
-                    subAddRow(lstRows, intNode, -1, False, "", "")
+                aintPath = aintShortestPath(intFrom, intTo)
+                For Each intNode In aintPath
+                    subAddRow(astrRows, intNode, -1, False, "", "")
                 Next
-                If lstPath(lstPath.Count - 1) <> intTo Then Exit For
-                subAddRow(lstRows, intTo, i, blnStrict, "0", strNumberName)
+                If aintPath(UBound(aintPath)) <> intTo Then Exit For
+                subAddRow(astrRows, intTo, i, blnStrict, "0", strNumberName)
                 intFrom = intTo
             Next i
-            If intMaxGMOWP > 0 AndAlso lstRows.Count > intMaxGMOWP Then lstRows.RemoveRange(intMaxGMOWP, lstRows.Count - intMaxGMOWP)
-            strRoute = strJoinRoad(lstRows)
-            isInitiateComplexGroundMission = lstRows.Count > 1
+            If intMaxGMOWP > 0 AndAlso astrRows.Length > intMaxGMOWP Then ReDim Preserve astrRows(intMaxGMOWP - 1)
+            strRoute = strJoinRoad(astrRows)
+            isInitiateComplexGroundMission = astrRows.Length > 1
         Catch ex As Exception
             basMess.MessageBox("modComplexGround.isInitiateComplexGroundMission: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try
@@ -245,14 +255,14 @@ Module modComplexGround
     ''' The road body of one chief: the route with its first point moved to the chief's start.
     ''' </summary>
     Public Function strMakeWP(ByVal strRoute As String, ByVal strStartX As String, ByVal strStartY As String) As String
-        Dim lstRows As List(Of String())
+        Dim astrRows()() As String
         Try
-            lstRows = lstSplitRoad(strRoute)
-            If lstRows.Count > 0 Then
-                lstRows(0)(0) = strPad(strStartX)
-                lstRows(0)(1) = strPad(strStartY)
+            astrRows = astrSplitRoad(strRoute)
+            If astrRows.Length > 0 Then
+                astrRows(0)(0) = strPad(strStartX)
+                astrRows(0)(1) = strPad(strStartY)
             End If
-            strMakeWP = strJoinRoad(lstRows)
+            strMakeWP = strJoinRoad(astrRows)
         Catch ex As Exception
             basMess.MessageBox("modComplexGround.strMakeWP: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try
@@ -262,14 +272,14 @@ Module modComplexGround
     ''' Puts strNew in the speed slot of every segment start that holds strOld.
     ''' </summary>
     Public Function strWPChangeNumberName(ByVal strWP As String, ByVal strOld As String, ByVal strNew As String) As String
-        Dim lstRows As List(Of String())
+        Dim astrRows()() As String
         Dim strRow() As String
         Try
-            lstRows = lstSplitRoad(strWP)
-            For Each strRow In lstRows
+            astrRows = astrSplitRoad(strWP)
+            For Each strRow In astrRows
                 If strRow.Length >= 6 AndAlso strRow(5) = strOld Then strRow(5) = strNew
             Next
-            strWPChangeNumberName = strJoinRoad(lstRows)
+            strWPChangeNumberName = strJoinRoad(astrRows)
         Catch ex As Exception
             basMess.MessageBox("modComplexGround.strWPChangeNumberName: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try
@@ -280,27 +290,25 @@ Module modComplexGround
     ''' then keeps at most intMaxGMOWP points.
     ''' </summary>
     Public Sub subTruncateWaypointsByRange(ByRef strWP As String, ByVal dblRange As Double)
-        Dim lstRows As List(Of String())
+        Dim astrRows()() As String
         Dim i As Integer
         Dim dblX As Double, dblY As Double, dblLeg As Double, dblDone As Double, dblK As Double
         Try
-            lstRows = lstSplitRoad(strWP)
-            For i = 1 To lstRows.Count - 1
-                dblX = Val(lstRows(i - 1)(0))
-                dblY = Val(lstRows(i - 1)(1))
-                dblLeg = dblGetDistance(dblX, dblY, Val(lstRows(i)(0)), Val(lstRows(i)(1)))
+            astrRows = astrSplitRoad(strWP)
+            For i = 1 To UBound(astrRows)
+                dblX = Val(astrRows(i - 1)(0))
+                dblY = Val(astrRows(i - 1)(1))
+                dblLeg = dblGetDistance(dblX, dblY, Val(astrRows(i)(0)), Val(astrRows(i)(1)))
                 If dblDone + dblLeg > dblRange Then
                     dblK = (dblRange - dblDone) / dblLeg
-                    dblX = dblX + dblK * (Val(lstRows(i)(0)) - dblX)
-                    dblY = dblY + dblK * (Val(lstRows(i)(1)) - dblY)
-                    lstRows.RemoveRange(i, lstRows.Count - i)
-                    If dblK > 0 Then lstRows.Add(New String() {strPad(dblX), strPad(dblY), "120.00"})
+                    astrRows(i) = New String() {strPad(dblX + dblK * (Val(astrRows(i)(0)) - dblX)), strPad(dblY + dblK * (Val(astrRows(i)(1)) - dblY)), "120.00"}
+                    If dblK > 0 Then ReDim Preserve astrRows(i) Else ReDim Preserve astrRows(i - 1)
                     Exit For
                 End If
                 dblDone = dblDone + dblLeg
             Next i
-            If intMaxGMOWP > 0 AndAlso lstRows.Count > intMaxGMOWP Then lstRows.RemoveRange(intMaxGMOWP, lstRows.Count - intMaxGMOWP)
-            strWP = strJoinRoad(lstRows)
+            If intMaxGMOWP > 0 AndAlso astrRows.Length > intMaxGMOWP Then ReDim Preserve astrRows(intMaxGMOWP - 1)
+            strWP = strJoinRoad(astrRows)
         Catch ex As Exception
             basMess.MessageBox("modComplexGround.subTruncateWaypointsByRange: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try
@@ -310,17 +318,20 @@ Module modComplexGround
     ''' Drops a point that repeats the position of the point before it; a segment start is kept.
     ''' </summary>
     Public Function strRemoveDuplicateWP(ByRef strWP As String) As String
-        Dim lstRows As List(Of String())
-        Dim i As Integer
+        Dim astrRows()() As String
+        Dim i As Integer, intKept As Integer
         Try
-            lstRows = lstSplitRoad(strWP)
-            For i = lstRows.Count - 1 To 1 Step -1
-                If Val(lstRows(i)(0)) = Val(lstRows(i - 1)(0)) And Val(lstRows(i)(1)) = Val(lstRows(i - 1)(1)) Then
-                    If lstRows(i - 1).Length < 6 Then lstRows(i - 1) = lstRows(i)
-                    lstRows.RemoveAt(i)
+            astrRows = astrSplitRoad(strWP)
+            For i = 1 To UBound(astrRows)
+                If Val(astrRows(i)(0)) = Val(astrRows(intKept)(0)) And Val(astrRows(i)(1)) = Val(astrRows(intKept)(1)) Then
+                    If astrRows(intKept).Length < 6 Then astrRows(intKept) = astrRows(i)
+                Else
+                    intKept = intKept + 1
+                    astrRows(intKept) = astrRows(i)
                 End If
             Next i
-            strWP = strJoinRoad(lstRows)
+            If astrRows.Length > 0 Then ReDim Preserve astrRows(intKept)
+            strWP = strJoinRoad(astrRows)
             strRemoveDuplicateWP = strWP
         Catch ex As Exception
             basMess.MessageBox("modComplexGround.strRemoveDuplicateWP: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
@@ -333,7 +344,7 @@ Module modComplexGround
     ''' </summary>
     Public Sub subConnectCGWay(ByRef strWP As String)
         Try
-            strWP = strJoinRoad(lstSplitRoad(strWP))
+            strWP = strJoinRoad(astrSplitRoad(strWP))
         Catch ex As Exception
             basMess.MessageBox("modComplexGround.subConnectCGWay: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try
@@ -348,16 +359,14 @@ Module modComplexGround
         strBridgeKey = ""
         hashBridgeDestroyed.Clear()
         hashBridgeXY.Clear()
-        CommanderGMO = New List(Of StructGMOWaypoint)
+        ReDim aintBridgeCode(-1)
+        ReDim CommanderGMO(-1)
         CGM_Mode_Requested = ""
         CURRENT_CGM_VALUE = 0
     End Sub
 
     Private Sub subClearNetwork()
-        lstNodeX.Clear()
-        lstNodeY.Clear()
-        lstNodeZ.Clear()
-        lstNodeLinks.Clear()
+        intNodes = 0
         hashNodeKey.Clear()
         strBridgeNetworkKey = ""
     End Sub
@@ -367,7 +376,7 @@ Module modComplexGround
         Dim strKey As String = Math.Round(dblX) & "|" & Math.Round(dblY)
         If hashNodeKey.ContainsKey(strKey) Then
             intAddNode = hashNodeKey(strKey)
-            If dblZ < 0 Then lstNodeZ(intAddNode) = dblZ
+            If dblZ < 0 Then adblNodeZ(intAddNode) = dblZ
         Else
             intAddNode = intNewNode(dblX, dblY, dblZ)
             hashNodeKey(strKey) = intAddNode
@@ -375,18 +384,34 @@ Module modComplexGround
     End Function
 
     Private Function intNewNode(ByVal dblX As Double, ByVal dblY As Double, ByVal dblZ As Double) As Integer
-        lstNodeX.Add(dblX)
-        lstNodeY.Add(dblY)
-        lstNodeZ.Add(dblZ)
-        lstNodeLinks.Add(New List(Of Integer))
-        Return lstNodeX.Count - 1
+        If intNodes > UBound(adblNodeX) Then
+            ReDim Preserve adblNodeX(2 * intNodes + 99)
+            ReDim Preserve adblNodeY(2 * intNodes + 99)
+            ReDim Preserve adblNodeZ(2 * intNodes + 99)
+            ReDim Preserve aintNodeLinks(2 * intNodes + 99)
+        End If
+        adblNodeX(intNodes) = dblX
+        adblNodeY(intNodes) = dblY
+        adblNodeZ(intNodes) = dblZ
+        aintNodeLinks(intNodes) = New Integer() {}
+        intNodes = intNodes + 1
+        Return intNodes - 1
     End Function
 
     Private Sub subLinkNodes(ByVal intA As Integer, ByVal intB As Integer)
-        If intA <> intB And Not lstNodeLinks(intA).Contains(intB) Then
-            lstNodeLinks(intA).Add(intB)
-            lstNodeLinks(intB).Add(intA)
+        If intA <> intB And Array.IndexOf(aintNodeLinks(intA), intB) < 0 Then
+            ReDim Preserve aintNodeLinks(intA)(aintNodeLinks(intA).Length)
+            aintNodeLinks(intA)(UBound(aintNodeLinks(intA))) = intB
+            ReDim Preserve aintNodeLinks(intB)(aintNodeLinks(intB).Length)
+            aintNodeLinks(intB)(UBound(aintNodeLinks(intB))) = intA
         End If
+    End Sub
+
+    ' In the links of intA, intOld goes (the later links move up) and intNew comes last.
+    Private Sub subRelinkNode(ByVal intA As Integer, ByVal intOld As Integer, ByVal intNew As Integer)
+        Dim i As Integer = Array.IndexOf(aintNodeLinks(intA), intOld)
+        Array.Copy(aintNodeLinks(intA), i + 1, aintNodeLinks(intA), i, UBound(aintNodeLinks(intA)) - i)
+        aintNodeLinks(intA)(UBound(aintNodeLinks(intA))) = intNew
     End Sub
 
     ' Puts bridge intCode on the nearest link: on its end node, or on a new node splitting the link.
@@ -394,13 +419,13 @@ Module modComplexGround
         Dim a As Integer, b As Integer, intA As Integer = -1, intB As Integer
         Dim dblDX As Double, dblDY As Double, dblT As Double, dblBestT As Double, dblD As Double
         Dim dblBest As Double = dblMinWaypointSeparation
-        For a = 0 To lstNodeX.Count - 1
-            For Each b In lstNodeLinks(a)
-                dblDX = lstNodeX(b) - lstNodeX(a)
-                dblDY = lstNodeY(b) - lstNodeY(a)
+        For a = 0 To intNodes - 1
+            For Each b In aintNodeLinks(a)
+                dblDX = adblNodeX(b) - adblNodeX(a)
+                dblDY = adblNodeY(b) - adblNodeY(a)
                 dblT = 0
-                If dblDX <> 0 Or dblDY <> 0 Then dblT = Math.Max(0, Math.Min(1, ((dblX - lstNodeX(a)) * dblDX + (dblY - lstNodeY(a)) * dblDY) / (dblDX * dblDX + dblDY * dblDY)))
-                dblD = dblGetDistance(lstNodeX(a) + dblT * dblDX, lstNodeY(a) + dblT * dblDY, dblX, dblY)
+                If dblDX <> 0 Or dblDY <> 0 Then dblT = Math.Max(0, Math.Min(1, ((dblX - adblNodeX(a)) * dblDX + (dblY - adblNodeY(a)) * dblDY) / (dblDX * dblDX + dblDY * dblDY)))
+                dblD = dblGetDistance(adblNodeX(a) + dblT * dblDX, adblNodeY(a) + dblT * dblDY, dblX, dblY)
                 If dblD <= dblBest Then
                     dblBest = dblD
                     intA = a
@@ -411,20 +436,19 @@ Module modComplexGround
         Next a
         If intA < 0 Then Exit Sub
         If dblBestT <= 0 Then
-            lstNodeZ(intA) = intCode
+            adblNodeZ(intA) = intCode
         ElseIf dblBestT >= 1 Then
-            lstNodeZ(intB) = intCode
+            adblNodeZ(intB) = intCode
         Else
-            b = intNewNode(lstNodeX(intA) + dblBestT * (lstNodeX(intB) - lstNodeX(intA)), lstNodeY(intA) + dblBestT * (lstNodeY(intB) - lstNodeY(intA)), intCode)
-            lstNodeLinks(intA).Remove(intB)
-            lstNodeLinks(intB).Remove(intA)
-            subLinkNodes(intA, b)
-            subLinkNodes(b, intB)
+            b = intNewNode(adblNodeX(intA) + dblBestT * (adblNodeX(intB) - adblNodeX(intA)), adblNodeY(intA) + dblBestT * (adblNodeY(intB) - adblNodeY(intA)), intCode)
+            subRelinkNode(intA, intB, b)
+            subRelinkNode(intB, intA, b)
+            aintNodeLinks(b) = New Integer() {intA, intB}
         End If
     End Sub
 
     Private Function isBlocked(ByVal intNode As Integer) As Boolean
-        Dim intCode As Integer = CInt(lstNodeZ(intNode))
+        Dim intCode As Integer = CInt(adblNodeZ(intNode))
         Return intCode < 0 AndAlso hashBridgeDestroyed.ContainsKey(intCode) AndAlso hashBridgeDestroyed(intCode)
     End Function
 
@@ -432,9 +456,9 @@ Module modComplexGround
     Private Function intNearestNode(ByVal dblX As Double, ByVal dblY As Double) As Integer
         Dim n As Integer, dblD As Double, dblBest As Double = Double.MaxValue
         intNearestNode = -1
-        For n = 0 To lstNodeX.Count - 1
-            If lstNodeZ(n) >= 0 And lstNodeLinks(n).Count > 0 Then
-                dblD = dblGetDistance(lstNodeX(n), lstNodeY(n), dblX, dblY)
+        For n = 0 To intNodes - 1
+            If adblNodeZ(n) >= 0 And aintNodeLinks(n).Length > 0 Then
+                dblD = dblGetDistance(adblNodeX(n), adblNodeY(n), dblX, dblY)
                 If dblD < dblBest Then
                     dblBest = dblD
                     intNearestNode = n
@@ -443,92 +467,105 @@ Module modComplexGround
         Next n
     End Function
 
-    ' Dijkstra from intFrom to intTo, not through a destroyed bridge. Without a way to intTo the
-    ' path ends at the reached node nearest to it.
-    Private Function lstShortestPath(ByVal intFrom As Integer, ByVal intTo As Integer) As List(Of Integer)
-        Dim dblDist(lstNodeX.Count - 1) As Double
-        Dim intPrev(lstNodeX.Count - 1) As Integer
-        Dim setOpen As New SortedSet(Of Tuple(Of Double, Integer))
-        Dim tplNext As Tuple(Of Double, Integer)
+    ' Dijkstra from intFrom to intTo, not through a destroyed bridge; the open node nearest to
+    ' intFrom (of equals the lowest) is taken next. Without a way to intTo the path ends at the
+    ' reached node nearest to it.
+    Private Function aintShortestPath(ByVal intFrom As Integer, ByVal intTo As Integer) As Integer()
+        Dim dblDist(intNodes - 1) As Double
+        Dim intPrev(intNodes - 1) As Integer
+        Dim aintPath(-1) As Integer
+        Dim hashOpen As New Hashtable
         Dim n As Integer, m As Integer, intEnd As Integer
         Dim dblD As Double
-        For n = 0 To lstNodeX.Count - 1
+        For n = 0 To intNodes - 1
             dblDist(n) = Double.MaxValue
             intPrev(n) = -1
         Next n
         dblDist(intFrom) = 0
-        setOpen.Add(Tuple.Create(0.0, intFrom))
+        hashOpen(intFrom) = True
         intEnd = intFrom
-        Do While setOpen.Count > 0
-            tplNext = setOpen.Min
-            setOpen.Remove(tplNext)
-            n = tplNext.Item2
-            If tplNext.Item1 > dblDist(n) Then Continue Do
+        Do While hashOpen.Count > 0
+            n = -1
+            For Each m In hashOpen.Keys
+                If n < 0 OrElse (dblDist(m) < dblDist(n) Or (dblDist(m) = dblDist(n) And m < n)) Then n = m
+            Next
+            hashOpen.Remove(n)
             If n = intTo Then
                 intEnd = n
                 Exit Do
             End If
-            If dblGetDistance(lstNodeX(n), lstNodeY(n), lstNodeX(intTo), lstNodeY(intTo)) < dblGetDistance(lstNodeX(intEnd), lstNodeY(intEnd), lstNodeX(intTo), lstNodeY(intTo)) Then intEnd = n
-            For Each m In lstNodeLinks(n)
+            If dblGetDistance(adblNodeX(n), adblNodeY(n), adblNodeX(intTo), adblNodeY(intTo)) < dblGetDistance(adblNodeX(intEnd), adblNodeY(intEnd), adblNodeX(intTo), adblNodeY(intTo)) Then intEnd = n
+            For Each m In aintNodeLinks(n)
                 If Not isBlocked(m) Then
-                    dblD = dblDist(n) + dblGetDistance(lstNodeX(n), lstNodeY(n), lstNodeX(m), lstNodeY(m))
+                    dblD = dblDist(n) + dblGetDistance(adblNodeX(n), adblNodeY(n), adblNodeX(m), adblNodeY(m))
                     If dblD < dblDist(m) Then
                         dblDist(m) = dblD
                         intPrev(m) = n
-                        setOpen.Add(Tuple.Create(dblD, m))
+                        hashOpen(m) = True
                     End If
                 End If
             Next
         Loop
-        lstShortestPath = New List(Of Integer)
         Do While intEnd >= 0
-            lstShortestPath.Insert(0, intEnd)
+            ReDim Preserve aintPath(aintPath.Length)
+            aintPath(UBound(aintPath)) = intEnd
             intEnd = intPrev(intEnd)
         Loop
+        Array.Reverse(aintPath)
+        Return aintPath
     End Function
 
     ' Adds a route row: a network point (intOrder -1: Z 20.00 or bridge code), or a segment start
     ' at ordered point intOrder (blnSnap: at the network node instead). A row on the position of
     ' the row before replaces it when it starts a segment, otherwise it is left out.
-    Private Sub subAddRow(ByVal lstRows As List(Of String()), ByVal intNode As Integer, ByVal intOrder As Integer, ByVal blnSnap As Boolean, ByVal strDelay As String, ByVal strNumberName As String)
+    Private Sub subAddRow(ByRef astrRows()() As String, ByVal intNode As Integer, ByVal intOrder As Integer, ByVal blnSnap As Boolean, ByVal strDelay As String, ByVal strNumberName As String)
         Dim strRow() As String
-        If intOrder < 0 Then
-            strRow = New String() {strPad(lstNodeX(intNode)), strPad(lstNodeY(intNode)), If(lstNodeZ(intNode) < 0, strPad(lstNodeZ(intNode)), "20.00")}
+        Dim intLast As Integer = UBound(astrRows)
+        If intOrder < 0 And adblNodeZ(intNode) < 0 Then
+            strRow = New String() {strPad(adblNodeX(intNode)), strPad(adblNodeY(intNode)), strPad(adblNodeZ(intNode))}
+        ElseIf intOrder < 0 Then
+            strRow = New String() {strPad(adblNodeX(intNode)), strPad(adblNodeY(intNode)), "20.00"}
         ElseIf blnSnap Then
-            strRow = New String() {strPad(lstNodeX(intNode)), strPad(lstNodeY(intNode)), "120.00", strDelay, "2", strNumberName}
+            strRow = New String() {strPad(adblNodeX(intNode)), strPad(adblNodeY(intNode)), "120.00", strDelay, "2", strNumberName}
         Else
             strRow = New String() {strPad(CommanderGMO(intOrder).X), strPad(CommanderGMO(intOrder).Y), "120.00", strDelay, "2", strNumberName}
         End If
-        If lstRows.Count > 0 AndAlso lstRows(lstRows.Count - 1)(0) = strRow(0) AndAlso lstRows(lstRows.Count - 1)(1) = strRow(1) Then
+        If intLast >= 0 AndAlso astrRows(intLast)(0) = strRow(0) AndAlso astrRows(intLast)(1) = strRow(1) Then
             If intOrder < 0 Then Exit Sub
-            lstRows.RemoveAt(lstRows.Count - 1)
+        Else
+            intLast = intLast + 1
+            ReDim Preserve astrRows(intLast)
         End If
-        lstRows.Add(strRow)
+        astrRows(intLast) = strRow
     End Sub
 
     ' The rows of a road text, each split into its fields.
-    Private Function lstSplitRoad(ByVal strWP As String) As List(Of String())
+    Private Function astrSplitRoad(ByVal strWP As String) As String()()
+        Dim astrRows(-1)() As String
         Dim strLine As String
-        lstSplitRoad = New List(Of String())
         For Each strLine In Split(strWP & "", vbLf)
             strLine = Trim(Replace(strLine, vbCr, ""))
-            If strLine <> "" Then lstSplitRoad.Add(strLine.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries))
+            If strLine <> "" Then
+                ReDim Preserve astrRows(astrRows.Length)
+                astrRows(UBound(astrRows)) = strLine.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+            End If
         Next
+        Return astrRows
     End Function
 
     ' Writes rows as road text: a segment start (6 fields) gets npoints up to the next segment
     ' start or the last row; the last row is bare.
-    Private Function strJoinRoad(ByVal lstRows As List(Of String())) As String
+    Private Function strJoinRoad(ByVal astrRows()() As String) As String
         Dim i As Integer, j As Integer
         strJoinRoad = ""
-        For i = 0 To lstRows.Count - 1
-            strJoinRoad = strJoinRoad & "  " & lstRows(i)(0) & " " & lstRows(i)(1) & " " & lstRows(i)(2)
-            If i < lstRows.Count - 1 And lstRows(i).Length >= 6 Then
+        For i = 0 To UBound(astrRows)
+            strJoinRoad = strJoinRoad & "  " & astrRows(i)(0) & " " & astrRows(i)(1) & " " & astrRows(i)(2)
+            If i < UBound(astrRows) And astrRows(i).Length >= 6 Then
                 j = i + 1
-                Do While j < lstRows.Count - 1 AndAlso lstRows(j).Length < 6
+                Do While j < UBound(astrRows) AndAlso astrRows(j).Length < 6
                     j = j + 1
                 Loop
-                strJoinRoad = strJoinRoad & " " & lstRows(i)(3) & " " & (j - i + 1) & " " & lstRows(i)(5)
+                strJoinRoad = strJoinRoad & " " & astrRows(i)(3) & " " & (j - i + 1) & " " & astrRows(i)(5)
             End If
             strJoinRoad = strJoinRoad & vbCrLf
         Next i

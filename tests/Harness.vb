@@ -79,7 +79,7 @@ Public Module Harness
 
     ''' <summary>The settings file beside the exe (basCfg.CONFIG_FILE_NAME).</summary>
     Public ReadOnly ConfigFile As String = IO.Path.GetDirectoryName(GetType(frmMain).Assembly.Location) & basCfg.CONFIG_FILE_NAME.Replace("\", "/")
-    Private ReadOnly ShippedSettings As Byte() = IO.File.ReadAllBytes(ConfigFile)
+    Private ReadOnly ShippedSettings As Byte() = IO.File.ReadAllBytes(RepoPath("src" & basCfg.CONFIG_FILE_NAME.Replace("\", "/")))
 
     ''' <summary>A key of the first profile in the settings file beside the exe.</summary>
     Public Function ProfileSetting(ByVal key As String) As String

@@ -98,19 +98,22 @@ Public Class WebServiceTests
         doc.Save(ConfigFile)
         Dim main As frmMain = StartProgram()
         Try
+            ' one menu at a time: the browser stand-in runs apart from the program
+            Dim menus As MenuItem() = {main.MenuHelp, main.MenuFaq, main.MenuForums}
+            For i As Integer = 0 To 2
+                Dim menu As MenuItem = menus(i)
+                Ui(Sub() menu.PerformClick())
+                For wait As Integer = 1 To 50
+                    If IO.File.Exists(browser) AndAlso IO.File.ReadAllLines(browser).Length = i + 1 Then Exit For
+                    Thread.Sleep(100)
+                Next
+                Assert.Equal(links(i), IO.File.ReadAllLines(browser).Last())
+            Next
             Ui(Sub()
-                   main.MenuHelp.PerformClick()
-                   main.MenuFaq.PerformClick()
-                   main.MenuForums.PerformClick()
                    Answers.Enqueue("cmdOK")
                    main.MenuItem11.PerformClick()
                    Assert.Empty(Answers)
                End Sub)
-            For i As Integer = 1 To 50
-                If IO.File.Exists(browser) AndAlso IO.File.ReadAllLines(browser).Length = 3 Then Exit For
-                Thread.Sleep(100)
-            Next
-            Assert.Equal(links, IO.File.ReadAllLines(browser))
             Assert.Empty(Messages)
         Finally
             QuitProgram()

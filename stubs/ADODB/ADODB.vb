@@ -100,11 +100,9 @@ Public Class Connection
     End Function
 End Class
 
+''' <summary>An input value; ODBC takes its type from the value.</summary>
 Public Class Parameter
     Public Name As String
-    Public Type As DataTypeEnum
-    Public Direction As ParameterDirectionEnum
-    Public Size As Integer
     Public Value As Object
 End Class
 
@@ -123,7 +121,7 @@ Public Class Command
     Public ReadOnly Parameters As New Parameters()
 
     Public Function CreateParameter(Optional ByVal Name As String = "", Optional ByVal Type As DataTypeEnum = DataTypeEnum.adVarWChar, Optional ByVal Direction As ParameterDirectionEnum = ParameterDirectionEnum.adParamInput, Optional ByVal Size As Integer = 0, Optional ByVal Value As Object = Nothing) As Parameter
-        Return New Parameter() With {.Name = Name, .Type = Type, .Direction = Direction, .Size = Size, .Value = Value}
+        Return New Parameter() With {.Name = Name, .Value = Value}
     End Function
 
     ''' <summary>Runs the statement; the rows of a query come back as a Recordset.</summary>

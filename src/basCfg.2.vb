@@ -10,8 +10,11 @@ Partial Module basCfg
 '* strURL : the address
 '**********************************************
 Public Sub OpenURL(ByVal strURL As String)
+    Dim psiBrowser As ProcessStartInfo
     If Environment.OSVersion.Platform = PlatformID.Unix Then
-        Process.Start(New ProcessStartInfo("xdg-open", """" & strURL & """") With {.UseShellExecute = False})
+        psiBrowser = New ProcessStartInfo("xdg-open", """" & strURL & """")
+        psiBrowser.UseShellExecute = False
+        Process.Start(psiBrowser)
     Else
         Process.Start(strURL)
     End If

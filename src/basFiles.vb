@@ -148,6 +148,7 @@ Module basFiles
             Else
 
                 stringOfDB = User(item).txtLogFileLocation
+                strFileName = stringOfDB
 
                 If System.IO.File.Exists(stringOfDB) Then
 

@@ -17,7 +17,7 @@ Partial Module basMissionBuilder
         Dim strResult As String = ""
         Dim i As Integer
         Try
-            modDB.openDBRecordset(item, rs, "SELECT * FROM Object_Specifications WHERE Object_Type = ?;", New Object() {strObjectType & ""})
+            modDB.openDBRecordset(item, rs, "SELECT * FROM Object_Specifications WHERE Object_Type = ?;", New Object() {strObjectType})
             If Not rs.EOF Then
                 For i = 0 To astrFields.GetUpperBound(0)
                     If i > 0 Then strResult = strResult & "|"
@@ -31,9 +31,6 @@ Partial Module basMissionBuilder
         Return strResult
     End Function
 
-    ''' <summary>
-    ''' Object_Specifications.Object_Class of an object type, or "" for an unknown type.
-    ''' </summary>
     Public Function getObjectClass(ByVal item As Integer, ByVal strObjectType As String) As String
         Return strSpecificationFields(item, strObjectType, "Object_Class")
     End Function
@@ -50,16 +47,10 @@ Partial Module basMissionBuilder
         End If
     End Function
 
-    ''' <summary>
-    ''' "Mobile|Number_Name|Object_Class" of a combined unit member's object type.
-    ''' </summary>
     Public Function strMobileData(ByVal item As Integer, ByVal strMember As String) As String
         Return strSpecificationFields(item, strMember, "Mobile|Number_Name|Object_Class")
     End Function
 
-    ''' <summary>
-    ''' "Stationary|Inactive|Object_Class" of a combined unit member's object type.
-    ''' </summary>
     Public Function strStationaryData(ByVal item As Integer, ByVal strMember As String) As String
         Return strSpecificationFields(item, strMember, "Stationary|Inactive|Object_Class")
     End Function
@@ -71,7 +62,7 @@ Partial Module basMissionBuilder
         Dim rs As New ADODB.Recordset
         Dim intCost As Integer = 0
         Try
-            modDB.openDBRecordset(item, rs, "SELECT Purchase_Cost FROM Object_Costs WHERE Object_Type = ?;", New Object() {strObjectType & ""})
+            modDB.openDBRecordset(item, rs, "SELECT Purchase_Cost FROM Object_Costs WHERE Object_Type = ?;", New Object() {strObjectType})
             If Not rs.EOF Then intCost = CInt(rs.Fields("Purchase_Cost").Value)
             rs.Close()
         Catch ex As Exception
@@ -103,7 +94,7 @@ Partial Module basMissionBuilder
         Dim rs As New ADODB.Recordset
         Dim blnValid As Boolean = False
         Try
-            modDB.openDBRecordset(item, rs, "SELECT Supply_Point FROM Resupply_Points WHERE Map = ? AND Supply_Point = ?;", New Object() {strMap & "", strSupplyPoint & ""})
+            modDB.openDBRecordset(item, rs, "SELECT Supply_Point FROM Resupply_Points WHERE Map = ? AND Supply_Point = ?;", New Object() {strMap, strSupplyPoint})
             blnValid = Not rs.EOF
             rs.Close()
         Catch ex As Exception
@@ -112,26 +103,16 @@ Partial Module basMissionBuilder
         Return blnValid
     End Function
 
-    ''' <summary>
-    ''' Normal airbase types (intNormalBaseThreshold up to intTemporaryBaseThreshold) have concrete
-    ''' runways; temporary fields, seaplane bases and the -99 of control points do not.
-    ''' </summary>
     Public Function isConcreteRunway(ByVal intAirbaseType As Integer) As Boolean
         Return intAirbaseType >= intNormalBaseThreshold And intAirbaseType < intTemporaryBaseThreshold
     End Function
 
-    ''' <summary>
-    ''' The campaign sector of a map. Sector_Weather rows are read under the map name itself
-    ''' (subGetLastMissionMeteorology), so the sector is the map name.
-    ''' </summary>
+    ' Sector_Weather rows are read under the map name itself.
     Public Function Sector(ByVal strMap As String) As String
         Return strMap
     End Function
 
-    ''' <summary>
-    ''' Air starts and overflights are placed at the default spawn altitude, the only base altitude
-    ''' the campaign data holds.
-    ''' </summary>
+    ' No table holds a base's altitude.
     Public Function dblBaseAltitude(ByVal item As Integer, ByVal strAirbase As String) As Double
         Return dblDefaultSpawnAltitude
     End Function
@@ -147,7 +128,7 @@ Partial Module basMissionBuilder
         Dim rs As New ADODB.Recordset
         Dim strFreight As String = ""
         Try
-            modDB.openDBRecordset(item, rs, "SELECT Obj_Group_Name FROM ObjMissionData WHERE Mission_Name = ? AND Transporting_Group = ? AND Quantity > 0;", New Object() {strLastMissionName, strTransportGroup & ""})
+            modDB.openDBRecordset(item, rs, "SELECT Obj_Group_Name FROM ObjMissionData WHERE Mission_Name = ? AND Transporting_Group = ? AND Quantity > 0;", New Object() {strLastMissionName, strTransportGroup})
             Do Until rs.EOF
                 strFreight = strFreight & rs.Fields("Obj_Group_Name").Value & "|"
                 rs.MoveNext()
@@ -168,7 +149,7 @@ Partial Module basMissionBuilder
         Dim strRank As String = ""
         Try
             strTaskForce = ""
-            modDB.openDBRecordset(item, rs, "SELECT Task_Force_Name, Task_Force_Rank FROM Task_Forces WHERE Unit_Group_Name = ? AND Mission_Sequence = ? AND Map = ?;", New Object() {strGroup & "", strSequence & "", strThisMissionMap})
+            modDB.openDBRecordset(item, rs, "SELECT Task_Force_Name, Task_Force_Rank FROM Task_Forces WHERE Unit_Group_Name = ? AND Mission_Sequence = ? AND Map = ?;", New Object() {strGroup, strSequence, strThisMissionMap})
             If Not rs.EOF Then
                 strTaskForce = rs.Fields("Task_Force_Name").Value & ""
                 strRank = rs.Fields("Task_Force_Rank").Value & ""
@@ -223,7 +204,7 @@ Partial Module basMissionBuilder
         Dim rs As New ADODB.Recordset
         Dim blnCarrier As Boolean = False
         Try
-            modDB.openDBRecordset(item, rs, "SELECT Obj_Group_Name FROM ObjMissionData, Object_Specifications WHERE ObjMissionData.Mission_Name = ? AND ObjMissionData.Obj_Group_Name = ? AND ObjMissionData.Obj_Type = Object_Specifications.Object_Type AND Object_Specifications.Object_Class LIKE 'SAC%';", New Object() {strMissionName & "", strGroup & ""})
+            modDB.openDBRecordset(item, rs, "SELECT Obj_Group_Name FROM ObjMissionData, Object_Specifications WHERE ObjMissionData.Mission_Name = ? AND ObjMissionData.Obj_Group_Name = ? AND ObjMissionData.Obj_Type = Object_Specifications.Object_Type AND Object_Specifications.Object_Class LIKE 'SAC%';", New Object() {strMissionName, strGroup})
             blnCarrier = Not rs.EOF
             rs.Close()
         Catch ex As Exception
@@ -246,20 +227,20 @@ Partial Module basMissionBuilder
         Dim i As Integer
         Try
             modDB.openDBRecordset(item, rs, "SELECT * FROM ObjMissionData, Object_Specifications WHERE ObjMissionData.Mission_Name = ? AND ObjMissionData.Obj_Type = Object_Specifications.Object_Type AND ObjMissionData.Transporting_Group = ? AND ObjMissionData.Quantity > 0 AND Object_Specifications.Object_Class <> 'SAC' AND Object_Specifications.Object_Class <> 'SACE';", _
-                New Object() {strMissionName & "", strTransporter & ""})
+                New Object() {strMissionName, strTransporter})
             Do Until rs.EOF
                 strGroup = rs.Fields("Obj_Group_Name").Value & ""
                 intQuantity = CInt(rs.Fields("Quantity").Value)
                 intRemaining = CInt(Math.Floor(intQuantity * (1 - Math.Min(1, Math.Max(0, dblFraction))) + 0.000001))
                 For i = intRemaining To intQuantity - 1
                     modDB.ExecuteDBCommand(item, "INSERT INTO ActionData (Obj1, Obj1Group, Event, Obj2, Obj2Group, Mission, X_Axis, Y_Axis, EventTime) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?)", _
-                        New Object() {strGroup & i, strGroup, strEvent & "", strAttacker & "", strAttacker & "", strMissionName & "", CInt(dblX), CInt(dblY), strEventTime & ""})
+                        New Object() {strGroup & i, strGroup, strEvent, strAttacker, strAttacker, strMissionName, CInt(dblX), CInt(dblY), strEventTime})
                 Next
                 If intRemaining = 0 Then
                     modDB.ExecuteDBCommand(item, "UPDATE ObjMissionData SET Quantity = 0, Fuel = 0, Fuel_Freight = 0, Start_X_Axis = ?, Start_Y_Axis = ?, Transporting_Group = 'Independent' WHERE Mission_Name = ? AND Obj_Group_Name = ?;", _
-                        New Object() {dblX, dblY, strMissionName & "", strGroup})
+                        New Object() {dblX, dblY, strMissionName, strGroup})
                 ElseIf intRemaining < intQuantity Then
-                    modDB.ExecuteDBCommand(item, "UPDATE ObjMissionData SET Quantity = ? WHERE Mission_Name = ? AND Obj_Group_Name = ?;", New Object() {intRemaining, strMissionName & "", strGroup})
+                    modDB.ExecuteDBCommand(item, "UPDATE ObjMissionData SET Quantity = ? WHERE Mission_Name = ? AND Obj_Group_Name = ?;", New Object() {intRemaining, strMissionName, strGroup})
                 End If
                 rs.MoveNext()
             Loop
@@ -276,7 +257,7 @@ Partial Module basMissionBuilder
     Public Sub subUnloadFreight(ByVal item As Integer, ByVal strTransporter As String, ByVal strMissionName As String, ByVal dblX As Double, ByVal dblY As Double, ByVal dblFraction As Double)
         Try
             modDB.ExecuteDBCommand(item, "UPDATE ObjMissionData SET Transporting_Group = 'Disembark', Start_X_Axis = ?, Start_Y_Axis = ? WHERE Mission_Name = ? AND Transporting_Group = ? AND Quantity > 0;", _
-                New Object() {dblX, dblY, strMissionName & "", strTransporter & ""})
+                New Object() {dblX, dblY, strMissionName, strTransporter})
         Catch ex As Exception
             basMess.MessageBox("basMissionBuilder.subUnloadFreight: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try
@@ -495,16 +476,10 @@ Partial Module basMissionBuilder
         Return Format(CS_Naval_Rate_Of_Fire * 0.1, "0.0")
     End Function
 
-    ''' <summary>
-    ''' The speed field of a ship route segment start (distance per second).
-    ''' </summary>
     Public Function strShipSpeed(ByVal dblSpeed As Double) As String
         Return Format(dblSpeed, "0.0####")
     End Function
 
-    ''' <summary>
-    ''' The share of its speed a damaged ship keeps: 1 - damage, never below 0.
-    ''' </summary>
     Public Function dblShipSpeedFactor(ByVal dblDamage As Double) As Double
         Return Math.Max(0, 1 - dblDamage)
     End Function
@@ -588,7 +563,6 @@ Partial Module basMissionBuilder
     ''' A field value as text, "" for a null.
     ''' </summary>
     Private Function strDBValue(ByVal varValue As Object) As String
-        If IsDBNull(varValue) Then Return ""
         Return varValue & ""
     End Function
 

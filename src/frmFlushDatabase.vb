@@ -46,7 +46,6 @@ Public Class frmFlushDatabase
         Me.StartPosition = FormStartPosition.CenterParent
         Me.Text = "Flush Database"
         Me.Name = "frmFlushDatabase"
-        Me.Tag = basMain.CMD_FALSE
     End Sub
 
     ''' <summary>

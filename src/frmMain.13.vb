@@ -8,9 +8,6 @@ Option Explicit On
 Partial Public Class frmMain
 	Inherits System.Windows.Forms.Form
 
-	''' <summary>
-	''' Check box state as stored in the CS_ campaign settings: unchecked 0, checked 1.
-	''' </summary>
 	Public Enum toggled
 		toggledDown = 0
 		toggledUp = 1

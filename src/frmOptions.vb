@@ -33,7 +33,7 @@ Public Class frmOptions
         ' tag of the form in used by the showdialog functio in basMain.vb
         Me.Tag = "CMD_OK"
         ' A dialog result ends ShowDialog and keeps the form alive, so the caller can still read
-        ' Tag. Under Mono only a result re-enables the windows the dialog disabled (Hide did not).
+        ' Tag. It also enables again the windows that the dialog disabled.
         Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 

@@ -104,10 +104,10 @@ Module modComplexGround
                         For Each strLine In System.IO.File.ReadAllLines(strFile)
                             strLine = Trim(strLine)
                             If Left(strLine, 1) = "[" Then
-                                blnRoad = strLine.EndsWith("_Chief_Road]")
+                                blnRoad = (Right(strLine, 12) = "_Chief_Road]")
                                 intLast = -1
                             ElseIf blnRoad And strLine <> "" Then
-                                strField = strLine.Split(New Char() {" "c, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
+                                strField = Split(Replace(Replace(strLine, vbTab, " "), "  ", " "), " ")
                                 dblZ = Val(strField(2))
                                 If dblZ >= 0 Then dblZ = 20
                                 intNode = intAddNode(Val(strField(0)), Val(strField(1)), dblZ)
@@ -547,7 +547,7 @@ Module modComplexGround
             strLine = Trim(Replace(strLine, vbCr, ""))
             If strLine <> "" Then
                 ReDim Preserve astrRows(astrRows.Length)
-                astrRows(UBound(astrRows)) = strLine.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+                astrRows(UBound(astrRows)) = Split(Replace(strLine, "  ", " "), " ")
             End If
         Next
         Return astrRows

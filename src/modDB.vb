@@ -309,7 +309,7 @@ Module modDB
 
     ''' <summary>
     ''' A Command on the profile's connection with one input parameter for each value: text, a
-    ''' date, a whole number, the bytes of a file or any other number.
+    ''' whole number, the bytes of a file or any other number.
     ''' </summary>
     Private Function cmdDBCommand(ByVal item As Integer, ByVal strSQL As String, ByVal avarValues() As Object) As ADODB.Command
         Dim cmd As New ADODB.Command
@@ -329,8 +329,6 @@ Module modDB
                 Case VariantType.String
                     intType = DataTypeEnum.adVarWChar
                     intSize = Math.Max(1, Len(avarValues(i)))
-                Case VariantType.Date
-                    intType = DataTypeEnum.adDate
                 Case VariantType.Integer, VariantType.Short, VariantType.Byte
                     intType = DataTypeEnum.adInteger
                 Case VariantType.Array Or VariantType.Byte

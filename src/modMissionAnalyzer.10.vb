@@ -291,6 +291,9 @@ Partial Module modMissionAnalyzer
                 strType = oCombinedUnit.Type
                 strNation = oCombinedUnit.Nation
                 strMember = CStr(lngMember)
+                ' Its own slot is marked lost, so the next build places only the survivors.
+                subSetCUMember(oCombinedUnit, lngMember, COMBINED_MEMBER_DESTROYED)
+                hashCombinedUnit(strGroup) = oCombinedUnit
             Else
                 'need to get: group name, combined type, member #, and nationality
                 'get group name

@@ -80,13 +80,12 @@ Partial Module modMissionAnalyzer
     ''' Drops control characters (NUL and the like) that a log can carry in names and values.
     ''' </summary>
     Private Function strPack(ByVal strText As String) As String
-        Dim sbText As New System.Text.StringBuilder
         Dim chrText As Char
 
+        strPack = ""
         For Each chrText In strText & ""
-            If AscW(chrText) >= 32 Then sbText.Append(chrText)
+            If AscW(chrText) >= 32 Then strPack = strPack & chrText
         Next
-        strPack = sbText.ToString()
     End Function
 
     Private Sub setAICrewDefault(ByRef udtCrew As AICrewDisposition)

@@ -275,13 +275,13 @@ Partial Module modMissionAnalyzer
             strAlliedPlatoons = ""                          ' Older format Tank units
             strAxisPlatoons = ""                            ' Older format Tank units
             strRollingStopTrains = ""
-            hashUnit.Clear()                                ' A failed run leaves its units behind
-            hashShipEvents.Clear()                          ' The last run's ship hits would be applied again
-            hashShipSpeedProfile.Clear()                    ' Profiles are made only for ships not yet listed
-            hashAICrewDisposition.Clear()                   ' The last run's AI crews would be stored again
-            MISYEAR = 999999                                ' A template without [SEASON] asks for its date again
-            intControlPoints = 0                            ' A template's control points are named from CP1
-            intMissionDuration = 0                          ' Set again by the log's BEGIN/END pair
+            hashUnit.Clear()                                ' Each run holds only its own units
+            hashShipEvents.Clear()                          ' Each run applies only its own log's ship hits
+            hashShipSpeedProfile.Clear()                    ' Each run profiles its own ships
+            hashAICrewDisposition.Clear()                   ' Each run stores only its own AI crews
+            MISYEAR = 999999                                ' No date until [SEASON] or the user gives one
+            intControlPoints = 0                            ' Each run names its control points from CP1
+            intMissionDuration = 0                          ' Set by the log's BEGIN/END pair
             BeginTime = ""
             EndTime = ""
 
@@ -358,7 +358,7 @@ Partial Module modMissionAnalyzer
                 CloseMissionFile()
 
                 User(item).strLoadedSector = strThisMap
-                subUploadFile(item, User(item).txtLogFileLocation, strThisMap, strLastMissionSequenceNumber)
+                subUploadFile(item, User(item).txtLogFileLocation, strThisMap, strLastMissionSequenceNumber, strMissionLabel)
                 User(item).IsCampaignInitialized = True
 
                 basMess.StatusLabelTxt("Mission analysis complete (" + tsElapsed.TotalSeconds.ToString("#####.0") + " sec).", True)                      ' Let user know what is happening

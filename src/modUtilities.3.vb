@@ -44,7 +44,11 @@ Partial Module modUtilities
         Dim strPair As String
         Try
             For Each fi As Reflection.FieldInfo In GetType(modCS).GetFields()
-                Call subSetCampaignSetting(fi, IIf(fi.FieldType Is GetType(String), "", 0))
+                If fi.FieldType Is GetType(String) Then
+                    Call subSetCampaignSetting(fi, "")
+                Else
+                    Call subSetCampaignSetting(fi, 0)
+                End If
             Next
             For Each strPair In Split(CS_FACTORY_DEFAULTS, ";")
                 Call subSetCampaignSetting(GetType(modCS).GetField("CS_" & Split(strPair, "=")(0)), Split(strPair, "=")(1))

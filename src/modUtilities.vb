@@ -81,17 +81,10 @@ Partial Module modUtilities
         End Try
     End Function
 
-    ''' <summary>
-    ''' The larger of two numbers. Callers mix Integer, Double and field values; Integer results
-    ''' are taken back by assignment.
-    ''' </summary>
     Public Function Max(ByVal dblA As Double, ByVal dblB As Double) As Double
         Return Math.Max(dblA, dblB)
     End Function
 
-    ''' <summary>
-    ''' The smaller of two numbers, as Max.
-    ''' </summary>
     Public Function Min(ByVal dblA As Double, ByVal dblB As Double) As Double
         Return Math.Min(dblA, dblB)
     End Function
@@ -137,17 +130,17 @@ Partial Module modUtilities
     ''' is written as a \uXXXX escape, e.g. "é" gives "\u00e9". A null field gives "".
     ''' </summary>
     Public Function toASCIIString(ByVal varText As Object) As String
-        Dim sb As New System.Text.StringBuilder
+        Dim strASCII As String = ""
         Try
             If varText Is Nothing OrElse IsDBNull(varText) Then Return ""
             For Each c As Char In CStr(varText)
                 If AscW(c) > 127 Then
-                    sb.Append("\u" & AscW(c).ToString("x4"))
+                    strASCII = strASCII & "\u" & AscW(c).ToString("x4")
                 Else
-                    sb.Append(c)
+                    strASCII = strASCII & c
                 End If
             Next
-            toASCIIString = sb.ToString()
+            toASCIIString = strASCII
         Catch ex As Exception
             basMess.MessageBox("modUtilities.toASCIIString: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try
@@ -157,9 +150,6 @@ Partial Module modUtilities
 
 #Region "Geometry"
 
-    ''' <summary>
-    ''' Straight-line distance in map metres between (X1, Y1) and (X2, Y2).
-    ''' </summary>
     Public Function dblGetDistance(ByVal dblX1 As Double, ByVal dblY1 As Double, ByVal dblX2 As Double, ByVal dblY2 As Double) As Double
         Return Math.Sqrt((dblX2 - dblX1) ^ 2 + (dblY2 - dblY1) ^ 2)
     End Function
@@ -455,7 +445,11 @@ Partial Module modUtilities
     Public Function getUnitDetails(ByVal strGroup As String, ByVal strDetail As String) As String
         Dim udtUnit As SE_Unit
         Try
-            getUnitDetails = IIf(strDetail = "Skill", "0", "")
+            If strDetail = "Skill" Then
+                getUnitDetails = "0"
+            Else
+                getUnitDetails = ""
+            End If
             If Not hashUnit.ContainsKey(strGroup) Then Exit Function
             udtUnit = hashUnit(strGroup)
             Select Case strDetail
@@ -565,22 +559,21 @@ Partial Module modUtilities
     End Sub
 
     ''' <summary>
-    ''' With "upload files" on and a MySQL database, stores the file in table SE_File_Buffer (one
-    ''' row per file name) and, when the server archive folder is defined, writes it there with a
+    ''' With "upload files" on and a MySQL database, stores the file in table SE_File_Buffer under
+    ''' strFile, or its own name (one row per name and sequence number) and, when the server archive folder is defined, writes it there with a
     ''' MySQL FILE operation. The folder may hold the tokens $HOST, $THEATRE, $SECTOR, $SEDB,
     ''' $SEDBLOGIN and $SEVERSION, taken without spaces. A missing file is skipped.
     ''' </summary>
-    Public Sub subUploadFile(ByVal item As Integer, ByVal strPath As String, ByVal strMap As String, ByVal strSequence As String)
+    Public Sub subUploadFile(ByVal item As Integer, ByVal strPath As String, ByVal strMap As String, ByVal strSequence As String, Optional ByVal strFile As String = "")
         Dim bytFile() As Byte
-        Dim strFile As String
         Dim strFolder As String
         Try
             If CS_Upload_Files <> 1 Or User(item).DatabaseProvider <> DB_SQL_PROVIDER Then Exit Sub
             If Not IO.File.Exists(strPath) Then Exit Sub
 
-            strFile = IO.Path.GetFileName(strPath)
+            If Len(strFile) = 0 Then strFile = IO.Path.GetFileName(strPath)
             bytFile = IO.File.ReadAllBytes(strPath)
-            modDB.ExecuteDBCommand(item, "DELETE FROM SE_File_Buffer WHERE Filename = ?", New Object() {strFile})
+            modDB.ExecuteDBCommand(item, "DELETE FROM SE_File_Buffer WHERE Filename = ? AND Sequence_Number = ?", New Object() {strFile, strSequence})
             modDB.ExecuteDBCommand(item, "INSERT INTO SE_File_Buffer (Filename, Map, Sequence_Number, File_Data) VALUES (?, ?, ?, ?)", _
                 New Object() {strFile, strMap, strSequence, bytFile})
 
@@ -594,9 +587,10 @@ Partial Module modUtilities
             strFolder = Replace(strFolder, "$SEDB", Replace(User(item).txtMySQLDatabase, " ", ""))
             strFolder = Replace(strFolder, "$SEVERSION", Replace(StrSEVersion, " ", ""))
             If Right(strFolder, 1) <> "/" Then strFolder = strFolder & "/"
-            ' The server takes no parameter for the file it writes.
-            modDB.ExecuteDBCommand(item, "SELECT File_Data FROM SE_File_Buffer WHERE Filename = ? INTO DUMPFILE '" & _
-                modDB.strSQLquote(strFolder & strFile) & "'", New Object() {strFile})
+            ' The server takes no parameter for the file it writes, and reads a backslash in the
+            ' path as an escape.
+            modDB.ExecuteDBCommand(item, "SELECT File_Data FROM SE_File_Buffer WHERE Filename = ? AND Sequence_Number = ? INTO DUMPFILE '" & _
+                Replace(modDB.strSQLquote(strFolder & strFile), "\", "\\") & "'", New Object() {strFile, strSequence})
         Catch ex As Exception
             basMess.MessageBox("modUtilities.subUploadFile: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try
@@ -606,17 +600,11 @@ Partial Module modUtilities
 
 #Region "Cursor"
 
-    ''' <summary>
-    ''' Shows the wait cursor on every window of the program until CursorDefault.
-    ''' </summary>
     Public Sub CursorHourGlass()
         Application.UseWaitCursor = True
         Cursor.Current = Cursors.WaitCursor
     End Sub
 
-    ''' <summary>
-    ''' Shows the normal cursor again.
-    ''' </summary>
     Public Sub CursorDefault()
         Application.UseWaitCursor = False
         Cursor.Current = Cursors.Default

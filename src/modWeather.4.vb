@@ -425,9 +425,9 @@ Partial Public Module modWeather
                 'full 24 hours*************************
                 For x = 0 To 23
                     ' The window covers slots y to y + 23, which reaches slot 46 at y = 23. Slots
-                    ' are filled through slot 47 at least. When fewer than 23 rows were read,
-                    ' the highest slots still hold the Integer default of 0, and that 0 enters the
-                    ' sums and extremes.
+                    ' are filled through intLastRecord + 24, or through slot 47 when 48 rows were
+                    ' read. When fewer than 23 rows were read, the highest slots still hold the
+                    ' Integer default of 0, and that 0 enters the sums and extremes.
                     dblAxisVisAverage24 = (dblAxisVisAverage24 + AxisVis(y + x))
                     If AxisVis(y + x) < intAxisVisMin24 Then
                         intAxisVisMin24 = AxisVis(y + x)

@@ -130,7 +130,7 @@ Partial Public Module modWeather
             subLoadClimate(item, strSector)
             dtStart = DateAdd(DateInterval.Hour, dblHour, dtDate.Date)
             If Not User(item).IsCampaignInitialized OrElse Not isExtendWeather(item, strSector, dtStart) Then
-                ' Rows left from an earlier run at or after the start would be written twice.
+                ' The weather is made anew from the start hour on.
                 ExecuteDBCommand(item, "DELETE " & strSQLglob(item) & " FROM Sector_Weather WHERE Campaign_Sector = ? AND Sequence_Number >= ?;", New Object() {strSector, DT2SN(dtStart)})
                 subInitializeWeather(item, strSector, dtStart, MISCLOUDTYPE, CStr(MISCLOUDHEIGHT), CInt(MISWINDSPEED), CStr(MISWINDDIRECTION), MISWINDGUST, MISWINDTURBULENCE)
             End If

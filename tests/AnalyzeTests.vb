@@ -61,10 +61,10 @@ Public Class AnalyzeTests
             Assert.Equal(11, Rows("Waypoints WHERE Mission_Name = '" & Mission & ".mis'"))
             Assert.Equal("0.15", CStr(Scalar("SELECT Total_Damage FROM Ship_Damage_Status WHERE Mission_Name = '" & Mission & ".mis'")))
             Assert.Equal("eventlog_SE-TestTheatre-194206151300.lst", Scalar("SELECT Filename FROM Sector_Status WHERE Campaign_Status = 'Analyzed'"))
-            ' subPurge: no overwrite, so the log gets the theatre and sequence in its name; it was uploaded first.
+            ' subPurge: no overwrite, so the log gets the theatre and sequence in its name; it was uploaded first, under that name.
             Dim moved As String = IO.Path.Combine(IO.Path.GetDirectoryName(log), "eventlog_SE-TestTheatre-194206151300.lst")
             Assert.False(IO.File.Exists(log))
-            Assert.Equal(New IO.FileInfo(moved).Length, CLng(Scalar("SELECT LENGTH(File_Data) FROM SE_File_Buffer WHERE Filename = 'eventlog.lst'")))
+            Assert.Equal(New IO.FileInfo(moved).Length, CLng(Scalar("SELECT LENGTH(File_Data) FROM SE_File_Buffer WHERE Filename = 'eventlog_SE-TestTheatre-194206151300.lst'")))
 
             ' The next build starts from these rows: two BT-7 where the first mission's route ended.
             Messages.Clear()
@@ -80,8 +80,9 @@ Public Class AnalyzeTests
 
     ''' <summary>
     ''' Issue "Trains and vehicle columns": a truck column parked in the template is stored at the
-    ''' import and built as three statics; the log destroys its second one; after a restart the next
-    ''' build finds its row one weaker, the loss against that member's slot, and places two statics.
+    ''' import and built as three statics; the log destroys its first one, the GAZ_AA; after a restart
+    ''' the next build finds its row one weaker, the loss against that member's slot, and places the
+    ''' two ZIS5 only.
     ''' </summary>
     <Fact>
     Public Sub ColumnLossIsCarriedToTheNextMission()
@@ -91,19 +92,20 @@ Public Class AnalyzeTests
         IO.File.Copy(RepoPath("tests/data/template/TestCampaign.properties"), IO.Path.ChangeExtension(template, "properties"), True)
         Dim main As frmMain = Built(template:=template)
         Dim column As String = CStr(Scalar("SELECT Unit_Group FROM Combined_Unit_Status WHERE Mission = 'TestCampaign.mis' AND Object_Type = 'TruckColumn' AND Current_Strength = 3"))
-        Dim statics As Func(Of String, Integer) = Function(m) Text.RegularExpressions.Regex.Matches(IO.File.ReadAllText(IO.Path.Combine(User(0).txtMissionFolder, m & ".mis")), "Stationary\$(GAZ_AA|ZIS5)(_Broken)? 1 ").Count
+        Dim statics As Func(Of String, String, Integer) = Function(m, t) Text.RegularExpressions.Regex.Matches(IO.File.ReadAllText(IO.Path.Combine(User(0).txtMissionFolder, m & ".mis")), "Stationary\$" & t & "(_Broken)? 1 ").Count
         Try
-            Assert.Equal(3, statics(Mission))
-            Dim second As String = CStr(Scalar("SELECT InGame_Name FROM Unit_Name_Mapping WHERE Mission = '" & Mission & ".mis' AND Unit_Name = '" & column & "' ORDER BY LENGTH(InGame_Name), InGame_Name LIMIT 1 OFFSET 1"))
-            WriteLog(Mission, "13:11:00 " & second & " destroyed by g01000 at 26000.0 26000.0" & vbLf)
+            Assert.Equal(3, statics(Mission, "(GAZ_AA|ZIS5)"))
+            Dim first As String = CStr(Scalar("SELECT InGame_Name FROM Unit_Name_Mapping WHERE Mission = '" & Mission & ".mis' AND Unit_Name = '" & column & "' ORDER BY LENGTH(InGame_Name), InGame_Name LIMIT 1"))
+            WriteLog(Mission, "13:11:00 " & first & " destroyed by g01000 at 26000.0 26000.0" & vbLf)
             Ui(Sub() main.cmdAnalyzeLastMission.PerformClick())
             Assert.Single(Messages)
             QuitProgram()
             main = StartProgram()
             Ui(Sub() main.cmdBuildMission.PerformClick())
             Assert.Equal("3 2", CStr(Scalar("SELECT CONCAT(Max_Strength, ' ', Current_Strength) FROM Combined_Unit_Status WHERE Mission = '" & Mission & ".mis' AND Unit_Group = '" & column & "'")))
-            Assert.Equal("2", CStr(Scalar("SELECT Member FROM Combined_Unit_Losses WHERE Mission = '" & Mission & ".mis' AND Unit_Group = '" & column & "'")))
-            Assert.Equal(2, statics("SE-TestTheatre-194206151400"))
+            Assert.Equal("1", CStr(Scalar("SELECT Member FROM Combined_Unit_Losses WHERE Mission = '" & Mission & ".mis' AND Unit_Group = '" & column & "'")))
+            Assert.Equal(2, statics("SE-TestTheatre-194206151400", "ZIS5"))
+            Assert.Equal(0, statics("SE-TestTheatre-194206151400", "GAZ_AA"))
         Finally
             QuitProgram()
         End Try

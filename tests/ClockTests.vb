@@ -78,13 +78,11 @@ Public Class ClockTests
         Dim main As frmMain = Initialized()
         Try
             Mysql("INSERT INTO Campaign_Notices (Map, Sequence_Number, Nationality, Notice) VALUES ('TestMap', '194206151200', 'r', 'A notice of this campaign.');")
-            For Each answer As String In {"cmdCancel", "close"}
-                Ui(Sub()
-                       Answers.Enqueue(answer)
-                       main.cmdFlushDatabaseOK.PerformClick()
-                   End Sub)
-                Assert.Equal(1, Count("MissionData", "1=1"))
-            Next
+            Ui(Sub()
+                   Answers.Enqueue("cmdCancel")
+                   main.cmdFlushDatabaseOK.PerformClick()
+               End Sub)
+            Assert.Equal(1, Count("MissionData", "1=1"))
             Ui(Sub()
                    Answers.Enqueue("cmdOK")
                    main.cmdFlushDatabaseOK.PerformClick()

@@ -7,7 +7,7 @@ Public Class StartTests
         Dim main As frmMain = StartProgram()
         Try
             Ui(Sub()
-                   Assert.Equal("SEOW DCS - Version " & StrSEVersion, main.Text)
+                   Assert.Equal(LIB_TITLE_APPLICATION & " - " & StrDCSVersion, main.Text)
                    Assert.Equal(1, main.TreeView.Nodes.Count)
                    Assert.Equal("DB01", main.TreeView.Nodes(0).Text)
                    ' state icon 1: the profile's connection test passed on the local database

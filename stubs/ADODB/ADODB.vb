@@ -12,8 +12,6 @@ End Enum
 
 Public Enum CursorTypeEnum
     adOpenForwardOnly = 0
-    adOpenKeyset = 1
-    adOpenDynamic = 2
     adOpenStatic = 3
 End Enum
 
@@ -24,7 +22,6 @@ End Enum
 Public Enum DataTypeEnum
     adInteger = 3
     adDouble = 5
-    adDate = 7
     adVarWChar = 202
     adLongVarBinary = 205
 End Enum
@@ -48,8 +45,7 @@ Public Class Connection
         End Get
     End Property
 
-    Public Sub Open(Optional ByVal strConnection As String = Nothing)
-        If strConnection IsNot Nothing Then ConnectionString = strConnection
+    Public Sub Open()
         Dim strOdbc As String = ConnectionString
         IsJet = ConnectionString.IndexOf("Microsoft.Jet.OLEDB", StringComparison.OrdinalIgnoreCase) >= 0
         If IsJet Then
@@ -64,7 +60,6 @@ Public Class Connection
     End Sub
 
     Public Sub Close()
-        If Transaction IsNot Nothing Then Transaction.Commit() : Transaction = Nothing
         If Odbc IsNot Nothing Then Odbc.Close()
         Odbc = Nothing
     End Sub
@@ -184,8 +179,7 @@ Public Class Recordset
         End Get
     End Property
 
-    Public Sub Open(Optional ByVal Source As Object = Nothing, Optional ByVal Connection As Object = Nothing)
-        If Connection IsNot Nothing Then ActiveConnection = Connection
+    Public Sub Open(Optional ByVal Source As Object = Nothing)
         If State = 1 Then Throw New InvalidOperationException("Operation is not allowed when the object is open.")
         Dim newTable As New DataTable()
         Dim odbcCmd As OdbcCommand

@@ -560,9 +560,10 @@ Partial Module modUtilities
 
     ''' <summary>
     ''' With "upload files" on and a MySQL database, stores the file in table SE_File_Buffer under
-    ''' strFile, or its own name (one row per name and sequence number) and, when the server archive folder is defined, writes it there with a
-    ''' MySQL FILE operation. The folder may hold the tokens $HOST, $THEATRE, $SECTOR, $SEDB,
-    ''' $SEDBLOGIN and $SEVERSION, taken without spaces. A missing file is skipped.
+    ''' strFile, or its own name (one row per name and sequence number), and, when the server
+    ''' archive folder is defined, writes it there with a MySQL FILE operation. The folder may hold
+    ''' the tokens $HOST, $THEATRE, $SECTOR, $SEDB, $SEDBLOGIN and $SEVERSION, taken without spaces.
+    ''' A missing file is skipped.
     ''' </summary>
     Public Sub subUploadFile(ByVal item As Integer, ByVal strPath As String, ByVal strMap As String, ByVal strSequence As String, Optional ByVal strFile As String = "")
         Dim bytFile() As Byte

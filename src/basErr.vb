@@ -366,8 +366,9 @@ Module basErr
             'Ref 3.1B&Up Open the database for use in mission file analysis.
             If OpenDBConnection(item) = False Then
 
-                ' If the connection cannot be opened, the function returns False without adding
+                ' If the connection cannot be opened, the function returns False and adds
                 ' N_NoCampaign.
+                If addingError Then NError += basErr.N_NoCampaign
                 Return False
 
             End If
@@ -420,9 +421,9 @@ Module basErr
     'Ref 3.2.01 Take care of Il2 path without backslash at end, some finite string (need to update if FB has error in register path with msi or other installer Ref 3.2.01.2 (2009/09/22)
     Public Function SearchIL2InstallFolder() As Boolean
 
-        Dim regFBKey As Microsoft.Win32.RegistryKey 'Type registry object.
-        Dim regUbiSoftKey As Microsoft.Win32.RegistryKey 'Type registry object.
-        Dim regSoftKey As Microsoft.Win32.RegistryKey 'Type registry object.
+        Dim regFBKey As Microsoft.Win32.RegistryKey = Nothing 'Type registry object.
+        Dim regUbiSoftKey As Microsoft.Win32.RegistryKey = Nothing 'Type registry object.
+        Dim regSoftKey As Microsoft.Win32.RegistryKey = Nothing 'Type registry object.
 
         Dim success As Boolean = False
 
@@ -450,6 +451,12 @@ Module basErr
             ' With no registry entry the function returns False. A message is shown only when no
             ' log file location has been set yet.
             Return success
+
+        Finally
+
+            If regFBKey IsNot Nothing Then regFBKey.Close()
+            If regUbiSoftKey IsNot Nothing Then regUbiSoftKey.Close()
+            If regSoftKey IsNot Nothing Then regSoftKey.Close()
 
         End Try
 
@@ -508,11 +515,11 @@ Module basErr
 
         If Len(GetFolderInString(User(item).txtLogFileLocation)) Then
 
-            rv = False
+            rv = True
 
         Else
 
-            rv = True
+            rv = False
 
             If addingError Then
 
@@ -521,8 +528,6 @@ Module basErr
             End If
 
         End If
-
-        rv = True
 
         Return rv
 
@@ -554,7 +559,7 @@ Module basErr
         ' which Directory.Exists reports as missing.
         If Not System.IO.Directory.Exists(Replace(User(item).txtMissionFolder, "undefined", "")) Then
 
-            rv = True
+            rv = False
 
             If AddingError Then
 
@@ -564,11 +569,9 @@ Module basErr
 
         Else
 
-            rv = False
+            rv = True
 
         End If
-
-        rv = True
 
         Return rv
 

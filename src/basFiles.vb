@@ -393,6 +393,10 @@ Module basFiles
 
                 End If
 
+                If regFBKey IsNot Nothing Then regFBKey.Close()
+                If regUbiSoftKey IsNot Nothing Then regUbiSoftKey.Close()
+                regSoftKey.Close()
+
             End If
 
         Catch excp As Exception

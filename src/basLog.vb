@@ -58,9 +58,8 @@ Module basLog
     'Ref 3.1B&Up Logfile handling from Command line.   
     Public Function LogFileCreate(ByVal item As Integer) As Boolean
 
-        ' The index is taken from the ProfileCode of the entry at the current CurrentItemForLog (0
-        ' on the first call), not from item. LogFileAddLine uses the same index.
-        CurrentItemForLog = CInt(User(CurrentItemForLog).ProfileCode)
+        ' The index is taken from item. LogFileAddLine uses the same index.
+        CurrentItemForLog = item
 
         If Len(Replace(User(CurrentItemForLog).txtFolderLogFileCommandLine, basMain.TXT_UNDEFINED, "")) = 0 Then
 

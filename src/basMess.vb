@@ -19,6 +19,7 @@ Module basMess
 Public Sub MessageBox(ByVal str As String, ByVal msgtype As Integer)
     'Used to reset the cursor, the next time the cursor is used
     Cursor.Current = Cursor.Current
+    Dim savedCursor As Cursor = Cursor.Current
     Call CursorDefault() 'Shows the default cursor
 
     Dim strTmp As String
@@ -66,15 +67,17 @@ Public Sub MessageBox(ByVal str As String, ByVal msgtype As Integer)
 
     Select Case RunBy
         Case 1
-            'If mouse is a sablier
-            If Cursor.Current = Cursors.WaitCursor Then
+            'If mouse was a sablier before the message
+            If savedCursor = Cursors.WaitCursor Then
                 'Set mouse to sablier
                 Call CursorHourGlass()
             End If
         Case 2
-            ' In mode 2, Information is passed with insert False, so only Exclamation reaches the
-            ' log file. Critical messages are not logged.
+            ' In mode 2, Information is passed with insert False, so only Exclamation and Critical
+            ' reach the log file.
             Select Case msgtype
+                Case MsgBoxStyle.Critical
+                    Call writeInLogFile(str, True)
                 Case MsgBoxStyle.Exclamation
                     Call writeInLogFile(str, True)
                 Case MsgBoxStyle.Information

@@ -385,8 +385,8 @@ Partial Module basMissionBuilder
 
             rsEvents.Close()
 
-            'flush the table before writing
-            strSQL = "DELETE " & strSQLglob(item) & " FROM Urban_Damage;"
+            'flush this sector's rows before writing
+            strSQL = "DELETE " & strSQLglob(item) & " FROM Urban_Damage WHERE Campaign_Sector = '" & strSQLquote(strThisMissionMap) & "';"
             ExecuteDBCommand(item, strSQL, True)
 
             'store urban damage, including new additions
@@ -404,10 +404,10 @@ Partial Module basMissionBuilder
                 With udtThisUrbanTile
                     'if your DB can handle extended inserts then append to string
                     If modCfg.User(item).DatabaseProvider = "mysql" And modCfg.User(item).chkUseExtendedInserts = True Then
-                        strSQL = strSQL & "(" & "'" & strSQLquote(modMissionAnalyzer.strThisMap) & "'" & ", '" & _
+                        strSQL = strSQL & "(" & "'" & strSQLquote(strThisMissionMap) & "'" & ", '" & _
                             .Tile_X & "', '" & .Tile_Y & "', " & .Damage & "),"
                     Else
-                        strSQL = strInsert & "(" & "'" & strSQLquote(modMissionAnalyzer.strThisMap) & "'" & ", '" & _
+                        strSQL = strInsert & "(" & "'" & strSQLquote(strThisMissionMap) & "'" & ", '" & _
                                 .Tile_X & "', '" & .Tile_Y & "', " & .Damage & ");"
 
                         ExecuteDBCommand(item, strSQL, True)

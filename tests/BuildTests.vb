@@ -125,11 +125,13 @@ Public Class BuildTests
     ''' <summary>
     ''' Fog of war on after a hosted mission (40 min): the debrief inside the build finds the BT-7
     ''' platoon destroyed, and the AAA gun it carried (Transporting_Group) is destroyed with it
-    ''' (subAllocateLosses -> subDestroyFreight); neither is in the new mission.
+    ''' (subAllocateLosses -> subDestroyFreight); neither is in the new mission. Another sector's
+    ''' urban damage stays through this sector's debrief.
     ''' </summary>
     <Fact>
     Public Sub FogOfWarBuildDestroysFreightWithItsTransporter()
-        Dim main As frmMain = Prepare("UPDATE Object_Specifications SET Transport_Capacity = 4 WHERE Object_Type = 'BT7';")
+        Dim main As frmMain = Prepare("UPDATE Object_Specifications SET Transport_Capacity = 4 WHERE Object_Type = 'BT7';" &
+                                      "INSERT INTO Urban_Damage (Campaign_Sector, Tile_X, Tile_Y, Damage) VALUES ('OtherMap', 5, 5, 30);")
         Try
             Dim tank As String = CStr(Scalar("SELECT Obj_Group_Name FROM ObjMissionData WHERE Obj_Type = 'BT7'"))
             Dim gun As String = CStr(Scalar("SELECT Obj_Group_Name FROM ObjMissionData WHERE Obj_Type = '61K'"))
@@ -144,6 +146,7 @@ Public Class BuildTests
             Assert.Equal("destroyed by", Scalar("SELECT Event FROM ActionData WHERE Obj1Group = '" & gun & "'"))
             Assert.DoesNotContain("BT7", mis)
             Assert.DoesNotContain("61K", mis)
+            Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM Urban_Damage WHERE Campaign_Sector = 'OtherMap'")))
         Finally
             QuitProgram()
         End Try

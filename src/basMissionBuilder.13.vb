@@ -61,6 +61,7 @@ Module basMissionBuilder
                         If rsTemp.EOF = False Then
                             .Type = "Railway Station"
                             strDummy = getRailwayDummyObject(rsTemp.Fields("Control").Value)
+                            intDummy = intNationality(rsTemp.Fields("Control").Value)
                             ' The name is taken before intStatic is incremented, so the static
                             ' line and its mapping row share the same number.
                             strName = intStatic & "_Static"
@@ -82,17 +83,18 @@ Module basMissionBuilder
                         End If : rsTemp.Close()
                     End If
                     If .Type = "not identified" Then .Type = "Military Unit"
-                    If (hashTargetSuburb.ContainsKey(strKey) = False And .Type <> "Military Unit") Then
+                    If .Type <> "Military Unit" Then
                         strTargetSuburb = .City & "|" & .Sector
                         hashTargetSuburb(strTargetSuburb) = objTargetSuburb
                         ' Only "R", in either case, goes to red. Any other value, including an
-                        ' empty one, goes to blue.
+                        ' empty one, goes to blue. Each side lists a sector once.
+                        ' "\n" stays a backslash followed by n. VB strings have no escape
+                        ' sequences, so the briefing text keeps both characters.
+                        strLine = "  " & .City & " " & .Sector & "\n"
                         If UCase(strAtackingSide) = "R" Then
-                            ' "\n" stays a backslash followed by n. VB strings have no escape
-                            ' sequences, so the briefing text keeps both characters.
-                            strTargetsRed = strTargetsRed & "  " & .City & " " & .Sector & "\n"
+                            If InStr(strTargetsRed, strLine) <= 0 Then strTargetsRed = strTargetsRed & strLine
                         Else
-                            strTargetsBlue = strTargetsBlue & "  " & .City & " " & .Sector & "\n"
+                            If InStr(strTargetsBlue, strLine) <= 0 Then strTargetsBlue = strTargetsBlue & strLine
                         End If
                     End If
                 End While

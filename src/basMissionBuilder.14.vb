@@ -149,6 +149,7 @@ Partial Module basMissionBuilder
 subGenerateAllInfrastructureTargets_Error:
 
         basMess.MessageBox("basMissionBuilder.subGenerateAllInfrastructureTargets: " & Err.Number & " " & Err.Description, vbCritical)
+        If rsFactories.State > 0 Then rsFactories.Close()
     End Sub
 	
 	
@@ -532,6 +533,8 @@ subGenerateAllInfrastructureTargets_Error:
 subGenerateAirbaseInfrastructure_Error: 'ERROR TRAP
 		
         basMess.MessageBox("basMissionBuilder.subGenerateAirbaseInfrastructure: " & Err.Number & " " & Err.Description, vbCritical)
+        If rsAirbaseLayouts.State > 0 Then rsAirbaseLayouts.Close()
+        If rsAirbases.State > 0 Then rsAirbases.Close()
 		
     End Sub
 	

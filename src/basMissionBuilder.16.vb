@@ -44,9 +44,9 @@ Partial Module basMissionBuilder
             strUnitHealth = "1"
 
             Randomize()
-            ' Rnd returns a value in [0, 1). One draw decides every random choice for this unit,
-            ' so the exit tests and later thresholds in a branch all compare against the same
-            ' value.
+            ' Rnd returns a value in [0, 1). One draw decides the exit tests and main choices for
+            ' this unit. An optional extra object placed after an exit test takes its own draw,
+            ' since the first draw is already known to be past that exit.
             randr = Rnd()
 
             ' strZ is the unit heading. CDbl follows the current culture, so the decimal separator
@@ -114,7 +114,7 @@ Partial Module basMissionBuilder
                         unitX = 0.0
                         unitY = 0.0
                         unitZ = 0.0
-                        If randr < 0.6 Then
+                        If Rnd() < 0.6 Then
                             arrayObjects.Add("House$46TRBoxes")
                             arrayXOffset.Add(-0.79)
                             arrayYOffset.Add(-4.36)
@@ -212,7 +212,7 @@ Partial Module basMissionBuilder
                         arrayXOffset.Add(-6.5)
                         arrayYOffset.Add(-6.75)
                         arrayZOffset.Add(0.0)
-                        If randr < 0.2 Then
+                        If Rnd() < 0.2 Then
                             arrayObjects.Add("House$46JuBoxes")
                             arrayXOffset.Add(-0.8)
                             arrayYOffset.Add(4.25)
@@ -232,7 +232,7 @@ Partial Module basMissionBuilder
                         arrayZOffset.Add(0.0)
 
                         If randr < 0.3 Then
-                            arrayObjects.Add("House$TRBoxes")
+                            arrayObjects.Add("House$46TRBoxes")
                             arrayXOffset.Add(-7.21)
                             arrayYOffset.Add(-6.37)
                             arrayZOffset.Add(0.0)
@@ -273,7 +273,7 @@ Partial Module basMissionBuilder
                         arrayXOffset.Add(-4.5)
                         arrayYOffset.Add(-0.75)
                         arrayZOffset.Add(0.0)
-                        If randr < 0.2 Then
+                        If Rnd() < 0.2 Then
                             arrayObjects.Add("House$46TRBoxes")
                             arrayXOffset.Add(-0.8)
                             arrayYOffset.Add(4.25)

@@ -228,6 +228,9 @@ Partial Module basMissionBuilder
         Catch ex As Exception
             ' Any error ends the sub here; updates already executed above stay in place.
             MessageBox("basMissionBuilder.subUpdateReconByProximity: " & Err().Number & " " & Err().Description, vbCritical + vbOKOnly)
+            If rsGroundTable.State > 0 Then rsGroundTable.Close()
+            If rsUnitList.State > 0 Then rsUnitList.Close()
+            If rsInstallations.State > 0 Then rsInstallations.Close()
         End Try
     End Sub
 

@@ -164,6 +164,9 @@ Partial Module basMissionBuilder
             End If
         Catch ex As Exception
             MessageBox("basMissionBuilder.subAllocateLosses: " & Err.Number & " " & Err.Description, 16)
+        Finally
+            If rsLosses IsNot Nothing AndAlso rsLosses.State > 0 Then rsLosses.Close()
+            If rsDispositions IsNot Nothing AndAlso rsDispositions.State > 0 Then rsDispositions.Close()
         End Try
     End Sub
 

@@ -128,6 +128,7 @@ Partial Module basMissionBuilder
         Catch ex As Exception
             ' strMissionMain is assigned only after all three sections are built, so after an
             ' error here it still holds whatever an earlier call left in it.
+            If rsWeather.State > 0 Then rsWeather.Close()
             MessageBox("basMissionBuilder.subGenerateMainSection: " & _
                        Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
 

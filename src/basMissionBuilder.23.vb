@@ -17,6 +17,7 @@ Partial Module basMissionBuilder
 		Dim dblLandingBaseAltitude As Double
 		Dim dblAirStartAltitude As Double
 		Dim pernaltI As Integer
+		Dim intHomeBaseType As Integer
 		Dim intFreight As Integer
 		Dim i As Integer
 		Dim intLineIndex As Integer
@@ -287,6 +288,7 @@ Partial Module basMissionBuilder
 				End If
 				dblAirbaseAltitude = dblBaseAltitude(item, TransferAirbaseName)
 
+				intHomeBaseType = pernaltI
 				' check how far way point 1 is from the start point
 				If Math.Sqrt((oldX - lngX) ^ 2 + (oldY - lngY) ^ 2) > 4000 Then
 					' A first waypoint more than 4000 m from the group's position makes the group
@@ -297,6 +299,8 @@ Partial Module basMissionBuilder
 					Else
 						intFlightAbandonedBlue = intFlightAbandonedBlue + 1
 					End If
+					rsWayPoints.Close()
+					rsAirMission.Close()
 					Exit Sub
 				End If
 
@@ -664,8 +668,8 @@ Partial Module basMissionBuilder
 
 				' And binds tighter than Or. The air-start spawn replaces the ground spawn for
 				' escorts when CS_Air_Starts_For_Escorts is 1, and for glider tows when
-				' CS_Glider_AirStart is 1 or pernaltI < intNormalBaseThreshold.
-				If bnlEscort And CS_Air_Starts_For_Escorts = 1 Or blnGlider And CS_Glider_AirStart = 1 Or blnGlider And pernaltI < intNormalBaseThreshold Then
+				' CS_Glider_AirStart is 1 or the home base type is below intNormalBaseThreshold.
+				If bnlEscort And CS_Air_Starts_For_Escorts = 1 Or blnGlider And CS_Glider_AirStart = 1 Or blnGlider And intHomeBaseType < intNormalBaseThreshold Then
 
 					rsWayPoints.MoveFirst()
 
@@ -746,6 +750,7 @@ Partial Module basMissionBuilder
 
 				' planes that are not flight worthy
 				strPlanesCrashOnstart = ""
+				TempFormation = ""
 				' intFlightworthy may return fewer aircraft than Strength. The difference is
 				' reported and added to the malfunction counters.
 				If rsAirMission.Fields("Strength").Value > 0 Then
@@ -896,8 +901,13 @@ Partial Module basMissionBuilder
 						Else
 							intFlightAbandonedBlue = intFlightAbandonedBlue + 1
 						End If
-						subCampaignNotice(item, strThisMissionMap, strThisMissionSequenceNumber, rsUnits.Fields("Obj_Nationality").Value, strAlignment(rsUnits.Fields("Obj_Nationality").Value) & " planned flight of " & rsUnits.Fields("Quantity").Value & " " & rsUnits.Fields("Verbose_Names_Axis").Value & " aircraft from " & rsUnits.Fields("Unit_Name").Value & " was cancelled due to insufficient fuel at airbase.")
+						If strAlignment(rsUnits.Fields("Obj_Nationality").Value) = "Allied" Then
+							subCampaignNotice(item, strThisMissionMap, strThisMissionSequenceNumber, rsUnits.Fields("Obj_Nationality").Value, strAlignment(rsUnits.Fields("Obj_Nationality").Value) & " planned flight of " & rsUnits.Fields("Quantity").Value & " " & rsUnits.Fields("Verbose_Names_Allies").Value & " aircraft from " & rsUnits.Fields("Unit_Name").Value & " was cancelled due to insufficient fuel at airbase.")
+						Else
+							subCampaignNotice(item, strThisMissionMap, strThisMissionSequenceNumber, rsUnits.Fields("Obj_Nationality").Value, strAlignment(rsUnits.Fields("Obj_Nationality").Value) & " planned flight of " & rsUnits.Fields("Quantity").Value & " " & rsUnits.Fields("Verbose_Names_Axis").Value & " aircraft from " & rsUnits.Fields("Unit_Name").Value & " was cancelled due to insufficient fuel at airbase.")
+						End If
 
+						rsAirMission.Close()
 						Exit Sub
 					End If
 

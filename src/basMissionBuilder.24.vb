@@ -20,7 +20,7 @@ Partial Module basMissionBuilder
 			
 			strTemp = ""
 			
-			For i = 0 To System.Math.Min(4, UBound(strFlightWaypointArray) - LBound(strFlightWaypointArray)) - 1
+			For i = 0 To System.Math.Min(4, UBound(strFlightWaypointArray) - LBound(strFlightWaypointArray) - 1) - 1
 				
 				strTemp = strTemp & Replace(strFlightWaypointArray(i), "GATTACK", "NORMFLY") & vbCrLf
 				
@@ -59,16 +59,16 @@ Partial Module basMissionBuilder
 				' A new entry is added only when the name is unlisted and no mission is scheduled.
 				' Otherwise only an existing entry with the same name and nation gets its flag
 				' rewritten, and none is created.
-				If InStr(strActiveAirbases, rsUnitTypes.Fields("Airbase_Name").Value) <= 0 And Not isMissionScheduled Then
+				If InStr("^" & strActiveAirbases, "^" & rsUnitTypes.Fields("Airbase_Name").Value & ":") <= 0 And Not isMissionScheduled Then
 					strActiveAirbases = strActiveAirbases & rsUnitTypes.Fields("Airbase_Name").Value & ":" & strNation & ":" & isMissionScheduled & "^"
 				Else
 					
 					strSearchText = rsUnitTypes.Fields("Airbase_Name").Value & ":" & strNation & ":"
 					
-					'Find the last ":" in the string (i.e. the position of the !ActiveallowNew flag)
-					'and update it with the required value
+					'Find the entry that starts with "name:nation:" and rewrite its flag
+					'(up to its closing "^") with the required value
 					
-					intPos = InStr(strActiveAirbases, strSearchText)
+					intPos = InStr("^" & strActiveAirbases, "^" & strSearchText)
 					
 					If intPos > 0 Then
 						
@@ -76,7 +76,7 @@ Partial Module basMissionBuilder
 						' Keeps the entry through its closing ^ so the whole old flag is replaced.
 						strText = Left(strText, InStr(strText, "^"))
 						
-						strActiveAirbases = Replace(strActiveAirbases, strText, strSearchText & isMissionScheduled & "^")
+						strActiveAirbases = Left(strActiveAirbases, intPos - 1) & strSearchText & isMissionScheduled & "^" & Mid(strActiveAirbases, intPos + Len(strText))
 						
 					End If
 					

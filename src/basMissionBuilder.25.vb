@@ -71,6 +71,8 @@ Partial Module basMissionBuilder
             strGroupName = "3"
             strGroupName = strGroupName & CStr(hashReinforcement(strReinforceGroup))
             strGroupName = strSupplyPoint & strGroupName
+            Dim strSavedWing As String = strMissionWing
+            Dim strSavedWingList As String = strMissionWingList
 
 
             strLine = "  " & strGroupName & vbNewLine
@@ -124,7 +126,7 @@ Partial Module basMissionBuilder
             If (CS_Track_Fuel_Consumption = 1) Then
 
                 ' When fuel reserves cannot cover the flight, it is abandoned and counted per
-                ' side. By then the wing name and its header lines are already appended. The
+                ' side. The wing name and header lines appended so far are removed again. The
                 ' replacements stay unused and neither counter advances.
                 If Not isDecrementAirbaseReserves(item, rsUnits.Fields("Obj_Nationality").Value, rsTemp.Fields("Number_Objects").Value, maxCapacity, "default", rsTemp.Fields("Point_X").Value, rsTemp.Fields("Point_Y").Value, "Independent") Then
                     If rsUnits.Fields("Obj_Nationality").Value = "r" Then
@@ -132,6 +134,8 @@ Partial Module basMissionBuilder
                     Else
                         intFlightAbandonedBlue = intFlightAbandonedBlue + 1
                     End If
+                    strMissionWing = strSavedWing
+                    strMissionWingList = strSavedWingList
                     GoTo ExitRoutine
                 End If
 
@@ -291,6 +295,7 @@ Partial Module basMissionBuilder
             ExecuteDBCommand(item, strSQL, True)
 
 ExitRoutine:
+            If rsTemp.State > 0 Then rsTemp.Close()
 
             Exit Sub
 

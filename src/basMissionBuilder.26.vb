@@ -84,6 +84,7 @@ Module basMissionBuilder
             openDBRecordset(item, rs_Renamed, strSQL)
 
             If rs_Renamed.EOF Then
+                rs_Renamed.Close()
                 ' If the mobile element does not have any waypoints, go to either the subInitiateSeaMission(), subInitiateRailMission(), or subInitiateGroundMission() sub.
 
                 Select Case UCase(Left(rsUnits.Fields.Item("Object_Class").Value, 1))
@@ -263,6 +264,7 @@ Module basMissionBuilder
 
                     ' If the mobile element does not have any waypoints, go to subMakeStationary()
                     Call subMakeStationary(item, 0, -99)
+                    rs_Renamed.Close()
 
                     Exit Try
 

@@ -60,7 +60,8 @@ Partial Module basMissionBuilder
 	''' Places the train held in the current rsUnits row, which must already be positioned. It finds
 	''' the route waypoint at or near the unit's start and a neighbouring waypoint that sets the
 	''' direction. It then appends the chief and road lines and records the unit. Returns False if
-	''' no railway waypoint lies within 20000 of the start, or if no neighbour can be used.
+	''' no railway waypoint lies within 20000 of the start, if no neighbour can be used, or on an
+	''' error.
 	''' </summary>
 	Private Function isParkActiveTrain(ByVal item As Integer) As Boolean
 		
@@ -71,6 +72,7 @@ Partial Module basMissionBuilder
 		Dim strChief_Name As String
 		Dim strSQL_Orientation As String
 		Dim lngHeading As Double
+		Dim dblAlignHeading As Double
 		Dim X_Axis_Active As String
 		Dim Y_Axis_Active As String
 		Dim X_Axis_Not_Used As String
@@ -133,9 +135,10 @@ Partial Module basMissionBuilder
 				blnDone = False
 				
 				arrList_All.Add(rs.Fields("Route").Value & "|" & rs.Fields("Waypoint_Number").Value)
-				' This value is later compared as a heading against the computed angle of each
-				' neighbour.
+				' "20" is written as the orientation of the unit's own road point; the unit's own
+				' heading is what is later compared against the computed angle of each neighbour.
 				strStarting_Waypoint = "20"
+				dblAlignHeading = CDbl(strOrientation_Start)
 				
 				rs.MoveNext()
 			End While
@@ -161,6 +164,7 @@ Partial Module basMissionBuilder
 				
 				arrList_All.Add(rsNotUsed.Fields("Route").Value & "|" & rsNotUsed.Fields("Waypoint_Number").Value)
 				strStarting_Waypoint = rsNotUsed.Fields("Orientation").Value
+				dblAlignHeading = CDbl(strStarting_Waypoint)
 				
 				rsNotUsed.Close()
 			End If
@@ -210,7 +214,7 @@ Partial Module basMissionBuilder
 					
 					' A neighbour counts only if its orientation is positive and its bearing is
 					' within 10 degrees.
-					If System.Math.Abs(lngCalcHead - strStarting_Waypoint) < 10 And (CInt(strStart_Orientation) > 0) Then
+					If System.Math.Abs(lngCalcHead - dblAlignHeading) < 10 And (CInt(strStart_Orientation) > 0) Then
 						
 						X_Axis_Active = strStart_X_Axis
 						Y_Axis_Active = strStart_Y_Axis
@@ -270,13 +274,13 @@ Partial Module basMissionBuilder
 				strEndO = strStarting_Waypoint
 				
 				'checks if the unit is on positive X side of starting position
-				If System.Math.Sign(CInt(strEndX - strStartX)) > 0 And CInt(strEndX - strStartX) > 200 And Not CInt(strEndX - strStartX) = 0 Then
+				If System.Math.Sign(CInt(strEndX - strStartX)) > 0 And Not CInt(strEndX - strStartX) = 0 Then
 					strEndX = CInt(strStartX) + 200
 				ElseIf CInt(strEndX - strStartX) <> 0 Then 
 					strEndX = CInt(strStartX) - 200
 				End If
 				
-				If System.Math.Sign(CInt(strEndY - strStartY)) > 0 And CInt(strEndY - strStartY) > 200 And Not CInt(strEndY - strStartY) = 0 Then
+				If System.Math.Sign(CInt(strEndY - strStartY)) > 0 And Not CInt(strEndY - strStartY) = 0 Then
 					strEndY = CInt(strStartY) + 200
 				ElseIf CInt(strEndY - strStartY) <> 0 Then 
 					strEndY = CInt(strStartY) - 200
@@ -361,6 +365,7 @@ Partial Module basMissionBuilder
 			
 		Catch ex As Exception
 			basMess.MessageBox("basMissionBuilder.isParkActiveTrain: " & Err.Number & " " & Err.Description, 16)
+			isParkActiveTrain = False
 		End Try
 		
 	End Function

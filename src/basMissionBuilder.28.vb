@@ -28,6 +28,7 @@ Partial Module basMissionBuilder
         Dim CSDx As New ArrayList
         Dim xx As New ArrayList
         Dim yx As New ArrayList
+        Dim nx As New ArrayList
         Dim strXpos As String = ""
         Dim strYpos As String = ""
         Dim strOrientation As String = ""
@@ -108,14 +109,16 @@ Partial Module basMissionBuilder
 
             xx.Add(0)
             yx.Add(0)
+            nx.Add(strObjType)
 
             ' Only named members add a wagon, and each sits at the previous offset plus the
             ' previous gap. With members 1 to 3 named and gaps CSU1distance=20 and
             ' CSU2distance=15, the offsets are 0, 20 and 35 along the local X axis, all on Y=0.
             For intTemp = 1 To CSNx.Count - 1
                 If Len(CSNx(intTemp)) > 0 Then
-                    xx.Add(xx(intTemp - 1) + CDbl(CSDx(intTemp - 1)))
-                    yx.Add(yx(intTemp - 1))
+                    xx.Add(xx(xx.Count - 1) + CDbl(CSDx(intTemp - 1)))
+                    yx.Add(yx(yx.Count - 1))
+                    nx.Add(CSNx(intTemp))
                 End If
             Next
 
@@ -136,7 +139,7 @@ Partial Module basMissionBuilder
 
             For intTemp = 1 To xx.Count - 1
                 strStationary_Number = (intStatic + intTemp - 1) & "_Static"
-                strObjType = "vehicles.stationary.Stationary$" & CSNx(intTemp)
+                strObjType = "vehicles.stationary.Stationary$" & nx(intTemp)
                 sglOriginX_Axis = xx(intTemp)
                 sglOriginY_Axis = yx(intTemp)
                 sglNewDirection = 360
@@ -173,6 +176,8 @@ Partial Module basMissionBuilder
             intStatic += intTemp - 1
         Catch ex As Exception
             basMess.MessageBox("basMissionBuilder.subMakeStationaryTrain: " & Err.Number & " " & Err.Description, 16)
+        Finally
+            If rs.State > 0 Then rs.Close()
         End Try
     End Sub
 

@@ -107,7 +107,7 @@ Partial Module basMissionBuilder
                                 lngDistance = dblGetDistance(CStr(lngXpos1), CStr(lngYpos1), CStr(lngXpos), CStr(lngYpos))
                             End If
                             rsTarget.Close()
-                            strSQL = "UPDATE Bridges SET Obj_State = 100 WHERE Map='" & strSQLquote(strThisMissionMap) & "' AND Obj_Name='" & strSQLquote(pairs(1)) & "' AND Obj_Type='Railway Bridge';"
+                            strSQL = "UPDATE Bridges SET Obj_State = 100 WHERE Map='" & strSQLquote(strThisMissionMap) & "' AND Obj_Name=" & CStr(CLng(pairs(1))) & " AND Obj_Type='Railway Bridge';"
                             str645 = "Bridge" & pairs(1)
                             str814 = "Bridge"
                         Case "FA"
@@ -147,11 +147,11 @@ Partial Module basMissionBuilder
                             ' nearest one decides. The update below then empties every dump with
                             ' that name and nation.
                             While rsTarget.EOF = False
-                                lngXpos1 = rsTarget.Fields("Drop_X").Value
-                                lngYpos1 = rsTarget.Fields("Drop_Y").Value
-                                lngDistance1 = dblGetDistance(CStr(lngXpos1), CStr(lngYpos1), CStr(lngXpos), CStr(lngYpos))
+                                lngDistance1 = dblGetDistance(CStr(CDbl(rsTarget.Fields("Drop_X").Value)), CStr(CDbl(rsTarget.Fields("Drop_Y").Value)), CStr(lngXpos), CStr(lngYpos))
                                 If lngDistance1 < lngDistance Then
                                     lngDistance = lngDistance1
+                                    lngXpos1 = rsTarget.Fields("Drop_X").Value
+                                    lngYpos1 = rsTarget.Fields("Drop_Y").Value
                                     strSupplyType = rsTarget.Fields("Nationality").Value
                                 End If
                                 rsTarget.MoveNext()
@@ -199,6 +199,9 @@ Partial Module basMissionBuilder
         Catch ex As Exception
             ' Any exception abandons all remaining orders in this run.
             Call MessageBox("basMissionBuilder.subPerformDemolitions: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+            If rsTarget.State > 0 Then rsTarget.Close()
+            If rsUnitMission.State > 0 Then rsUnitMission.Close()
+            If rsMissOrd.State > 0 Then rsMissOrd.Close()
         End Try
     End Sub
 

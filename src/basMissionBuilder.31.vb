@@ -225,6 +225,7 @@ Partial Module basMissionBuilder
         Catch ex As Exception
             ' Members written before an error stay in the output and the mapping, and the
             ' remaining members are skipped.
+            intStatic += intLoop
             basMess.MessageBox("basMissionBuilder.subMakeStationaryCU: " & Err.Number & " " & Err.Description, 16)
         End Try
 

@@ -127,7 +127,7 @@ Partial Module basMissionBuilder
                     ' coordinates under 1 counts as no target.
                     blnNoFuel = (Rnd() * 100.0 < intDTreshold) Or (rsUnits("Fuel").Value <= 0) Or (Arcdist < rocket_par.Min_Range) Or (Arcdist > rocket_par.Max_Range) Or (Math.Abs(CDbl(x2)) < 1 And Math.Abs(CDbl(y2)) < 1)
 
-                    If Math.Abs(CDbl(x2)) >= 1 And Math.Abs(CDbl(y2)) >= 1 And Not blnNoFuel Then
+                    If Not (Math.Abs(CDbl(x2)) < 1 And Math.Abs(CDbl(y2)) < 1) And Not blnNoFuel Then
 
                         TempLine = "  " & strTempLW & " " & rocket_par_key & " " & strNation & " " & strPad(XPosEnemy) & " " & strPad(YPosEnemy) & " " & strPad(strLine_C) & " " & strLine_B & " " & rocket_par.Capacity & " " & rocket_par.Load_Period & " " & strPad(rsUnits("GAttack_X_Axis").Value) & " " & strPad(rsUnits("GAttack_Y_Axis").Value) & vbCrLf
 
@@ -329,8 +329,8 @@ Partial Module basMissionBuilder
 
                 Loop
 
-                ' This is reached only after every member is placed, so an exception leaves
-                ' intRocket unadvanced.
+                ' This is reached only after every member is placed. After an exception,
+                ' intRocket is advanced in the Catch block instead.
                 intRocket = intRocket + intQuantity
 
             End If
@@ -339,6 +339,7 @@ Partial Module basMissionBuilder
             ' The error is reported and not rethrown. Lines already appended to the mission
             ' strings and rows already inserted remain.
             basMess.MessageBox("basMissionBuilder.subMakeRocket: " & Err.Number & " " & Err.Description, vbOKOnly + vbCritical + vbApplicationModal)
+            intRocket = intRocket + intQuantity
         End Try
 
     End Sub

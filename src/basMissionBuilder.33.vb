@@ -51,10 +51,9 @@ Partial Module basMissionBuilder
 						' PSEs with no local airbase are packed like Ground units
 						'
 						j = intFirstMemberIndex
-						' Places members from intFirstMemberIndex up to intPark - 1. With 2 and 5
-						' that is three statics, and the loop expects intFirstMemberIndex not to
-						' exceed intPark.
-						Do Until j = intPark
+						' Places intPark members numbered from intFirstMemberIndex. With 2 and 5
+						' that is five statics, members 2 to 6.
+						Do Until j >= intFirstMemberIndex + intPark
 							' Dont care about aircrew or passengers
 
 							strVariableName = intStatic & "_Static"
@@ -72,9 +71,9 @@ Partial Module basMissionBuilder
 							strLine = "  " & strVariableName & " " & AircraftInactive & " " & AircraftCountry & " " & strPad(strUnitX) & " " & strPad(strUnitY) & " " & strPad(strUnitHdg) & " " & strJTACCapable & " " & strPerformanceModifierCode & vbCrLf
 							strMissionStationary = strMissionStationary & strLine
 
-							' The addition binds before the concatenation. For group "G" with
-							' first index 2 and j = 3, the name is "G5".
-							strNamePending = .Fields("Obj_Group_Name").Value & intFirstMemberIndex + j     ' emulate automatic array indexing
+							' j already holds the member index. For group "G" with j = 3, the
+							' name is "G3".
+							strNamePending = .Fields("Obj_Group_Name").Value & j     ' emulate automatic array indexing
 							' With MySQL extended inserts, the row is only appended to strSQLUNM
 							' with a trailing comma and is not executed here. Every other provider
 							' inserts each row straight away.
@@ -198,7 +197,7 @@ Partial Module basMissionBuilder
 							' j is still zero here, so every member from 0 up to intPark gets one
 							' draw. Names are suffixed intFirstMemberIndex + j, and a member that
 							' loses the draw still uses up its index.
-							Do Until j = intPark Or hashAirbaseParking.Item(strAirbaseName) = rsTo.RecordCount
+							Do Until j = intPark Or hashAirbaseParking.Item(strAirbaseName) = rsTo.RecordCount Or rsTo.EOF = True
 								' CInt(100 * Rnd()) gives 0 to 100, so the parking rate acts as a
 								' percentage. With a rate of 30, roughly three members in ten are
 								' parked.
@@ -211,8 +210,9 @@ Partial Module basMissionBuilder
 									' If the coords are near a pyre, then move on to the next parking spot
 									subToAirbaseCoords(strUnitX, strUnitY, strUnitHdg, dblLOX, dblLOY, dblTOX, dblTOY, dblLandX, dblLandY, dblStartX, dblStartY)
 									' Walks forward past spots near a pyre. Those skipped spots
-									' are not added to the airbase count.
+									' are also added to the airbase count.
 									Do Until isNearPyre(strUnitX, strUnitY) = False Or rsTo.EOF = True
+										hashAirbaseParking.Item(strAirbaseName) += 1
 										rsTo.MoveNext()
 										If rsTo.EOF = True Then Exit Do
 										strUnitX = strPad(rsTo.Fields("Object_X").Value)
@@ -262,6 +262,9 @@ Partial Module basMissionBuilder
 			' Errors are shown and then swallowed. Statics and name rows already added for this
 			' flight are kept.
 			MessageBox("basMissionBuilder.subParkAircraft: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+		Finally
+			If rsLayout.State > 0 Then rsLayout.Close()
+			If rsTo.State > 0 Then rsTo.Close()
 		End Try
 
 	End Function

@@ -232,6 +232,7 @@ Partial Module basMissionBuilder
 
 
         Catch exError As Exception
+            VB.FileSystem.FileClose(1, 2)
             basMess.MessageBox("basMissionBuilder.subWriteMissionFiles: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
 
             Exit Sub
@@ -243,7 +244,7 @@ Partial Module basMissionBuilder
     ''' <summary>
     ''' Starts from the old quantity and subtracts one per ActionData row for the wing in
     ''' strLastMission, so 4 with 3 rows gives 1. With no rows the old quantity is returned. A
-    ''' negative result is reported but still returned.
+    ''' result below 0 or above 4 is reported but still returned.
     ''' </summary>
     Private Function GetQuantity(ByVal item As Integer, ByVal intOldQuantity As Integer, ByVal strWing As String) As Object
 
@@ -260,7 +261,7 @@ Partial Module basMissionBuilder
             'EXTRACT THE LAST PERFORMED MISSION DATA
             Dim strSQL As String = "SELECT * FROM ActionData WHERE Mission = '" & SqlText(strLastMission) & "' and Obj1Group = '" & SqlText(strWing) & "'"
             modDB.openDBRecordset(item, rs, strSQL)
-            If rs.EOF Then Exit Function 'abort if nothing is found
+            If rs.EOF Then rs.Close() : Exit Function 'abort if nothing is found
 
             'PROCESS THIS WING's INFO...
             Do While Not rs.EOF
@@ -273,7 +274,7 @@ Partial Module basMissionBuilder
 
             rs.Close()
 
-            If (GetQuantity < 0) Or ((strWing > 4)) Then
+            If (GetQuantity < 0) Or ((GetQuantity > 4)) Then
                 MsgBox("GetQuantity: final unit quantity  = " & GetQuantity & " for unit " & strWing & ".")
             End If
 

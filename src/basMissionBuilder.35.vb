@@ -126,18 +126,20 @@ Partial Module basMissionBuilder
                 Next X
             End If
 
-            dblOrientation = rsWay.Fields("Orientation").Value
-            rsWay.MoveLast()
-            strSQL = "UPDATE ObjMissionData SET Start_Orientation = " & dblOrientation & _
-            " WHERE Obj_Group_Name = '" & strObjGroupName & "' AND Mission_Name = '" & strLastMissionName & "'"
-            Call ExecuteDBCommand(item, strSQL, True)
+            If rsWay.EOF = False Then
+                dblOrientation = rsWay.Fields("Orientation").Value
+                rsWay.MoveLast()
+                strSQL = "UPDATE ObjMissionData SET Start_Orientation = " & dblOrientation & _
+                " WHERE Obj_Group_Name = '" & strObjGroupName & "' AND Mission_Name = '" & strLastMissionName & "'"
+                Call ExecuteDBCommand(item, strSQL, True)
+            End If
 
             rsWay.Close()
 
             '***********************************************************************
             'if leader of group, find and process subordinates
             '***********************************************************************
-            If strUnitRelationship(item, strObjGroupName, strThisMissionSequenceNumber, strLeaderUnitName) = "Leader" Then
+            If strSubordinateNewWayPt <> "" AndAlso strUnitRelationship(item, strObjGroupName, strThisMissionSequenceNumber, strLeaderUnitName) = "Leader" Then
 
                 strSQL = "SELECT Task_Forces.Unit_Group_Name, ObjMissionData.Quantity, ObjMissionData.Start_X_Axis, ObjMissionData.Start_Y_Axis, Object_Specifications.Mobile, ObjMissionData.Skill, ObjMissionData.Fuel, Object_Specifications.Object_Class, Object_Specifications.Fuel_Capacity, Object_Specifications.Range, Object_Specifications.Number_Name" & _
                 " FROM Task_Forces,ObjMissionData,Object_Specifications" & _
@@ -170,6 +172,9 @@ Partial Module basMissionBuilder
 
         Catch ex As Exception
             MessageBox("basMissionBuilder.subInitiateSeaMission: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        Finally
+            If rsWay.State > 0 Then rsWay.Close()
+            If rsSub.State > 0 Then rsSub.Close()
         End Try
 
     End Sub
@@ -337,6 +342,8 @@ Partial Module basMissionBuilder
                     strConvoyWP = strMakeWP(strRailWP, varStart_X, varStart_Y)
                 Else
                     MessageBox("basMissionBuilder.subInitiateRailMission: cannot establish rail route!", MsgBoxStyle.Critical)
+                    rsWaypoints.Close()
+                    Exit Sub
                 End If
 
                 If CS_Track_Fuel_Consumption = 1 Then

@@ -235,18 +235,20 @@ Partial Module basMissionBuilder
 
             '--- Update Object_Mission_Data with LAST orientation
 
-            rstWaypoints.MoveLast()
+            If Not (rstWaypoints.BOF And rstWaypoints.EOF) Then
+                rstWaypoints.MoveLast()
 
-            ' This runs whether or not any groups were built. The last waypoint row's orientation
-            ' is stored on the previous mission's row and handed to subordinates.
-            dblOrientation = CDbl(rstWaypoints.Fields("Orientation").Value)
+                ' This runs when waypoint rows exist, whether or not any groups were built. The last
+                ' row's orientation is stored on the previous mission's row and handed to subordinates.
+                dblOrientation = CDbl(rstWaypoints.Fields("Orientation").Value)
 
-            ' The orientation value goes into the SQL unquoted, so it must be numeric.
-            strSQL = "UPDATE ObjMissionData " & _
-            "SET Start_Orientation = " & rstWaypoints.Fields("Orientation").Value & " " & _
-                    "WHERE Obj_Group_Name = '" & Replace(strObjGroupName, "'", "''") & "' AND " & _
-                        "Mission_Name = '" & Replace(strLastMissionName, "'", "''") & "'"
-            ExecuteDBCommand(item, strSQL, True)
+                ' The orientation value goes into the SQL unquoted, so it must be numeric.
+                strSQL = "UPDATE ObjMissionData " & _
+                "SET Start_Orientation = " & rstWaypoints.Fields("Orientation").Value & " " & _
+                        "WHERE Obj_Group_Name = '" & Replace(strObjGroupName, "'", "''") & "' AND " & _
+                            "Mission_Name = '" & Replace(strLastMissionName, "'", "''") & "'"
+                ExecuteDBCommand(item, strSQL, True)
+            End If
 
             rstWaypoints.Close()
 
@@ -255,6 +257,7 @@ Partial Module basMissionBuilder
             Select Case strUnitRelationship(item, strObjGroupName, strThisMissionSequenceNumber, strGroupName)
 
                 Case "Leader"
+                    If strWaypoints = "" Then Exit Select
 
                     '--- Define Mission Chiefs
 
@@ -465,17 +468,19 @@ Partial Module basMissionBuilder
 
             '--- Update Object_Mission_Data with LAST orientation
 
-            rstWaypoints.MoveLast()
+            If Not (rstWaypoints.BOF And rstWaypoints.EOF) Then
+                rstWaypoints.MoveLast()
 
-            ' The last row's orientation becomes the next start orientation, saved against
-            ' strLastMissionName.
-            dblOrientation = CDbl(rstWaypoints.Fields("Orientation").Value)
+                ' The last row's orientation becomes the next start orientation, saved against
+                ' strLastMissionName.
+                dblOrientation = CDbl(rstWaypoints.Fields("Orientation").Value)
 
-            strSQL = "UPDATE ObjMissionData " & _
-            "SET Start_Orientation = " & rstWaypoints.Fields("Orientation").Value & " " & _
-                    "WHERE Obj_Group_Name = '" & Replace(strObjGroupName, "'", "''") & "' AND " & _
-                        "Mission_Name = '" & Replace(strLastMissionName, "'", "''") & "'"
-            ExecuteDBCommand(item, strSQL, True)
+                strSQL = "UPDATE ObjMissionData " & _
+                "SET Start_Orientation = " & rstWaypoints.Fields("Orientation").Value & " " & _
+                        "WHERE Obj_Group_Name = '" & Replace(strObjGroupName, "'", "''") & "' AND " & _
+                            "Mission_Name = '" & Replace(strLastMissionName, "'", "''") & "'"
+                ExecuteDBCommand(item, strSQL, True)
+            End If
 
             rstWaypoints.Close()
 
@@ -484,6 +489,7 @@ Partial Module basMissionBuilder
             Select Case strUnitRelationship(item, strObjGroupName, strThisMissionSequenceNumber, strGroupName)
 
                 Case "Leader"
+                    If strVariedWaypoints = "" Then Exit Select
 
                     '--- Define Mission Chiefs
 

@@ -194,6 +194,7 @@ Partial Module basMissionBuilder
 		Catch excError As Exception
 			
 			MessageBox("basMissionBuilder.subGenerateFuneralPyres: " & CStr(Err.Number) & " " & Err.Description, MsgBoxStyle.Critical)
+			If rsFuneralPyre.State > 0 Then rsFuneralPyre.Close()
 			
 		End Try
 	End Sub

@@ -62,6 +62,7 @@ Partial Module basMissionBuilder
             ' An exception stops the loop part way through. Rows already updated and logged stay
             ' changed, and the rest are not checked until the next call.
             Call basMess.MessageBox("basMissionBuilder.subUpdateControlPoints: " & CStr(Err.Number) & " " & Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+            If rsControls.State > 0 Then rsControls.Close()
         End Try
     End Sub
 
@@ -112,6 +113,7 @@ Partial Module basMissionBuilder
             rsControls.Close()
         Catch ex
             Call basMess.MessageBox("basMissionBuilder.subUpdateSupplyPoints: " & CStr(Err.Number) & " " & Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+            If rsControls.State > 0 Then rsControls.Close()
         End Try
     End Sub
 
@@ -184,6 +186,7 @@ Partial Module basMissionBuilder
             rsControls.Close()
         Catch ex
             Call basMess.MessageBox("basMissionBuilder.subUpdateIndustrials: " & CStr(Err.Number) & " " & Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+            If rsControls.State > 0 Then rsControls.Close()
         End Try
 
     End Sub
@@ -235,6 +238,7 @@ Partial Module basMissionBuilder
             rsControls.Close()
         Catch ex
             Call basMess.MessageBox("basMissionBuilder.subUpdateRailwayStations: " & CStr(Err.Number) & " " & Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+            If rsControls.State > 0 Then rsControls.Close()
         End Try
     End Sub
 
@@ -289,6 +293,7 @@ Partial Module basMissionBuilder
             modDB.ExecuteDBCommand(item, strSQL, True)
         Catch ex As Exception
             Call basMess.MessageBox("basMissionBuilder.subStandardizeRequests: " & CStr(Err.Number) & " " & Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+            If rsCheck.State > 0 Then rsCheck.Close()
         End Try
 
     End Sub

@@ -172,6 +172,9 @@ Partial Module basMissionBuilder
 
         Catch ex As Exception
             MessageBox("basMissionBuilder.subInterrogateCapturedPilots: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+            If rsLastPilotsCaptured.State > 0 Then
+                rsLastPilotsCaptured.Close()
+            End If
         End Try
     End Sub
 

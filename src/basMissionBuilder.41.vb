@@ -360,6 +360,8 @@ Partial Module basMissionBuilder
 
             End If
 
+            isPerformResupply = True
+
             Exit Function
 
         Catch excep As Exception
@@ -546,6 +548,7 @@ Partial Module basMissionBuilder
 
         Catch excep As Exception
             Call MessageBox("basMissionBuilder.subLoadReconParameters: Error reading Sector_Recon_Parameters:: " & Err.Number & " " & Err.Description, vbCritical + vbOKOnly)
+            If udtSectorParameterRS IsNot Nothing AndAlso udtSectorParameterRS.State > 0 Then udtSectorParameterRS.Close()
         End Try
 
     End Sub

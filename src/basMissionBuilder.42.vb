@@ -93,6 +93,8 @@ Partial Module basMissionBuilder
             ' normal.
             MessageBox("basMissionBuilder.subUpdateTransitDelays: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
 
+        Finally
+            If rsVariable.State > 0 Then rsVariable.Close()
         End Try
 
     End Sub

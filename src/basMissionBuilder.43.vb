@@ -202,6 +202,7 @@ Partial Module basMissionBuilder
 			
 		Catch ex As Exception
 			basMess.MessageBox("basMissionBuilder.subMakeDriveableVehicleMission: " & Err.Number & " " & Err.Description, vbOKOnly + vbCritical)
+			If rsMission.State > 0 Then rsMission.Close()
 		End Try
 		
 	End Sub
@@ -229,7 +230,10 @@ Partial Module basMissionBuilder
 			openDBRecordset(item, rsAny, strSQL)
 			
 			' With an empty table the function returns "", so no [MODSLOT] section is written.
-			If rsAny.EOF Then Exit Function
+			If rsAny.EOF Then
+				rsAny.Close()
+				Exit Function
+			End If
 			
 			' A null directive falls back to the side letter alone. Otherwise the commas in the
 			' stored list become spaces.

@@ -189,6 +189,8 @@ Partial Module basMissionBuilder
 
             MessageBox("basMissionBuilder.subInterrogateCapturedAIPilots: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
 
+        Finally
+            If rsObjData.State > 0 Then rsObjData.Close()
         End Try
 
     End Sub

@@ -15,6 +15,7 @@ Partial Module basMissionBuilder
         'Advance this unit to a new location based on its speed
 
         Dim taskForce As SE_TaskForceMember
+        Dim rsWaypoint As ADODB.Recordset = New ADODB.Recordset
 
         Try
 
@@ -40,7 +41,6 @@ Partial Module basMissionBuilder
             Dim intUnitDelay As Integer
             Dim intFuel As Integer
             Dim intSuppliesUsed As Integer
-            Dim rsWaypoint As ADODB.Recordset = New ADODB.Recordset
             Dim strWaypointQuery As String
             Dim strClassTerrainCode As String
             Dim strUsingTransport As String
@@ -100,6 +100,7 @@ Partial Module basMissionBuilder
                 intDistance = 0 'distance traveled this move
                 strStartX = CStr(rsUnits.Fields("Start_X_Axis").Value)
                 strStartY = CStr(rsUnits.Fields("Start_Y_Axis").Value)
+                strPrevX = strStartX : strPrevY = strStartY
                 ' CInt("120.0") is 120, so the transport branch below is skipped until a passed
                 ' waypoint's Terrain value is copied in. Only a negative value takes that branch.
                 strUsingTransport = "120.0" 'WHY??
@@ -180,7 +181,7 @@ Partial Module basMissionBuilder
                             Do While (rsWaypoint.Fields("Terrain").Value <= 0)
                                 rsWaypoint.MovePrevious()
                                 strUpdate = "UPDATE Waypoints SET Reached = 0 " & _
-                                "WHERE Unit_Group = '" & strGroupSQL & "' AND " & _
+                                "WHERE Mission_Name = '" & strMissionSQL & "' AND Unit_Group = '" & strGroupSQL & "' AND " & _
                                     "Way_Nbr = " & rsWaypoint.Fields("Way_Nbr").Value
                                 Call modDB.ExecuteDBCommand(item, strUpdate, True)
                                 strStartX = CStr(rsWaypoint.Fields("Way_X_Axis").Value)
@@ -196,7 +197,7 @@ Partial Module basMissionBuilder
                             strStartX = CStr(rsWaypoint.Fields("Way_X_Axis").Value)
                             strStartY = CStr(rsWaypoint.Fields("Way_Y_Axis").Value)
                             strUpdate = "UPDATE Waypoints SET Reached = 1 " & _
-                            "WHERE Unit_Group = '" & strGroupSQL & "' AND " & _
+                            "WHERE Mission_Name = '" & strMissionSQL & "' AND Unit_Group = '" & strGroupSQL & "' AND " & _
                                 "Way_Nbr = " & rsWaypoint.Fields("Way_Nbr").Value
                             Call modDB.ExecuteDBCommand(item, strUpdate, True)
                             rsWaypoint.MoveNext()
@@ -245,7 +246,7 @@ Partial Module basMissionBuilder
                         ' unit is placed back before it.
                         rsWaypoint.MovePrevious()
                         strUpdate = "UPDATE Waypoints SET Reached = 0 " & _
-                        "WHERE Unit_Group = '" & strGroupSQL & "' AND " & _
+                        "WHERE Mission_Name = '" & strMissionSQL & "' AND Unit_Group = '" & strGroupSQL & "' AND " & _
                             "Way_Nbr = " & rsWaypoint.Fields("Way_Nbr").Value
                         Call modDB.ExecuteDBCommand(item, strUpdate, True)
                         strEndX = CStr(rsWaypoint.Fields("Way_X_Axis").Value)
@@ -264,7 +265,7 @@ Partial Module basMissionBuilder
                             Do While (rsWaypoint.Fields("Terrain").Value <= 0)
                                 rsWaypoint.MovePrevious()
                                 strUpdate = "UPDATE Waypoints SET Reached = 0 " & _
-                                "WHERE Unit_Group = '" & strGroupSQL & "' AND " & _
+                                "WHERE Mission_Name = '" & strMissionSQL & "' AND Unit_Group = '" & strGroupSQL & "' AND " & _
                                     "Way_Nbr = " & rsWaypoint.Fields("Way_Nbr").Value
                                 Call modDB.ExecuteDBCommand(item, strUpdate, True)
                                 strStartX = CStr(rsWaypoint.Fields("Way_X_Axis").Value)
@@ -278,7 +279,7 @@ Partial Module basMissionBuilder
                             Exit Do
                         Else
                             strUpdate = "UPDATE Waypoints SET Reached = 1 " & _
-                            "WHERE Unit_Group = '" & strGroupSQL & "' AND " & _
+                            "WHERE Mission_Name = '" & strMissionSQL & "' AND Unit_Group = '" & strGroupSQL & "' AND " & _
                                 "Way_Nbr = " & rsWaypoint.Fields("Way_Nbr").Value
                             Call modDB.ExecuteDBCommand(item, strUpdate, True)
                             strXbar = strEndX : strYbar = strEndY
@@ -286,7 +287,7 @@ Partial Module basMissionBuilder
                         End If
                     Else
                         strUpdate = "UPDATE Waypoints SET Reached = 1 " & _
-                        "WHERE Unit_Group = '" & strGroupSQL & "' AND " & _
+                        "WHERE Mission_Name = '" & strMissionSQL & "' AND Unit_Group = '" & strGroupSQL & "' AND " & _
                             "Way_Nbr = " & rsWaypoint.Fields("Way_Nbr").Value
                         Call modDB.ExecuteDBCommand(item, strUpdate, True)
                         ' The start of the last completed leg is kept for the heading calculation
@@ -383,6 +384,7 @@ Partial Module basMissionBuilder
             ' Any failure ends here with a message and no rethrow. Updates already executed stay
             ' in the database.
             MessageBox("basMissionBuilder.subAdvanceUnit: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+            If rsWaypoint.State > 0 Then rsWaypoint.Close()
         End Try
 
     End Sub

@@ -227,8 +227,8 @@ Partial Module basMissionBuilder
 				strGroup = LCase(strGroup)
 			End If
 			intQuantity = rsUnits.Fields("Quantity").Value
-			' The comparison is case sensitive, and only lowercase "g" selects the Axis names.
-			If strAlign = "g" Then
+			' Nation "G", in either case, selects the Axis names.
+			If UCase(strAlign) = "G" Then
 				strGroupName = rsUnits.Fields("Verbose_Names_Axis").Value
 			Else
 				strGroupName = rsUnits.Fields("Verbose_Names_Allies").Value

@@ -382,6 +382,7 @@ Partial Module basMissionBuilder
                                          "Supply_Point = '" & strSQLquote(strRepUnit) & "' AND " & _
                                          "Map = '" & strThisMissionMap & "' AND " & _
                                          "ObjType = '" & strSQLquote(strProductionUnit) & "' AND " & _
+                                         "Committed = 0 AND " & _
                                          "Transit = 0;"
                                 ' The new count is the value read from the fetched row plus this
                                 ' batch, worked out here rather than in SQL.

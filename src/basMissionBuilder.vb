@@ -223,7 +223,8 @@ Partial Module basMissionBuilder
             basMess.ProgressBarLabel("Generating mission """ & strThisMissionName & """ ... making front line")
             basMess.ProgressBarPerformStep()
             ' The army control recordset is loaded here and stays open through unit deployment and
-            ' subGenerateInfrastructure. It is closed only by subClosersArmyControl below.
+            ' subGenerateInfrastructure. It is closed by subClosersArmyControl below, or by the
+            ' Catch when the build fails.
             subGetrsArmyControl(item)
             subGenerateFrontMarkers(item)
 
@@ -362,6 +363,10 @@ Partial Module basMissionBuilder
             intHumanFlightsBlue = 0
         Catch ex As Exception
             basMess.MessageBox("basMissionBuilder.subGenerateMission: " & Err.Number & " " & Err.Description, 16)
+            basMess.ProgressBarValue(0)
+            basMess.ProgressBarHide()
+            If rsArmyControl.State > 0 Then rsArmyControl.Close()
+            modDB.CloseDBConnection()
         End Try
     End Sub
     Public Sub subGetLastMissionMeteorology(ByVal item As Integer)
@@ -404,6 +409,8 @@ Partial Module basMissionBuilder
             m_rs_Weather.Close()
         Catch ex As Exception
             basMess.MessageBox("basMissionBuilder.subGetLastMissionMeteorology: " & Err.Number & " " & Err.Description, 16)
+            If rsDawnTime.State > 0 Then rsDawnTime.Close()
+            If m_rs_Weather.State > 0 Then m_rs_Weather.Close()
         End Try
     End Sub
     ''' <summary>

@@ -11,6 +11,7 @@ Partial Public Class frmMain
         'Load Preferences
         If Not LoadConfigSettings Then
             Application.Exit()
+            Exit Sub
         End If
 
         Me.Text = "SEOW DCS - " & (StrDCSVersion)

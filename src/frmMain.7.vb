@@ -67,11 +67,11 @@ Partial Public Class frmMain
 							' properties name stays "undefined" but the function still returns
 							' True. For example, C:\m\a.mis is tried as C:\m\a.properties, then
 							' C:\m\a_ru.properties.
-							If IO.File.Exists(Replace(basFiles.strMissionTemplateFileName, ".mis", ".properties")) Then
-								basFiles.strPropertiesTemplateFileName = Replace(basFiles.strMissionTemplateFileName, ".mis", ".properties")
+							If IO.File.Exists(Path.ChangeExtension(basFiles.strMissionTemplateFileName, ".properties")) Then
+								basFiles.strPropertiesTemplateFileName = Path.ChangeExtension(basFiles.strMissionTemplateFileName, ".properties")
 
-							ElseIf IO.File.Exists(Replace(basFiles.strMissionTemplateFileName, ".mis", "_ru.properties")) Then
-								basFiles.strPropertiesTemplateFileName = Replace(basFiles.strMissionTemplateFileName, ".mis", "_ru.properties")
+							ElseIf IO.File.Exists(Path.ChangeExtension(basFiles.strMissionTemplateFileName, Nothing) & "_ru.properties") Then
+								basFiles.strPropertiesTemplateFileName = Path.ChangeExtension(basFiles.strMissionTemplateFileName, Nothing) & "_ru.properties"
 
 							End If
 
@@ -242,6 +242,8 @@ Partial Public Class frmMain
 
 		End Try
 
+		wc.Dispose()
+
 	End Function
 
 	Private Sub cmdBuildMission_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBuildMission.Click
@@ -317,6 +319,7 @@ Partial Public Class frmMain
 
 		Catch ex As Exception
 
+			TextBoxMesVisible(True)
 			MessageBox(Err.Number & " " & Err.Description, MsgBoxStyle.Exclamation)
 
 		End Try

@@ -69,6 +69,22 @@ Public Class InitializeTests
         End Try
     End Sub
 
+    ''' <summary>A template named with an upper-case extension takes the properties file beside it.</summary>
+    <Fact>
+    Public Sub UpperCaseTemplateExtensionFindsItsProperties()
+        ResetDatabase("tests/data/campaign.sql")
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "solvonex-init-upper")
+        IO.Directory.CreateDirectory(dir)
+        IO.File.Copy(RepoPath("tests/data/template/TestCampaign.mis"), IO.Path.Combine(dir, "Upper.MIS"), True)
+        IO.File.Copy(RepoPath("tests/data/template/TestCampaign.properties"), IO.Path.Combine(dir, "Upper.properties"), True)
+        Dim main As frmMain = Import(IO.Path.Combine(dir, "Upper.MIS"))
+        Try
+            Assert.Equal("Allied objectives:<br>Hold Krasnograd and its works.<br>Cut the railway at Gorki Station.", CStr(Scalar("SELECT Allied_Objectives FROM Sector_Objectives WHERE Campaign_Sector = 'TestMap'")))
+        Finally
+            QuitProgram()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub UnknownAircraftTypeFlushesTheDatabase()
         ResetDatabase("tests/data/campaign.sql")

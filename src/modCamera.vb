@@ -39,18 +39,21 @@ Module modCamera
             Loop
 
             strLine = srMissionMA.ReadLine()
-            Do Until InStr(strLine, "[") = 1 Or InStr(UCase(strLine), "[BRIDGE]") > 0 Or _
+            Do Until strLine Is Nothing OrElse InStr(strLine, "[") = 1 Or InStr(UCase(strLine), "[BRIDGE]") > 0 Or _
             InStr(UCase(strLine), "[HOUSE]") > 0
-                ' Each line must hold X, Y and altitude split by single spaces, e.g. "1200 3400
-                ' 150"; fewer than three parts throws, and the remaining lines are not stored.
-                astrParts = Split(Trim(strLine), " ")
+                ' Blank lines are skipped. Other lines must hold X, Y and altitude split by single
+                ' spaces, e.g. "1200 3400 150"; fewer than three parts throws, and the remaining
+                ' lines are not stored.
+                If Trim(strLine) <> "" Then
+                    astrParts = Split(Trim(strLine), " ")
 
-                strTemp = "INSERT INTO Cameras (Host,Theatre,Map,X,Y,Altitude) " _
-                & "VALUES ('" & fnSQLText(User(item).TxtHost) & "', " _
-                & "'" & fnSQLText(User(item).TxtTheatre) & "', " _
-                & "'" & fnSQLText(modMissionAnalyzer.strThisMap) & "', '" & fnSQLText(astrParts(0)) & "', " _
-                & "'" & fnSQLText(astrParts(1)) & "', '" & fnSQLText(astrParts(2)) & "')"
-                modDB.ExecuteDBCommand(item, strTemp, True)
+                    strTemp = "INSERT INTO Cameras (Host,Theatre,Map,X,Y,Altitude) " _
+                    & "VALUES ('" & fnSQLText(User(item).TxtHost) & "', " _
+                    & "'" & fnSQLText(User(item).TxtTheatre) & "', " _
+                    & "'" & fnSQLText(modMissionAnalyzer.strThisMap) & "', '" & fnSQLText(astrParts(0)) & "', " _
+                    & "'" & fnSQLText(astrParts(1)) & "', '" & fnSQLText(astrParts(2)) & "')"
+                    modDB.ExecuteDBCommand(item, strTemp, True)
+                End If
 
                 strLine = srMissionMA.ReadLine()
             Loop

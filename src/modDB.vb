@@ -416,9 +416,9 @@ Module modDB
 
             If transInProg Then
                 If User(item).DatabaseProvider = DB_SQL_PROVIDER Then
-                    AdoMySQL.CommitTrans()
+                    AdoMySQL.RollbackTrans()
                 ElseIf User(item).DatabaseProvider = DB_MS_PROVIDER Then
-                    AdoMSAccess.CommitTrans()
+                    AdoMSAccess.RollbackTrans()
                 End If
             End If
 

@@ -80,6 +80,11 @@ Public Class Connection
         Transaction = Nothing
     End Sub
 
+    Public Sub RollbackTrans()
+        If Transaction IsNot Nothing Then Transaction.Rollback()
+        Transaction = Nothing
+    End Sub
+
     Friend Function NewCommand(ByVal strSQL As String, Optional ByVal params As Parameters = Nothing) As OdbcCommand
         If Odbc Is Nothing Then Throw New InvalidOperationException("Operation is not allowed when the object is closed.")
         If IsJet Then strSQL = JetSql.ToSqlite(strSQL)

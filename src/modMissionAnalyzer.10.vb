@@ -23,7 +23,7 @@ Partial Module modMissionAnalyzer
 
         ' Fields used: 0 time, 2 protagonist, 3 event type, 4 damage value, 7 antagonist, last two
         ' X and Y.
-        strFields = Split(Trim(Replace(Replace(strLine, "  ", " "), "\t", "")), " ") 'remove all tabs and double spaces
+        strFields = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries) 'remove all tabs and double spaces
         dtEventTime = CDate(Trim(Replace(strFields(0), "\t", "")))
 
         strProtagonist = Trim(Replace(strFields(2), "\t", ""))
@@ -36,6 +36,7 @@ Partial Module modMissionAnalyzer
 
         strObj1Group = getGroupName(strProtagonist, bIsInstallation)
         bSpecial = False
+        strEventType = Trim(strFields(3))
 
         If hashUnit.ContainsKey(strProtagonist) Then
             oUnit = CType(hashUnit.Item(strProtagonist), SE_Unit)
@@ -47,7 +48,6 @@ Partial Module modMissionAnalyzer
             Call MessageBox("modMissionAnalyzer.subActionEventShip: trying to gather damage status for unknown ship.", vbOKOnly + vbCritical)
         End If
 
-        strEventType = Trim(strFields(3))
         ' Position is read from the last two fields, so it stays right however many fields come
         ' before it.
         X = CDbl(strFields(UBound(strFields) - 1))
@@ -159,7 +159,7 @@ Partial Module modMissionAnalyzer
         Try 'strings for date/time, speed value, X, Y
 
             ' Fields used: 0 time, 2 unit, 5 speed, last two X and Y.
-            strFields = Split(Trim(Replace(Replace(strLine, "  ", " "), "\t", "")), " ") '\t and  multiple spaces removed
+            strFields = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries) '\t and  multiple spaces removed
             strMaxSpeedEventtime = Trim(Replace(strFields(0), "\t", ""))
             ' Seconds between the start of the last mission sequence and this event.
             lngTimeFromLastSeqnum = intMissionIntervalSeconds(strLastMissionSequenceNumber, CDate(strMaxSpeedEventtime))
@@ -256,6 +256,9 @@ Partial Module modMissionAnalyzer
 
         Catch exc As Exception
             Call MessageBox("modMissionAnalyzer.subReductionEventShip: " & Err.Number & " " & Err.Description, vbOKOnly + vbCritical)
+        Finally
+            If rs2.State > 0 Then rs2.Close()
+            If rs.State > 0 Then rs.Close()
         End Try
 
     End Sub
@@ -274,7 +277,7 @@ Partial Module modMissionAnalyzer
         Dim oCombinedUnit As SE_CombinedUnit
 
         Try
-            strFields = Split(Trim(Replace(Replace(strLine, "  ", " "), "\t", "")), " ") 'remove all tabs and double spaces
+            strFields = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries) 'remove all tabs and double spaces
             ' Field 1 holds the unit name. Time, unit, speed or damage in the other handlers come
             ' from fields 0, 2 and beyond.
             strUNM = Trim(Replace(strFields(1), "\t", ""))

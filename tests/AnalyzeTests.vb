@@ -48,7 +48,7 @@ Public Class AnalyzeTests
             Assert.Equal({"The latest campaign mission for Sector TestMap, Theatre 'TestTheatre' has been analyzed. There are 0 missions in progress. Check the situation map in the MP."}, Messages)
             Dim played As String = "Mission = '" & Mission & ".mis'"
             Assert.Equal("2400 13", CStr(Scalar("SELECT CONCAT(Duration, ' ', Mis_Time) FROM MissionData WHERE Mission_Name = '" & Mission & ".mis'")))
-            Assert.Equal(3, Rows("ActionData WHERE " & played & " AND Obj2Group IN ('g0100', 'r0100') AND Event IN ('destroyed by', 'shot down by', 'damaged by')"))
+            Assert.Equal(3, Rows("ActionData WHERE " & played & " AND Obj2Group IN ('g0100', 'r0100') AND Event IN ('destroyed by', 'shot down by', 'hull1 damaged by')"))
             Assert.Equal(3, Rows("ObjMissionDisposition WHERE " & played & " AND Disposition = 'Landed'"))
             Assert.Equal("150 1 Landed", CStr(Scalar("SELECT CONCAT(Pilot_Score, ' ', Enemy_Aircraft, ' ', Pilot_State) FROM Pilot_Scores WHERE Pilot_Name = 'TestPilot'")))
             Assert.Equal("r0100 Landed", CStr(Scalar("SELECT CONCAT(ObjGroup, ' ', Disposition) FROM PilotMissionData, PilotMissionDisposition WHERE PilotMissionData.Pilot = 'TestPilot' AND PilotMissionDisposition.Pilot = 'TestPilot'")))

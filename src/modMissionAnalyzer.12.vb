@@ -21,7 +21,7 @@ Partial Module modMissionAnalyzer
             ' Lines with no usable killer name, and plain "was killed at" lines, end here.
             If InStr(strLine, "has chute destroyed by _para_") > 0 Or InStr(strLine, "has chute destroyed by NONAME") > 0 Or InStr(strLine, "has chute destroyed by  at") > 0 Or InStr(strLine, "was killed at ") > 0 Then Exit Sub
             '---determine killed paratrooper---
-            strFields = Split(Trim(Replace(Replace(strLine, "  ", " "), "\t", "")), " ")
+            strFields = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
             lngActionTime = Trim(strFields(0))
             ' The last two fields are the X and Y map coordinates.
             dblObjectX = strFields(strFields.Length - 2)
@@ -128,6 +128,7 @@ Partial Module modMissionAnalyzer
             Dim intCrewIndex As Integer
             Dim bLog As Boolean
             Dim tmpAIRecord As AICrewDisposition
+            Dim bMatched As Boolean = False
             ' Crew index (255) or (-1) is the paratrooper mark also tested in subParatrooperEvent,
             ' so these seats are not treated as pilots.
             If InStr(strPilotSeat, "(255)") > 0 Or InStr(strPilotSeat, "(-1)") > 0 Then Exit Sub
@@ -187,36 +188,38 @@ Partial Module modMissionAnalyzer
                                 End If
                         End Select
                         hashPilotRecord(strTmp) = prItem
-                    Else 'set AI crew disposition
-                        ' The first event fills in the unit details; later events change only
-                        ' disposition, time and position.
-                        If Not hashAICrewDisposition.ContainsKey(strPilotSeat) Then
-                            'create new AI crew member
-                            setAICrewDefault(tmpAIRecord)
-                            tmpAIRecord.Disposition = strAction
-                            tmpAIRecord.EventTime = strEventTime
-                            tmpAIRecord.Air_Regiment = strRegiment
-                            tmpAIRecord.Airframe_Class = strAirframeClass
-                            tmpAIRecord.Airframe_Index = strAirframeIndex
-                            tmpAIRecord.Airframe_Type = strAirframeType
-                            tmpAIRecord.Skill = strPilotSkill
-                            tmpAIRecord.Alignment = strPilotAlignment
-                            tmpAIRecord.Crew_Index = intCrewIndex
-                            tmpAIRecord.X = strAcX
-                            tmpAIRecord.Y = strAcY
-                            hashAICrewDisposition.Add(strPilotSeat, tmpAIRecord)
-                        Else
-                            'update AI crew member
-                            tmpAIRecord = hashAICrewDisposition(strPilotSeat)
-                            tmpAIRecord.Disposition = strAction
-                            tmpAIRecord.EventTime = strEventTime
-                            tmpAIRecord.X = strAcX
-                            tmpAIRecord.Y = strAcY
-                            hashAICrewDisposition(strPilotSeat) = tmpAIRecord
-                        End If
+                        bMatched = True
                     End If
                 End If
             Next
+            If Not bMatched Then 'set AI crew disposition
+                ' The first event fills in the unit details; later events change only
+                ' disposition, time and position.
+                If Not hashAICrewDisposition.ContainsKey(strPilotSeat) Then
+                    'create new AI crew member
+                    setAICrewDefault(tmpAIRecord)
+                    tmpAIRecord.Disposition = strAction
+                    tmpAIRecord.EventTime = strEventTime
+                    tmpAIRecord.Air_Regiment = strRegiment
+                    tmpAIRecord.Airframe_Class = strAirframeClass
+                    tmpAIRecord.Airframe_Index = strAirframeIndex
+                    tmpAIRecord.Airframe_Type = strAirframeType
+                    tmpAIRecord.Skill = strPilotSkill
+                    tmpAIRecord.Alignment = strPilotAlignment
+                    tmpAIRecord.Crew_Index = intCrewIndex
+                    tmpAIRecord.X = strAcX
+                    tmpAIRecord.Y = strAcY
+                    hashAICrewDisposition.Add(strPilotSeat, tmpAIRecord)
+                Else
+                    'update AI crew member
+                    tmpAIRecord = hashAICrewDisposition(strPilotSeat)
+                    tmpAIRecord.Disposition = strAction
+                    tmpAIRecord.EventTime = strEventTime
+                    tmpAIRecord.X = strAcX
+                    tmpAIRecord.Y = strAcY
+                    hashAICrewDisposition(strPilotSeat) = tmpAIRecord
+                End If
+            End If
         Catch ex As Exception
             MessageBox("modMissionAnalyzer.subUpdatePilotStatus: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
         End Try

@@ -45,7 +45,7 @@ Partial Module modMissionAnalyzer
         Try
             strLineParts = Nothing
 
-            strLineParts = Split(Trim(Replace(Replace(strLine, "  ", " "), "\t", "")))
+            strLineParts = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 
             ' The name starts 5 characters after "Name:". For example, "Name: Bob" gives InStr =
             ' 1, so the start is 6 and Mid returns " Bob", which is trimmed below.
@@ -57,8 +57,8 @@ Partial Module modMissionAnalyzer
 
             strPilot = Trim(strPack(strPilot))
 
-            ' The host pilot's scores are read but not looked up, so an unknown host name never
-            ' triggers the message below.
+            ' The host pilot's record is loaded only when it is present, so an unknown host name
+            ' never triggers the message below.
             If strPilot <> strHostPilot Then
                 If hashPilotRecord.ContainsKey(strPilot) Then
                     prPilotRecord = hashPilotRecord(strPilot)
@@ -66,13 +66,14 @@ Partial Module modMissionAnalyzer
                     basMess.MessageBox("modMissionAnalyzer.subGatherScores: unknown pilot " & strPilot, MsgBoxStyle.Information)
                     Exit Sub
                 End If
+            ElseIf hashPilotRecord.ContainsKey(strPilot) Then
+                prPilotRecord = hashPilotRecord(strPilot)
             End If
 
             strLine = srLogMA.ReadLine()
 
-            ' The loop stops only on a line containing the dashed separator, so every score line
-            ' must come before it.
-            Do Until InStr(strLine, "---------------") > 0
+            ' The loop stops at a line containing the dashed separator or at the end of the log.
+            Do Until strLine Is Nothing OrElse InStr(strLine, "---------------") > 0
                 strLineParts = Nothing
                 strLineParts = Split(Trim(strLine), ":")
                 strPilotTag = Trim(strLineParts(0))
@@ -172,10 +173,12 @@ Partial Module modMissionAnalyzer
         Dim puprPilotRecord As Pilot_Record
 
         Try
-            strLineParts = Split(Trim(Replace(Replace(strLine, "  ", " "), "\t", "")))
+            strLineParts = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 
             If InStr(strLine, "trying to occupy") > 0 Then
                 strAircraft = strLineParts(UBound(strLineParts))
+                ' In this form the seat is the last token; keep it where the code below reads it.
+                strLineParts(1) = strAircraft
                 strSeat = strAircraft
                 ' This cuts the seat index in parentheses. For example, "ABC01(1)" has "(" at 6,
                 ' so the result is "ABC01". Without "(", Left gets length -1 and throws into the
@@ -275,12 +278,12 @@ Partial Module modMissionAnalyzer
                 End If
             End If
 
-            ' Each group is added once to a "|"-joined list. Membership is a substring test, and
+            ' Each group is added once to a "|"-joined list. Membership matches whole entries, and
             ' it only counts when the human holds seat 0 and CS_Human_Recon_Supply_Flights is 1.
-            If puprPilotRecord.inControl And InStr(strAllReconFlights, strGroup) > 0 And InStr(strConfirmedHumanReconFlights, strGroup) = 0 And CS_Human_Recon_Supply_Flights = 1 Then
+            If puprPilotRecord.inControl And InStr("|" & strAllReconFlights & "|", "|" & strGroup & "|") > 0 And InStr("|" & strConfirmedHumanReconFlights, "|" & strGroup & "|") = 0 And CS_Human_Recon_Supply_Flights = 1 Then
                 strConfirmedHumanReconFlights = strConfirmedHumanReconFlights & strGroup & "|"
             End If
-            If puprPilotRecord.inControl And InStr(strAllSupplyDropFlights, strGroup) > 0 And InStr(strConfirmedHumanSupplyDropFlights, strGroup) = 0 And CS_Human_Recon_Supply_Flights = 1 Then
+            If puprPilotRecord.inControl And InStr("|" & strAllSupplyDropFlights & "|", "|" & strGroup & "|") > 0 And InStr("|" & strConfirmedHumanSupplyDropFlights, "|" & strGroup & "|") = 0 And CS_Human_Recon_Supply_Flights = 1 Then
                 strConfirmedHumanSupplyDropFlights = strConfirmedHumanSupplyDropFlights & strGroup & "|"
             End If
 

@@ -128,6 +128,21 @@ Public Class AnalyzeTests
         End Try
     End Sub
 
+    ''' <summary>A log cut short inside the last score block, before its dashed line, is still analyzed.</summary>
+    <Fact>
+    Public Sub LogCutShortInAScoreBlockIsAnalyzed()
+        Dim main As frmMain = Built()
+        Try
+            Dim log As String = WriteLog(Mission)
+            IO.File.WriteAllText(log, IO.File.ReadAllText(log).TrimEnd().TrimEnd("-"c))
+            Ui(Sub() main.cmdAnalyzeLastMission.PerformClick())
+            Assert.Equal({"The latest campaign mission for Sector TestMap, Theatre 'TestTheatre' has been analyzed. There are 0 missions in progress. Check the situation map in the MP."}, Messages)
+            Assert.Equal("150", CStr(Scalar("SELECT Pilot_Score FROM Pilot_Scores WHERE Pilot_Name = 'TestPilot'")))
+        Finally
+            QuitProgram()
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Issue "Mission analyzer: its missing members": the rules the analysis rests on, through extra
     ''' log lines. A second hit sinks the cruiser (isSunk); aircraft 2 of r0100 lands far away, then

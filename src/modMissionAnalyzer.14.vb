@@ -73,6 +73,7 @@ Partial Module modMissionAnalyzer
                     ' A duplicate group name stops the whole load. isValid stays False and the
                     ' combined unit, ship and installation loads are skipped.
                     MessageBox("modMissionAnalyzer.subLoadUnitHashtable: duplicate hashkey for " & strGroupName, MsgBoxStyle.Information)
+                    rsMission.Close()
                     Exit Sub
                 End If
                 ' Only named groups get a transporter entry. The first unit that names a group
@@ -148,6 +149,7 @@ Partial Module modMissionAnalyzer
             rs.Close()
         Catch ex As Exception
             MessageBox("modMissionAnalyzer.subLoadInstallationDamageValues: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+            If rs.State > 0 Then rs.Close()
         End Try
     End Sub
     ''' <summary>
@@ -199,6 +201,7 @@ Partial Module modMissionAnalyzer
             rs.Close()
         Catch ex As Exception
             MessageBox("modMissionAnalyzer.subLoadShipDamageValues: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+            If rs.State > 0 Then rs.Close()
         End Try
     End Sub
 End Module

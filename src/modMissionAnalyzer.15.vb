@@ -212,7 +212,7 @@ Partial Module modMissionAnalyzer
 
             End While
 
-            If User(item).DatabaseProvider = "mysql" And User(item).chkUseExtendedInserts = True Then
+            If User(item).DatabaseProvider = "mysql" And User(item).chkUseExtendedInserts = True And strExtendedInsert <> strInsert Then
                 ' Drops the trailing comma of the last appended row.
                 strExtendedInsert = Left(strExtendedInsert, Len(strExtendedInsert) - 1)
                 ExecuteDBCommand(item, strExtendedInsert, True)
@@ -367,13 +367,13 @@ Partial Module modMissionAnalyzer
             If CS_Track_Fuel_Consumption = 1 Then
 
                 'Assumes (Quantity Gas X (contenance / 3.78))/5633 offmap
-                strSql = "UPDATE OffMap_Supply_Reserves SET Allied_OffMap_Reserves = Allied_OffMap_Reserves + " & thisUnit.Fuel_Freight * TotalObjects & ";"
+                strSql = "UPDATE OffMap_Supply_Reserves SET Allied_OffMap_Reserves = Allied_OffMap_Reserves + " & thisUnit.Fuel_Freight * thisUnit.Quantity & ";"
                 ' Nationality "R" credits the Allied reserve and any other value the Axis reserve;
                 ' this always replaces the statement built just above.
                 If UCase(thisUnit.Nationality) = "R" Then
-                    strSql = "UPDATE OffMap_Supply_Reserves SET Allied_OffMap_Reserves = Allied_OffMap_Reserves + " & thisUnit.Fuel_Freight * TotalObjects & ";"
+                    strSql = "UPDATE OffMap_Supply_Reserves SET Allied_OffMap_Reserves = Allied_OffMap_Reserves + " & thisUnit.Fuel_Freight * thisUnit.Quantity & ";"
                 Else
-                    strSql = "UPDATE OffMap_Supply_Reserves SET Axis_OffMap_Reserves = Axis_OffMap_Reserves + " & thisUnit.Fuel_Freight * TotalObjects & ";"
+                    strSql = "UPDATE OffMap_Supply_Reserves SET Axis_OffMap_Reserves = Axis_OffMap_Reserves + " & thisUnit.Fuel_Freight * thisUnit.Quantity & ";"
                 End If
                 ExecuteDBCommand(item, strSql, True)
 

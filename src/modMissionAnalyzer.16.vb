@@ -175,14 +175,14 @@ Partial Module modMissionAnalyzer
             Dim strSQL As String = "SELECT Normal_Group_Strength FROM Object_Specifications WHERE Object_Type = '" & Replace(strObjectType, "'", "''") & "';"
             Call modDB.openDBRecordset(item, tmpRecordset, strSQL)                       ' 8-Jan-2011
 
-            If tmpRecordset.EOF Then
-                '   No unit of required type found
+            If tmpRecordset.EOF OrElse IsDBNull(tmpRecordset.Fields("Normal_Group_Strength").Value) Then
+                '   No unit of required type found, or its strength is empty
                 '   Possibly a new unit type. Assign max strength to 1 and
                 '   warn player to update Object_Specifications table in DB.
 
                 Call basMess.MessageBox("No maximum strength listed for units of type " & strObjectType & ". Setting to strength = 1", MsgBoxStyle.Information)
-                ' A missing Object_Specifications row yields 1, not 0. If an exception is caught,
-                ' the function returns the Integer default of 0.
+                ' A missing Object_Specifications row or an empty strength yields 1, not 0. If an
+                ' exception is caught, the function returns the Integer default of 0.
                 intMaximumStrength = 1
             Else
                 '   Return maximum unit strength
@@ -411,6 +411,11 @@ Partial Module modMissionAnalyzer
                 '   Could be caused by (say) a Sector_Dominance entry with missing attributes
                 Call basMess.MessageBox("modMissionAnalyzer.subGatherCombatants: possible missing combatant nations in Navy_Units or Railway_Units tables", MsgBoxStyle.Critical)
             End If
+        Finally
+            If tmpRecordset1.State > 0 Then tmpRecordset1.Close()
+            If tmpRecordset2.State > 0 Then tmpRecordset2.Close()
+            If tmpRecordset3.State > 0 Then tmpRecordset3.Close()
+            If tmpRecordset4.State > 0 Then tmpRecordset4.Close()
         End Try
     End Function
 

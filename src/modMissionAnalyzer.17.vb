@@ -298,6 +298,7 @@ Partial Module modMissionAnalyzer
                 rsRecon.Close()
             End If
         Catch excError As Exception
+            If rsRecon.State > 0 Then rsRecon.Close()
             MessageBox("modMissionAnalyzer.subAddHumanReconPhoto: " & CStr(Err.Number) & " " & Err.Description, MsgBoxStyle.Critical)
         End Try
     End Sub

@@ -358,18 +358,18 @@ Partial Module modMissionAnalyzer
             ' if that token is empty, and the Catch below reports it.
             strUnitGroup = Left(strLineElements(1), Len(strLineElements(1)) - 1)
             'this code should add certain key events affected by the human, such as human recon, paradrops and search and rescue events
-            If InStr(strAllReconFlights, strUnitGroup) > 0 Then
+            If InStr("|" & strAllReconFlights & "|", "|" & strUnitGroup & "|") > 0 Then
                 'we are dealing with a human controlled recon flight
                 Call subAddHumanReconPhoto(item, strLine)
                 Exit Sub
             End If
-            If InStr(strAllSupplyDropFlights, strUnitGroup) > 0 Then
+            If InStr("|" & strAllSupplyDropFlights & "|", "|" & strUnitGroup & "|") > 0 Then
                 'we are dealing with a human controlled supply drop
                 Call subAddHumanSupplyDrop(item, strLine)
                 Exit Sub
             End If
 
-            If InStr(strAllParatrooperAssaultFlights, strUnitGroup) > 0 Then
+            If InStr("|" & strAllParatrooperAssaultFlights & "|", "|" & strUnitGroup & "|") > 0 Then
                 'we are dealing with a human controlled assault
                 Call subAddHumanParatrooperAssault(item, strLine)
                 Exit Sub

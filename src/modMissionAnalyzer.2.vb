@@ -155,6 +155,7 @@ Partial Module modMissionAnalyzer
 		Catch ex As Exception
 
 			MessageBox("modMissionAnalyzer.subInitializeInstallations: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+			If rst.State > 0 Then rst.Close()
 		End Try
 
 	End Sub

@@ -305,7 +305,7 @@ Partial Module modMissionAnalyzer
                     ' counted too. Example: Quantity 4, three shot down and two crashed gives -1,
                     ' which is clamped to 0 and wipes out the group.
                     intCount = Max(0, intCount)
-                    If intCount = 0 Then
+                    If intCount = 0 And CInt(rscDamage.Fields("Quantity").Value) > 0 Then
 
                         ' A wiped-out group is left with no fuel, detached from any transporter,
                         ' and placed at its last loss position.
@@ -371,7 +371,8 @@ Partial Module modMissionAnalyzer
                                            "WHERE Map = '" & strSQLquote(strThisMap) & "' AND " & _
                                            "Supply_Point = '" & strSQLquote(strResupplyPoint) & "' AND " & _
                                            "Committed = 0 AND " & _
-                                           "ObjType = '" & strSQLquote(rscWithdrawn.Fields("Withdraw_Type").Value & "") & "'"
+                                           "ObjType = '" & strSQLquote(rscWithdrawn.Fields("Withdraw_Type").Value & "") & "' AND " & _
+                                           "Transit = " & CStr(intTransit)
                         Call ExecuteDBCommand(item, strQuery, True)
                         Call subDestroyFreight(item, rscWithdrawn.Fields("Obj1Group").Value, rscWithdrawn.Fields("X_Axis").Value, rscWithdrawn.Fields("Y_Axis").Value, "destroyed by", Trim(rscWithdrawn.Fields("Obj2").Value), StrMissionName, strEndOfMission, 1)
                     Else
@@ -469,9 +470,9 @@ Partial Module modMissionAnalyzer
                 End If
 
                 ' strAirframesLost lives at module level, so an airframe already logged in an
-                ' earlier call is never inserted twice. The check matches the name followed by
-                ' "|".
-                If InStr(strAirframesLost, ptrCapture.Airframe_Name & "|") < 1 Then
+                ' earlier call is never inserted twice. The check matches the whole name between
+                ' "|" separators.
+                If InStr("|" & strAirframesLost, "|" & ptrCapture.Airframe_Name & "|") < 1 Then
                     '*** record that this airframe has been advanced
                     If CS_Aircraft_Capture = 1 Then
                         event_Renamed = "captured by"

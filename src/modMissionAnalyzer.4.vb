@@ -52,6 +52,7 @@ Partial Module modMissionAnalyzer
                     ' sequence number set elsewhere in this module.
                     Call subCampaignNotice(item, strPreviousMap, strLastMissionSequenceNumber, strOldNation, strAlignment)
                 End If
+                rsData.Close()
 
                 ' The original group is zeroed whether or not a source row was found. This step is
                 ' skipped only when no new platoon name could be made.
@@ -162,6 +163,7 @@ Partial Module modMissionAnalyzer
                 intOldQuantity = intQuantity
                 If Not rsData2.EOF Then
                     intQuantity = CInt(rsData2.Fields("Quantity").Value)
+                    intOldQuantity = intQuantity
                     dblObjectX = CDbl(rsData2.Fields("Start_X_Axis").Value)
                     dblObjectY = CDbl(rsData2.Fields("Start_Y_Axis").Value)
                 End If
@@ -235,8 +237,8 @@ Partial Module modMissionAnalyzer
                     End If
                     rsAirbases.Close()
                 End If
-                ' intOldQuantity is always 0 here, so the surviving count is written back only
-                ' when at least one member of the unit remains.
+                ' intOldQuantity holds the quantity read before losses, so the surviving count is
+                ' written back only when losses changed it.
                 If intQuantity <> intOldQuantity Then
                     strQuery = "UPDATE ObjMissionData SET Quantity = " & intQuantity & " WHERE Obj_Group_Name = '" & strSQLquote(strDemolitionUnit) & "' AND Mission_Name = '" & strSQLquote(StrMissionName) & "';"
                     Call ExecuteDBCommand(item, strQuery, True)

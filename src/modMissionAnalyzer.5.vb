@@ -6,7 +6,7 @@ Partial Module modMissionAnalyzer
 
     ''' <summary>
     ''' Needs srMissionMA already open at the mission file's header. Returns False only when the
-    ''' header names an unsupported map.
+    ''' header names an unsupported map or an error is raised while it is read.
     ''' </summary>
     Private Function subLoadEnvironment(ByRef frm As System.Windows.Forms.Form, ByVal item As Integer, ByRef strLine As String) As Boolean
 
@@ -149,6 +149,7 @@ Partial Module modMissionAnalyzer
                 End If
 
                 strLine = srMissionMA.ReadLine()
+                If strLine Is Nothing Then Exit Do
 
             Loop
 
@@ -156,6 +157,7 @@ Partial Module modMissionAnalyzer
 
         Catch ex As Exception
             MessageBox("modMissionAnalyzer.isLoadMissionHeaders: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+            isLoadMissionHeaders = False
         End Try
 
     End Function

@@ -31,6 +31,7 @@ Partial Module modMissionAnalyzer
             ' returns with isValid still True.
             Do Until InStr(UCase(strLine), "[WING]") > 0
                 strLine = srMissionMA.ReadLine
+                If strLine Is Nothing Then Exit Sub
                 If InStr(UCase(strLine), "[CHIEFS]") > 0 Or InStr(UCase(strLine), "[NSTATIONARY]") > 0 Then
                     Exit Sub
                 End If
@@ -116,6 +117,10 @@ Partial Module modMissionAnalyzer
                 End If
                 If hashUnit.ContainsKey(strUnitNameMapping) Then
                     tmpSEUnit = hashUnit(strUnitNameMapping)
+                Else
+                    tmpSEUnit = New SE_Unit
+                    Call subSetUnitDefault(tmpSEUnit)
+                    tmpSEUnit.Object_Group_Name = strUnitNameMapping
                 End If
                 strLine = srMissionMA.ReadLine
                 If InStr(strLine, "Planes") <> 0 Then
@@ -354,6 +359,7 @@ Partial Module modMissionAnalyzer
             Loop
         Catch excError As Exception
             MessageBox("modMissionAnalyzer.subProcessWings: " & Err.Number & " " & Err.Description, vbOKOnly + vbCritical)
+            isValid = False
         End Try
     End Sub
 

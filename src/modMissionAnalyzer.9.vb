@@ -8,10 +8,8 @@ Partial Module modMissionAnalyzer
     Private Sub subAddDisconnectionEvent(ByVal strLine As String)
         Try
 
-            ' In VB "\t" is the two characters backslash and t, not a tab. One pass turns each
-            ' pair of spaces into one, so a run of four spaces leaves two and an empty entry in
-            ' items.
-            Dim items() As String = Split(Trim(Replace(Replace(strLine, "  ", " "), "\t", "")), " ")
+            ' Tabs count as spaces, and a run of spaces leaves no empty entry in items.
+            Dim items() As String = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
             Dim EventTime As Date = CDate(Trim(Replace(items(0), "\t", "")))
             ' This drops the first nine characters, the time and its separator, as in "12:34:56 ".
             Dim strPilotName As String = Right(strLine, Len(strLine) - 9)
@@ -54,7 +52,7 @@ Partial Module modMissionAnalyzer
         Dim intIndex As Integer
         Dim isSubTarget As Boolean
 
-        Dim items() As String = Split(Trim(Replace(Replace(strLine, "  ", " "), "\t", "")), " ")
+        Dim items() As String = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim EventTime As Date = CDate(Trim(Replace(items(0), "\t", "")))
         Dim fptr As String = Trim(Replace(items(1), "\t", ""))
         If InStr(fptr, "(") > 0 Then fptr = Left(fptr, InStr(fptr, "(") - 1)
@@ -105,6 +103,7 @@ Partial Module modMissionAnalyzer
             strAirframesLost = strAirframesLost & fptr & "|"
         Else
             MessageBox("modMissionAnalyzer.subActionEvent: Unknown action event '" & strLine & "'", vbInformation)
+            Exit Sub
         End If
 
         If CrashingLand Then
@@ -162,10 +161,11 @@ Partial Module modMissionAnalyzer
 
         'Iterate through the transporting_group for each group record associated
         'with the transporting_group and register the event for each object.
+        'Chute events skip this loop, since the transport itself is not lost.
         SQlString = "SELECT * FROM ObjMissionData, Object_Specifications WHERE ObjMissionData.Mission_Name = '" & strSQLquote(StrMissionName) & "' AND ObjMissionData.Obj_Type = Object_Specifications.Object_Type AND ObjMissionData.Transporting_Group = '" & strSQLquote(strGroupName) & "' AND ObjMissionData.Quantity > 0 AND Object_Specifications.Object_Class <> 'SAC' AND Object_Specifications.Object_Class <> 'SACE';"
         openDBRecordset(item, rsTemp, SQlString)
 
-        Do While rsTemp.EOF = False
+        Do While rsTemp.EOF = False And strAction <> "parachute destroyed by"
             ' From here strGroupName holds the carried group, not the transport. Anything needing
             ' the transport's name must run before this loop.
             strGroupName = rsTemp.Fields("Obj_Group_Name").Value
@@ -207,7 +207,7 @@ ErrorHandler:
         Dim supplayETA As Integer
 
         Try
-            Dim items() As String = Split(Trim(Replace(Replace(strLine, "  ", " "), "\t", "")), " ")
+            Dim items() As String = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
             EventTime = CDate(Trim(Replace(items(0), "\t", "")))
             action = Trim(Replace(items(1), "\t", ""))
             Dim fptrOrig As String = action

@@ -265,6 +265,7 @@ Partial Module modMissionAnalyzer
                 basMess.StatusLabelTxt("Mission filename """ + basFiles.StrMissionName + """ does not match!", True)
                 basMess.MessageBox("Mission filename """ + basFiles.StrMissionName + """ found in the logfile does not match the filename generated during the last Build.", vbOKOnly + vbInformation)
                 CloseLogFile(item)
+                CloseMissionFile()
                 GoTo RecordAnalysisAborted
             End If
 
@@ -433,6 +434,8 @@ Partial Module modMissionAnalyzer
         Catch excError As Exception
 
             basMess.MessageBox("modMissionAnalyzer.subAnalyzeMission: " & Err.Number & " " & Err.Description, vbCritical)
+            If srLogMA IsNot Nothing Then CloseLogFile(item)
+            If srMissionMA IsNot Nothing Then CloseMissionFile()
 
         End Try
 
@@ -727,8 +730,8 @@ RecordAnalysisAborted: ' Jump here if the mission analysis is exited early due t
 
         Catch excError As Exception
 
-            ' An exception ends the remaining steps; isValid keeps whatever value was last
-            ' assigned to it.
+            ' An exception ends the remaining steps and marks the analysis as not valid.
+            isValid = False
             basMess.MessageBox("modMissionAnalyzer.subDoMissionAnalysis: " & Err.Number & " " & Err.Description, vbCritical)
 
         End Try

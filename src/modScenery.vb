@@ -81,9 +81,10 @@ Module modScenery
         Try
 
             'skip to "[Buildings]" section of mission file
-            Do Until InStr(UCase(strLine), "[BUILDINGS]") > 0
+            Do Until strLine Is Nothing OrElse InStr(UCase(strLine), "[BUILDINGS]") > 0
                 strLine = modMissionAnalyzer.srMissionMA.ReadLine
             Loop
+            If strLine Is Nothing Then Exit Sub
             strLine = modMissionAnalyzer.srMissionMA.ReadLine
 
             'load in bridge names from mission file
@@ -274,6 +275,8 @@ Module modScenery
 
         Catch ex As Exception
             basMess.MessageBox("modScenery.subAddBuildings: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        Finally
+            If BuildingsRS.State > 0 Then BuildingsRS.Close()
         End Try
 
     End Sub

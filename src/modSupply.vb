@@ -431,7 +431,7 @@ Partial Module modSupply
             dblFuelPercent = dblCUStrength(item, strUnit)
 
             ' Calculate supply needed based on unit strength
-            intFuelFromLocal = intQuantity * ((dblFuelPercent * intCapacity) - intHolding)
+            intFuelFromLocal = Math.Max(0, intQuantity * ((dblFuelPercent * intCapacity) - intHolding))
             intFuelFromLocalResource = 0
             intFuelFromFreight = 0
             intFinalMorale = intMorale
@@ -538,8 +538,8 @@ Partial Module modSupply
             ' A unit which needs refuelling which has loaded supply and which does not meet a static resource
             ' will draw on its loaded supply. Refuelling up to the fuel required is still possible.
             ' The amount drawn from load for aircraft is specified in the loadout.
-            ' Other supply consumption is not logged.
-            If intFuelFromLocalResource < intFuelFromLocal And intFreight > 0 And Not UCase(Left(strClass, 1)) = "P" Then intFuelFromLocalResource = intFuelFromLocalResource + Min(intQuantity * intFreight, intFuelFromLocal - intFuelFromLocalResource)
+            ' For other units the draw from load is kept in intFuelFromFreight, which reduces Fuel_Freight.
+            If intFuelFromLocalResource < intFuelFromLocal And intFreight > 0 And Not UCase(Left(strClass, 1)) = "P" Then intFuelFromFreight = Min(intQuantity * intFreight, intFuelFromLocal - intFuelFromLocalResource) : intFuelFromLocalResource = intFuelFromLocalResource + intFuelFromFreight
 
             ' Calculate morale adjustment based on fuel/supply received
             ' Morale reduces by 1 if the unit does not reach its minimum supply level from load or static resources
@@ -1216,7 +1216,7 @@ Partial Module modSupply
                             SQL = "UPDATE Industrial_Installations SET Holding = Holding-" & intFuelWithdrawn & " WHERE Location = '" & strSQLquote(SR.Name) & "' AND Installation_Type = 'Fuel';"
 
                         Case SUPPLY_RESOURCE_RAILWAYSTATION
-                            SQL = "UPDATE Railway_Stations SET Supply_Holding = Supply_Holding-" & intFuelWithdrawn & " WHERE Station_Name = '" & strSQLquote(SR.Name) & "' AND Map = '" & strThisMissionMap & "';"
+                            SQL = "UPDATE Railway_Stations SET Supply_Holding = Supply_Holding-" & intFuelWithdrawn & " WHERE Station_Name = '" & strSQLquote(SR.Name) & "' AND Control = '" & SR.Nation & "' AND Map = '" & strThisMissionMap & "';"
 
                         Case SUPPLY_RESOURCE_SUPPLYDROP
                             SQL = "UPDATE Supply_Drops SET Holding = Holding-" & intFuelWithdrawn & ", Recon = " & SR.Recon & " WHERE Map = '" & strThisMissionMap & "' AND Supply_Name = '" & strSQLquote(SR.Name) & "' AND Nationality = '" & SR.Nation & "';"
@@ -1227,9 +1227,9 @@ Partial Module modSupply
                         Case SUPPLY_RESOURCE_OFFMAP
                             Select Case UCase(SR.Nation)
                                 Case "R"
-                                    SQL = "UPDATE OffMap_Supply_Reserves SET Allied_OffMap_Reserves = Allied_OffMap_Reserves-" & intFuelWithdrawn & ";"
+                                    SQL = "UPDATE OffMap_Supply_Reserves SET Allied_OffMap_Reserves = Allied_OffMap_Reserves-" & intFuelWithdrawn & " WHERE Map = '" & strThisMissionMap & "';"
                                 Case "G"
-                                    SQL = "UPDATE OffMap_Supply_Reserves SET Axis_OffMap_Reserves = Axis_OffMap_Reserves-" & intFuelWithdrawn & ";"
+                                    SQL = "UPDATE OffMap_Supply_Reserves SET Axis_OffMap_Reserves = Axis_OffMap_Reserves-" & intFuelWithdrawn & " WHERE Map = '" & strThisMissionMap & "';"
                             End Select
 
                         ' Freight entries are stored with the type "Freight_" plus a class letter,

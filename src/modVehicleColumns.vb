@@ -27,6 +27,8 @@ Module modVehicleColumns
 
         Catch ex As Exception
             basMess.MessageBox("modVehicleColumns.intColumnStrength: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+        Finally
+            If RS.State > 0 Then RS.Close()
         End Try
 
     End Function
@@ -66,6 +68,8 @@ Module modVehicleColumns
             ' After an error the caller gets Nothing, not the empty string returned for an unknown
             ' type.
             basMess.MessageBox("modVehicleColumns.strParkedColumnMember: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+        Finally
+            If RS.State > 0 Then RS.Close()
         End Try
 
     End Function

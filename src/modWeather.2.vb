@@ -150,7 +150,18 @@ Partial Public Module modWeather
                 ccActual(0) = 0.75 * LastCloudHeightCode + 0.25 * CBfromV(vcActual(0), minCC, maxCC)
 
                 wsActual(0) = 0.75 * LastWindSpeed + 0.25 * WSfromVC(vcActual(0), ccActual(0))
-                wdActual(0) = 0.2 * LastWindDirection + 0.8 * WDfromVC(vcActual(0), ccActual(0))
+                wdActual(0) = WDfromVC(vcActual(0), ccActual(0))
+                If wdActual(0) - LastWindDirection > 180 Then
+                    wdActual(0) -= 360
+                ElseIf wdActual(0) - LastWindDirection < -180 Then
+                    wdActual(0) += 360
+                End If
+                wdActual(0) = 0.2 * LastWindDirection + 0.8 * wdActual(0)
+                If wdActual(0) > 360 Then
+                    wdActual(0) -= 360
+                ElseIf wdActual(0) < 0 Then
+                    wdActual(0) += 360
+                End If
                 ' Gusts and turbulence are not blended; they are derived fresh from the blended
                 ' speed.
                 wgActual(0) = WGfromVWS(vcActual(0), wsActual(0), bStorm)

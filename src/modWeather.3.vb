@@ -415,50 +415,58 @@ Partial Public Module modWeather
                     AxisSumVis6 = AxisSumVis6 + SixHrAxisVis(i + k)
                     If SixHrAxisVis(i + k) < AxisMinVis6 Then
                         AxisMinVis6 = SixHrAxisVis(i + k)
-                    ElseIf SixHrAxisVis(i + k) > AxisMaxVis6 Then
+                    End If
+                    If SixHrAxisVis(i + k) > AxisMaxVis6 Then
                         AxisMaxVis6 = SixHrAxisVis(i + k)
                     End If
                     AxisSumWS6 = AxisSumWS6 + SixHrAxisWS(i + k)
                     If SixHrAxisWS(i + k) < AxisMinWS6 Then
                         AxisMinWS6 = SixHrAxisWS(i + k)
-                    ElseIf SixHrAxisWS(i + k) > AxisMaxWS6 Then
+                    End If
+                    If SixHrAxisWS(i + k) > AxisMaxWS6 Then
                         AxisMaxWS6 = SixHrAxisWS(i + k)
                     End If
                     AxisSumWD6 = AxisSumWD6 + SixHrAxisWD(i + k)
                     If SixHrAxisWD(i + k) < AxisMinWD6 Then
                         AxisMinWD6 = SixHrAxisWD(i + k)
-                    ElseIf SixHrAxisWD(i + k) > AxisMaxWD6 Then
+                    End If
+                    If SixHrAxisWD(i + k) > AxisMaxWD6 Then
                         AxisMaxWD6 = SixHrAxisWD(i + k)
                     End If
                     AxisSumGust6 = AxisSumGust6 + SixHrAxisGust(i + k)
                     If SixHrAxisGust(i + k) < AxisMinGust6 Then
                         AxisMinGust6 = SixHrAxisGust(i + k)
-                    ElseIf SixHrAxisGust(i + k) > AxisMaxGust6 Then
+                    End If
+                    If SixHrAxisGust(i + k) > AxisMaxGust6 Then
                         AxisMaxGust6 = SixHrAxisGust(i + k)
                     End If
                     'setup allied
                     AlliedSumVis6 = AlliedSumVis6 + SixHrAlliedVis(i + k)
                     If SixHrAlliedVis(i + k) < AlliedMinVis6 Then
                         AlliedMinVis6 = SixHrAlliedVis(i + k)
-                    ElseIf SixHrAlliedVis(i + k) > AlliedMaxVis6 Then
+                    End If
+                    If SixHrAlliedVis(i + k) > AlliedMaxVis6 Then
                         AlliedMaxVis6 = SixHrAlliedVis(i + k)
                     End If
                     AlliedSumWS6 = AlliedSumWS6 + SixHrAlliedWS(i + k)
                     If SixHrAlliedWS(i + k) < AlliedMinWS6 Then
                         AlliedMinWS6 = SixHrAlliedWS(i + k)
-                    ElseIf SixHrAlliedWS(i + k) > AlliedMaxWS6 Then
+                    End If
+                    If SixHrAlliedWS(i + k) > AlliedMaxWS6 Then
                         AlliedMaxWS6 = SixHrAlliedWS(i + k)
                     End If
                     AlliedSumWD6 = AlliedSumWD6 + SixHrAlliedWD(i + k)
                     If SixHrAlliedWD(i + k) < AlliedMinWD6 Then
                         AlliedMinWD6 = SixHrAlliedWD(i + k)
-                    ElseIf SixHrAlliedWD(i + k) > AlliedMaxWD6 Then
+                    End If
+                    If SixHrAlliedWD(i + k) > AlliedMaxWD6 Then
                         AlliedMaxWD6 = SixHrAlliedWD(i + k)
                     End If
                     AlliedSumGust6 = AlliedSumGust6 + SixHrAlliedGust(i + k)
                     If SixHrAlliedGust(i + k) < AlliedMinGust6 Then
                         AlliedMinGust6 = SixHrAlliedGust(i + k)
-                    ElseIf SixHrAlliedGust(i + k) > AlliedMaxGust6 Then
+                    End If
+                    If SixHrAlliedGust(i + k) > AlliedMaxGust6 Then
                         AlliedMaxGust6 = SixHrAlliedGust(i + k)
                     End If
                 Next k
@@ -485,50 +493,58 @@ Partial Public Module modWeather
                     AxisSumVis24 = AxisSumVis24 + SixHrAxisVis(i + k)
                     If SixHrAxisVis(i + k) < AxisMinVis24 Then
                         AxisMinVis24 = SixHrAxisVis(i + k)
-                    ElseIf SixHrAxisVis(i + k) > AxisMaxVis24 Then
+                    End If
+                    If SixHrAxisVis(i + k) > AxisMaxVis24 Then
                         AxisMaxVis24 = SixHrAxisVis(i + k)
                     End If
                     AxisSumWS24 = AxisSumWS24 + SixHrAxisWS(i + k)
                     If SixHrAxisWS(i + k) < AxisMinWS24 Then
                         AxisMinWS24 = SixHrAxisWS(i + k)
-                    ElseIf SixHrAxisWS(i + k) > AxisMaxWS24 Then
+                    End If
+                    If SixHrAxisWS(i + k) > AxisMaxWS24 Then
                         AxisMaxWS24 = SixHrAxisWS(i + k)
                     End If
                     AxisSumWD24 = AxisSumWD24 + SixHrAxisWD(i + k)
                     If SixHrAxisWD(i + k) < AxisMinWD24 Then
                         AxisMinWD24 = SixHrAxisWD(i + k)
-                    ElseIf SixHrAxisWD(i + k) > AxisMaxWD24 Then
+                    End If
+                    If SixHrAxisWD(i + k) > AxisMaxWD24 Then
                         AxisMaxWD24 = SixHrAxisWD(i + k)
                     End If
                     AxisSumGust24 = AxisSumGust24 + SixHrAxisGust(i + k)
                     If SixHrAxisGust(i + k) < AxisMinGust24 Then
                         AxisMinGust24 = SixHrAxisGust(i + k)
-                    ElseIf SixHrAxisGust(i + k) > AxisMaxGust24 Then
+                    End If
+                    If SixHrAxisGust(i + k) > AxisMaxGust24 Then
                         AxisMaxGust24 = SixHrAxisGust(i + k)
                     End If
                     'setup allied
                     AlliedSumVis24 = AlliedSumVis24 + SixHrAlliedVis(i + k)
                     If SixHrAlliedVis(i + k) < AlliedMinVis24 Then
                         AlliedMinVis24 = SixHrAlliedVis(i + k)
-                    ElseIf SixHrAlliedVis(i + k) > AlliedMaxVis24 Then
+                    End If
+                    If SixHrAlliedVis(i + k) > AlliedMaxVis24 Then
                         AlliedMaxVis24 = SixHrAlliedVis(i + k)
                     End If
                     AlliedSumWS24 = AlliedSumWS24 + SixHrAlliedWS(i + k)
                     If SixHrAlliedWS(i + k) < AlliedMinWS24 Then
                         AlliedMinWS24 = SixHrAlliedWS(i + k)
-                    ElseIf SixHrAlliedWS(i + k) > AlliedMaxWS24 Then
+                    End If
+                    If SixHrAlliedWS(i + k) > AlliedMaxWS24 Then
                         AlliedMaxWS24 = SixHrAlliedWS(i + k)
                     End If
                     AlliedSumWD24 = AlliedSumWD24 + SixHrAlliedWD(i + k)
                     If SixHrAlliedWD(i + k) < AlliedMinWD24 Then
                         AlliedMinWD24 = SixHrAlliedWD(i + k)
-                    ElseIf SixHrAlliedWD(i + k) > AlliedMaxWD24 Then
+                    End If
+                    If SixHrAlliedWD(i + k) > AlliedMaxWD24 Then
                         AlliedMaxWD24 = SixHrAlliedWD(i + k)
                     End If
                     AlliedSumGust24 = AlliedSumGust24 + SixHrAlliedGust(i + k)
                     If SixHrAlliedGust(i + k) < AlliedMinGust24 Then
                         AlliedMinGust24 = SixHrAlliedGust(i + k)
-                    ElseIf SixHrAlliedGust(i + k) > AlliedMaxGust24 Then
+                    End If
+                    If SixHrAlliedGust(i + k) > AlliedMaxGust24 Then
                         AlliedMaxGust24 = SixHrAlliedGust(i + k)
                     End If
                 Next k
@@ -548,10 +564,10 @@ Partial Public Module modWeather
                 ' Each outlook is built from the hour's own value plus the window's mean, minimum
                 ' and maximum. The 6-hour and 24-hour calls differ only in the window statistics
                 ' passed in.
-                strAxis6outlook = Forecast(AxisTempCondition, AxisSumVis6, AxisMinVis6, AxisMaxVis6, AxisTempWS, AxisSumWS6, AxisMinWS6, AxisMaxWS6, AxisTempWD, AxisSumWD6, AxisMinWD6, AxisMaxWD6, AxisTempWS, AxisSumGust6, AxisMinGust6, AxisMaxGust6)
-                strAxis24outlook = Forecast(AxisTempCondition, AxisSumVis24, AxisMinVis24, AxisMaxVis24, AxisTempWS, AxisSumWS24, AxisMinWS24, AxisMaxWS24, AxisTempWD, AxisSumWD24, AxisMinWD24, AxisMaxWD24, AxisTempWS, AxisSumGust24, AxisMinGust24, AxisMaxGust24)
-                strAllied6outlook = Forecast(AlliedTempCondition, AlliedSumVis6, AlliedMinVis6, AlliedMaxVis6, AlliedTempWS, AlliedSumWS6, AlliedMinWS6, AlliedMaxWS6, AlliedTempWD, AlliedSumWD6, AlliedMinWD6, AlliedMaxWD6, AlliedTempWS, AlliedSumGust6, AlliedMinGust6, AlliedMaxGust6)
-                strAllied24outlook = Forecast(AlliedTempCondition, AlliedSumVis24, AlliedMinVis24, AlliedMaxVis24, AlliedTempWS, AlliedSumWS24, AlliedMinWS24, AlliedMaxWS24, AlliedTempWD, AlliedSumWD24, AlliedMinWD24, AlliedMaxWD24, AlliedTempWS, AlliedSumGust24, AlliedMinGust24, AlliedMaxGust24)
+                strAxis6outlook = Forecast(AxisTempCondition, AxisSumVis6, AxisMinVis6, AxisMaxVis6, AxisTempWS, AxisSumWS6, AxisMinWS6, AxisMaxWS6, AxisTempWD, AxisSumWD6, AxisMinWD6, AxisMaxWD6, AxisTempGust, AxisSumGust6, AxisMinGust6, AxisMaxGust6)
+                strAxis24outlook = Forecast(AxisTempCondition, AxisSumVis24, AxisMinVis24, AxisMaxVis24, AxisTempWS, AxisSumWS24, AxisMinWS24, AxisMaxWS24, AxisTempWD, AxisSumWD24, AxisMinWD24, AxisMaxWD24, AxisTempGust, AxisSumGust24, AxisMinGust24, AxisMaxGust24)
+                strAllied6outlook = Forecast(AlliedTempCondition, AlliedSumVis6, AlliedMinVis6, AlliedMaxVis6, AlliedTempWS, AlliedSumWS6, AlliedMinWS6, AlliedMaxWS6, AlliedTempWD, AlliedSumWD6, AlliedMinWD6, AlliedMaxWD6, AlliedTempGust, AlliedSumGust6, AlliedMinGust6, AlliedMaxGust6)
+                strAllied24outlook = Forecast(AlliedTempCondition, AlliedSumVis24, AlliedMinVis24, AlliedMaxVis24, AlliedTempWS, AlliedSumWS24, AlliedMinWS24, AlliedMaxWS24, AlliedTempWD, AlliedSumWD24, AlliedMinWD24, AlliedMaxWD24, AlliedTempGust, AlliedSumGust24, AlliedMinGust24, AlliedMaxGust24)
 
                 ' The four outlooks are written back onto the rest-of-day row for this hour,
                 ' matched by sector and sequence number. Next-day rows keep the 'undefined'

@@ -357,56 +357,64 @@ Partial Public Module modWeather
                     dblAxisVisAverage6 = (dblAxisVisAverage6 + AxisVis(y + x))
                     If AxisVis(y + x) < intAxisVisMin6 Then
                         intAxisVisMin6 = AxisVis(y + x)
-                    ElseIf AxisVis(y + x) > intAxisVisMax6 Then
+                    End If
+                    If AxisVis(y + x) > intAxisVisMax6 Then
                         intAxisVisMax6 = AxisVis(y + x)
                     End If
 
                     dblAxisWSAverage6 = (dblAxisWSAverage6 + AxisWS(y + x))
                     If AxisWS(y + x) < dblAxisWSMin6 Then
                         dblAxisWSMin6 = AxisWS(y + x)
-                    ElseIf AxisWS(y + x) > dblAxisWSMax6 Then
+                    End If
+                    If AxisWS(y + x) > dblAxisWSMax6 Then
                         dblAxisWSMax6 = AxisWS(y + x)
                     End If
 
                     dblAxisWDAverage6 = (dblAxisWDAverage6 + AxisWD(y + x))
                     If AxisWD(y + x) < dblAxisWDMin6 Then
                         dblAxisWDMin6 = AxisWD(y + x)
-                    ElseIf AxisWD(y + x) > dblAxisWDMax6 Then
+                    End If
+                    If AxisWD(y + x) > dblAxisWDMax6 Then
                         dblAxisWDMax6 = AxisWD(y + x)
                     End If
 
                     dblAxisWGAverage6 = (dblAxisWGAverage6 + AxisWG(y + x))
                     If AxisWG(y + x) < dblAxisWGMin6 Then
                         dblAxisWGMin6 = AxisWG(y + x)
-                    ElseIf AxisWG(y + x) > dblAxisWGMax6 Then
+                    End If
+                    If AxisWG(y + x) > dblAxisWGMax6 Then
                         dblAxisWGMax6 = AxisWG(y + x)
                     End If
 
                     dblAlliedVisAverage6 = (dblAlliedVisAverage6 + AlliedVis(y + x))
                     If AlliedVis(y + x) < intAlliedVisMin6 Then
                         intAlliedVisMin6 = AlliedVis(y + x)
-                    ElseIf AlliedVis(y + x) > intAlliedVisMax6 Then
+                    End If
+                    If AlliedVis(y + x) > intAlliedVisMax6 Then
                         intAlliedVisMax6 = AlliedVis(y + x)
                     End If
 
                     dblAlliedWSAverage6 = (dblAlliedWSAverage6 + AlliedWS(y + x))
                     If AlliedWS(y + x) < dblAlliedWSMin6 Then
                         dblAlliedWSMin6 = AlliedWS(y + x)
-                    ElseIf AlliedWS(y + x) > dblAlliedWSMax6 Then
+                    End If
+                    If AlliedWS(y + x) > dblAlliedWSMax6 Then
                         dblAlliedWSMax6 = AlliedWS(y + x)
                     End If
 
                     dblAlliedWDAverage6 = (dblAlliedWDAverage6 + AlliedWD(y + x))
                     If AlliedWD(y + x) < dblAlliedWDMin6 Then
                         dblAlliedWDMin6 = AlliedWD(y + x)
-                    ElseIf AlliedWD(y + x) > dblAlliedWDMax6 Then
+                    End If
+                    If AlliedWD(y + x) > dblAlliedWDMax6 Then
                         dblAlliedWDMax6 = AlliedWD(y + x)
                     End If
 
                     dblAlliedWGAverage6 = (dblAlliedWGAverage6 + AlliedWG(y + x))
                     If AlliedWG(y + x) < dblAlliedWGMin6 Then
                         dblAlliedWGMin6 = AlliedWG(y + x)
-                    ElseIf AlliedWG(y + x) > dblAlliedWGMax6 Then
+                    End If
+                    If AlliedWG(y + x) > dblAlliedWGMax6 Then
                         dblAlliedWGMax6 = AlliedWG(y + x)
                     End If
 
@@ -431,56 +439,64 @@ Partial Public Module modWeather
                     dblAxisVisAverage24 = (dblAxisVisAverage24 + AxisVis(y + x))
                     If AxisVis(y + x) < intAxisVisMin24 Then
                         intAxisVisMin24 = AxisVis(y + x)
-                    ElseIf AxisVis(y + x) > intAxisVisMax24 Then
+                    End If
+                    If AxisVis(y + x) > intAxisVisMax24 Then
                         intAxisVisMax24 = AxisVis(y + x)
                     End If
 
                     dblAxisWSAverage24 = (dblAxisWSAverage24 + AxisWS(y + x))
                     If AxisWS(y + x) < dblAxisWSMin24 Then
                         dblAxisWSMin24 = AxisWS(y + x)
-                    ElseIf AxisWS(y + x) > dblAxisWSMax24 Then
+                    End If
+                    If AxisWS(y + x) > dblAxisWSMax24 Then
                         dblAxisWSMax24 = AxisWS(y + x)
                     End If
 
                     dblAxisWDAverage24 = (dblAxisWDAverage24 + AxisWD(y + x))
                     If AxisWD(y + x) < dblAxisWDMin24 Then
                         dblAxisWDMin24 = AxisWD(y + x)
-                    ElseIf AxisWD(y + x) > dblAxisWDMax24 Then
+                    End If
+                    If AxisWD(y + x) > dblAxisWDMax24 Then
                         dblAxisWDMax24 = AxisWD(y + x)
                     End If
 
                     dblAxisWGAverage24 = (dblAxisWGAverage24 + AxisWG(y + x))
                     If AxisWG(y + x) < dblAxisWGMin24 Then
                         dblAxisWGMin24 = AxisWG(y + x)
-                    ElseIf AxisWG(y + x) > dblAxisWGMax24 Then
+                    End If
+                    If AxisWG(y + x) > dblAxisWGMax24 Then
                         dblAxisWGMax24 = AxisWG(y + x)
                     End If
 
                     dblAlliedVisAverage24 = (dblAlliedVisAverage24 + AlliedVis(y + x))
                     If AlliedVis(y + x) < intAlliedVisMin24 Then
                         intAlliedVisMin24 = AlliedVis(y + x)
-                    ElseIf AlliedVis(y + x) > intAlliedVisMax24 Then
+                    End If
+                    If AlliedVis(y + x) > intAlliedVisMax24 Then
                         intAlliedVisMax24 = AlliedVis(y + x)
                     End If
 
                     dblAlliedWSAverage24 = (dblAlliedWSAverage24 + AlliedWS(y + x))
                     If AlliedWS(y + x) < dblAlliedWSMin24 Then
                         dblAlliedWSMin24 = AlliedWS(y + x)
-                    ElseIf AlliedWS(y + x) > dblAlliedWSMax24 Then
+                    End If
+                    If AlliedWS(y + x) > dblAlliedWSMax24 Then
                         dblAlliedWSMax24 = AlliedWS(y + x)
                     End If
 
                     dblAlliedWDAverage24 = (dblAlliedWDAverage24 + AlliedWD(y + x))
                     If AlliedWD(y + x) < dblAlliedWDMin24 Then
                         dblAlliedWDMin24 = AlliedWD(y + x)
-                    ElseIf AlliedWD(y + x) > dblAlliedWDMax24 Then
+                    End If
+                    If AlliedWD(y + x) > dblAlliedWDMax24 Then
                         dblAlliedWDMax24 = AlliedWD(y + x)
                     End If
 
                     dblAlliedWGAverage24 = (dblAlliedWGAverage24 + AlliedWG(y + x))
                     If AlliedWG(y + x) < dblAlliedWGMin24 Then
                         dblAlliedWGMin24 = AlliedWG(y + x)
-                    ElseIf AlliedWG(y + x) > dblAlliedWGMax24 Then
+                    End If
+                    If AlliedWG(y + x) > dblAlliedWGMax24 Then
                         dblAlliedWGMax24 = AlliedWG(y + x)
                     End If
 
@@ -499,15 +515,15 @@ Partial Public Module modWeather
 
                 'forecasting weather here****************************
 
-                AxisOut6hr(y) = Forecast(intAxisVisShort, dblAxisVisAverage6, intAxisVisMin6, intAxisVisMax6, intAxisWSShort, dblAxisWSAverage6, dblAxisWSMin6, dblAxisWSMax6, intAxisWDShort, dblAxisWDAverage6, dblAxisWDMin6, dblAxisWDMax6, intAxisWSShort, dblAxisWGAverage6, dblAxisWGMin6, dblAxisWGMax6)
+                AxisOut6hr(y) = Forecast(intAxisVisShort, dblAxisVisAverage6, intAxisVisMin6, intAxisVisMax6, intAxisWSShort, dblAxisWSAverage6, dblAxisWSMin6, dblAxisWSMax6, intAxisWDShort, dblAxisWDAverage6, dblAxisWDMin6, dblAxisWDMax6, intAxisWGShort, dblAxisWGAverage6, dblAxisWGMin6, dblAxisWGMax6)
 
                 ' Takes the same current-hour values as the 6-hour call and differs only in the
                 ' 24-hour average and extremes. Both horizons therefore start from the same hour.
-                AxisOut24hr(y) = Forecast(intAxisVisShort, dblAxisVisAverage24, intAxisVisMin24, intAxisVisMax24, intAxisWSShort, dblAxisWSAverage24, dblAxisWSMin24, dblAxisWSMax24, intAxisWDShort, dblAxisWDAverage24, dblAxisWDMin24, dblAxisWDMax24, intAxisWSShort, dblAxisWGAverage24, dblAxisWGMin24, dblAxisWGMax24)
+                AxisOut24hr(y) = Forecast(intAxisVisShort, dblAxisVisAverage24, intAxisVisMin24, intAxisVisMax24, intAxisWSShort, dblAxisWSAverage24, dblAxisWSMin24, dblAxisWSMax24, intAxisWDShort, dblAxisWDAverage24, dblAxisWDMin24, dblAxisWDMax24, intAxisWGShort, dblAxisWGAverage24, dblAxisWGMin24, dblAxisWGMax24)
 
-                AlliedOut6hr(y) = Forecast(intAlliedVisShort, dblAlliedVisAverage6, intAlliedVisMin6, intAlliedVisMax6, intAlliedWSShort, dblAlliedWSAverage6, dblAlliedWSMin6, dblAlliedWSMax6, intAlliedWDShort, dblAlliedWDAverage6, dblAlliedWDMin6, dblAlliedWDMax6, intAlliedWSShort, dblAlliedWGAverage6, dblAlliedWGMin6, dblAlliedWGMax6)
+                AlliedOut6hr(y) = Forecast(intAlliedVisShort, dblAlliedVisAverage6, intAlliedVisMin6, intAlliedVisMax6, intAlliedWSShort, dblAlliedWSAverage6, dblAlliedWSMin6, dblAlliedWSMax6, intAlliedWDShort, dblAlliedWDAverage6, dblAlliedWDMin6, dblAlliedWDMax6, intAlliedWGShort, dblAlliedWGAverage6, dblAlliedWGMin6, dblAlliedWGMax6)
 
-                AlliedOut24hr(y) = Forecast(intAlliedVisShort, dblAlliedVisAverage24, intAlliedVisMin24, intAlliedVisMax24, intAlliedWSShort, dblAlliedWSAverage24, dblAlliedWSMin24, dblAlliedWSMax24, intAlliedWDShort, dblAlliedWDAverage24, dblAlliedWDMin24, dblAlliedWDMax24, intAlliedWSShort, dblAlliedWGAverage24, dblAlliedWGMin24, dblAlliedWGMax24)
+                AlliedOut24hr(y) = Forecast(intAlliedVisShort, dblAlliedVisAverage24, intAlliedVisMin24, intAlliedVisMax24, intAlliedWSShort, dblAlliedWSAverage24, dblAlliedWSMin24, dblAlliedWSMax24, intAlliedWDShort, dblAlliedWDAverage24, dblAlliedWDMin24, dblAlliedWDMax24, intAlliedWGShort, dblAlliedWGAverage24, dblAlliedWGMin24, dblAlliedWGMax24)
 
                 ' The row is found by recomputing its sequence number as CampaignDate + (y + 1)
                 ' hours, which matches slot y. Stored rows in slots 0 to 23 get their outlooks
@@ -526,6 +542,7 @@ Partial Public Module modWeather
             ' The failure is shown and not rethrown, so the caller carries on as if the sub had
             ' finished. Err.Number and Err.Description here describe the caught exception.
             MessageBox("modWeather.subIncrementWeather: " & Err.Number & " " & Err.Description, 16)
+            If rsTempWeather IsNot Nothing AndAlso rsTempWeather.State > 0 Then rsTempWeather.Close()
         End Try
 
     End Sub

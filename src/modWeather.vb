@@ -118,11 +118,15 @@ Partial Public Module modWeather
                 WindGustMax = rsClimate.Fields("Wind_Gust_Max").Value
                 WindTurbulenceMax = rsClimate.Fields("Wind_Turbulence_Max").Value
             End If
-            ' An exception above skips this Close, leaving the recordset open.
+            ' An exception above skips this Close; the Finally block then closes the recordset.
             rsClimate.Close()
             rsClimate = Nothing
         Catch ex As Exception
             MessageBox("modWeather.subLoadClimate: " & Err.Number & " " & Err.Description, MsgBoxStyle.Critical)
+        Finally
+            If rsClimate IsNot Nothing AndAlso rsClimate.State > 0 Then
+                rsClimate.Close()
+            End If
         End Try
     End Sub
 

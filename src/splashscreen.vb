@@ -36,7 +36,11 @@ Public Class splashscreen
             ' Load does not return during this loop, so messages must be pumped here or the Tick
             ' and Click handlers could never set the flag.
             Application.DoEvents()
-            If intKillFlag = 1 Then Exit Sub
+            If intKillFlag = 1 Then
+                objTimer.Stop()
+                objTimer.Dispose()
+                Exit Sub
+            End If
         Loop
     End Sub
 

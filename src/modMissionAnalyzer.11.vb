@@ -133,8 +133,8 @@ Partial Module modMissionAnalyzer
 			blnParatroopers = True
 			isDriveable = False
 			
-			' Remove all occurrences of the tab literal from debriefing and remove all occurrences of two spaces. Then trim and split on datablock.
-			Words = Split(Trim(Replace(Replace(strLine, "  ", " "), "\t", "")), " ")
+			' Tabs count as spaces and runs of spaces as one. Then trim and split on datablock.
+			Words = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 			
 			' Time of the event
 			dtTime = Trim(Words(0))

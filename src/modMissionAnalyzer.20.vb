@@ -61,7 +61,7 @@ Partial Module modMissionAnalyzer
 
         Try
             hasDropMissionOccurred = False
-            strFields = Split(Trim(Replace(Replace(strLine, "  ", " "), "\t", "")), " ")
+            strFields = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
             ' "r01001(0)" gives airframe "r01001" and flight "r0100".
             strFlight = strFields(1)
             If InStr(strFlight, "(") > 0 Then strFlight = Left(strFlight, InStr(strFlight, "(") - 1)

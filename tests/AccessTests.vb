@@ -1,6 +1,6 @@
 ''' <summary>
-''' Issue "Database schema, and the MS Access stand-in": the jobs on a profile switched to the
-''' Access stand-in file (SQLite, made from db/schema.sql), through their Access SQL branches.
+''' The jobs on a profile switched to the MS Access stand-in file (SQLite, made from
+''' db/schema.sql), through their Access SQL branches.
 ''' </summary>
 <Collection("program")>
 Public Class AccessTests

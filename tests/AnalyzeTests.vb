@@ -1,4 +1,4 @@
-''' <summary>Issue "Job: analyze the last mission" (and the analyzer rules of issue "Mission analyzer: its missing members").</summary>
+''' <summary>Analyze Last Mission, and the analyzer rules it rests on.</summary>
 <Collection("program")>
 Public Class AnalyzeTests
     Private Const Mission As String = "SE-TestTheatre-194206151300"
@@ -79,7 +79,7 @@ Public Class AnalyzeTests
     End Sub
 
     ''' <summary>
-    ''' Issue "Trains and vehicle columns": a truck column parked in the template is stored at the
+    ''' A truck column parked in the template is stored at the
     ''' import and built as three statics; the log destroys its first one, the GAZ_AA; after a restart
     ''' the next build finds its row one weaker, the loss against that member's slot, and places the
     ''' two ZIS5 only.
@@ -144,7 +144,7 @@ Public Class AnalyzeTests
     End Sub
 
     ''' <summary>
-    ''' Issue "Mission analyzer: its missing members": the rules the analysis rests on, through extra
+    ''' The rules the analysis rests on, through extra
     ''' log lines. A second hit sinks the cruiser (isSunk); aircraft 2 of r0100 lands far away, then
     ''' on its field (subAddPenaltyToAirframe, subCancelAirframePenalties) while aircraft 1's penalty
     ''' stays; g0100 drops its supply before its crew bails out, so its drop order (due later) stays

@@ -1,7 +1,6 @@
 ''' <summary>
-''' Issue "Job: build the next mission" (Build Next Mission button), with the rules of issues
-''' "modComplexGround" (routes along the networks) and "Mission builder" (freight, combined units,
-''' ship speed) that the build rests on.
+''' Build Next Mission, with the rules the build rests on: routes along the networks
+''' (modComplexGround), freight, combined units and ship speed.
 ''' </summary>
 <Collection("program")>
 Public Class BuildTests

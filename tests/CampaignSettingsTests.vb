@@ -1,4 +1,4 @@
-''' <summary>Issue "Campaign settings: load, save and factory defaults".</summary>
+''' <summary>Campaign settings: load, save and factory defaults.</summary>
 <Collection("program")>
 Public Class CampaignSettingsTests
 

@@ -1,4 +1,4 @@
-''' <summary>Issue "Job: advance the clock, flush the database, remove missions in progress".</summary>
+''' <summary>Advance the clock, flush the database, remove missions in progress.</summary>
 <Collection("program")>
 Public Class ClockTests
     ''' <summary>The test campaign imported with the Initialize button, with fuel tracking, refit delays and recon decay on.</summary>

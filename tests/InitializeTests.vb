@@ -1,4 +1,4 @@
-''' <summary>Issue "Job: initialize a campaign from a template mission": the Initialize Campaign button.</summary>
+''' <summary>Initialize a campaign from a template mission: the Initialize Campaign button.</summary>
 <Collection("program")>
 Public Class InitializeTests
     ''' <summary>Starts the program, types host and theatre, presses the button and picks the template in its file dialog.</summary>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue "Job: start, database profiles, options, connection test, quit".
+''' Start, database profiles, options, connection test, quit.
 ''' </summary>
 <Collection("program")>
 Public Class ProfilesTests

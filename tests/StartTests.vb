@@ -1,4 +1,4 @@
-''' <summary>Issue "Build and start" and "Job: start, database profiles": the program starts as it starts itself.</summary>
+''' <summary>The program starts as it starts itself, with its database profiles.</summary>
 <Collection("program")>
 Public Class StartTests
     <Fact>

@@ -1,4 +1,4 @@
-''' <summary>Issue "Job: web service report, help links, credits": the cycle report to the campaign's web
+''' <summary>The cycle report to the campaign's web
 ''' service (the stand-in stubs/WebService/webservice.py), the Help menu's links and credits.</summary>
 <Collection("program")>
 Public Class WebServiceTests

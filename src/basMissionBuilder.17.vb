@@ -34,7 +34,7 @@ Partial Module basMissionBuilder
         rsMissionFriendlies = New ADODB.Recordset
         Dim strSQL As String
         Dim strBuildingName, strNationality, strAngle As String
-        Dim err_Renamed As Exception
+        Dim ex As Exception
 
         Try
 
@@ -184,7 +184,7 @@ Partial Module basMissionBuilder
                 rsMissionFriendlies.Close()
             End If
 
-        Catch err_Renamed
+        Catch ex
             ' Markers, buildings and queued inserts appended before the error remain in the module
             ' strings, and the mission build continues after the message.
             MessageBox("basMissionBuilder.subGenerateFrontMarkers: " & VB.Err.Number & " " & VB.Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)

@@ -18,7 +18,7 @@ Module basMissionBuilder
 		Dim cnt As Integer
 		Dim i As Integer
 		Dim element As Integer
-		Dim rs_Renamed As New Recordset
+		Dim rsWay As New Recordset
 		Dim strSQL As String
 		Dim strWaypointList As String = ""
 		Dim strFirstWaypoint As String = ""
@@ -37,7 +37,7 @@ Module basMissionBuilder
 		Dim strChiefType As String
 		Dim strEndAltitude As String = ""
 		
-		Dim rs_Renamed1 As New Recordset
+		Dim rsSub As New Recordset
 		Dim strStartingPositions As String
 		Dim strLeadChiefName As String
 		Dim strWaypointCount As String
@@ -81,10 +81,10 @@ Module basMissionBuilder
 
             ' Get the mobility
             strSQL = "SELECT * FROM Waypoints WHERE Mission_Name = '" & strLastMissionName & "' " & "AND Unit_Group = '" & rsUnits.Fields.Item("Obj_Group_Name").Value & "' " & "AND Reached = 0 ORDER BY Way_Nbr"
-            openDBRecordset(item, rs_Renamed, strSQL)
+            openDBRecordset(item, rsWay, strSQL)
 
-            If rs_Renamed.EOF Then
-                rs_Renamed.Close()
+            If rsWay.EOF Then
+                rsWay.Close()
                 ' If the mobile element does not have any waypoints, go to either the subInitiateSeaMission(), subInitiateRailMission(), or subInitiateGroundMission() sub.
 
                 Select Case UCase(Left(rsUnits.Fields.Item("Object_Class").Value, 1))
@@ -143,18 +143,18 @@ Module basMissionBuilder
                 If UCase(Left(rsUnits.Fields.Item("Object_Class").Value, 1)) = "R" Then
 
                     ' Railcars, 20 km/h
-                    strFirstWaypoint = "  " & strPad(intSurfaceX) & " " & strPad(intSurfaceY) & " 20.00 " & CInt(rs_Renamed.Fields.Item("Delay").Value) & " NNN " & rsUnits.Fields.Item("Number_Name").Value & vbNewLine
+                    strFirstWaypoint = "  " & strPad(intSurfaceX) & " " & strPad(intSurfaceY) & " 20.00 " & CInt(rsWay.Fields.Item("Delay").Value) & " NNN " & rsUnits.Fields.Item("Number_Name").Value & vbNewLine
 
                 ElseIf UCase(Left(rsUnits.Fields("Object_Class").Value, 1)) = "S" Then
 
                     'get the average damage of the ship
                     getShipDamageValues(rsUnits.Fields("Obj_Group_Name").Value, remainingFuel, maxamount)
 
-                    Dim strTheHeader As Object = "  " & strPad(intSurfaceX) & " " & strPad(intSurfaceY) & " 120.00 " & CInt(rs_Renamed.Fields.Item("Delay").Value) & " NNN "
+                    Dim strTheHeader As Object = "  " & strPad(intSurfaceX) & " " & strPad(intSurfaceY) & " 120.00 " & CInt(rsWay.Fields.Item("Delay").Value) & " NNN "
                     'ships, speeds up to 120 knots
-                    strFirstWaypoint = strTheHeader & strShipSpeed(Math.Min((1 - remainingFuel) * rsUnits.Fields("Speed").Value / 3600, rs_Renamed.Fields("Way_Speed").Value)) & vbNewLine
+                    strFirstWaypoint = strTheHeader & strShipSpeed(Math.Min((1 - remainingFuel) * rsUnits.Fields("Speed").Value / 3600, rsWay.Fields("Way_Speed").Value)) & vbNewLine
                 Else
-                    strFirstWaypoint = "  " & strPad(intSurfaceX) & " " & strPad(intSurfaceY) & " 120.00 " & CInt(rs_Renamed.Fields.Item("Delay").Value) & " NNN " & rsUnits.Fields.Item("Number_Name").Value & vbNewLine
+                    strFirstWaypoint = "  " & strPad(intSurfaceX) & " " & strPad(intSurfaceY) & " 120.00 " & CInt(rsWay.Fields.Item("Delay").Value) & " NNN " & rsUnits.Fields.Item("Number_Name").Value & vbNewLine
                 End If
 
                 strLastX = strPad(intSurfaceX)
@@ -163,7 +163,7 @@ Module basMissionBuilder
 
                 ' Determine the subgroups for this group
                 ' Insert the formation first
-                Do While Not rs_Renamed.EOF
+                Do While Not rsWay.EOF
 
                     ' Initialize the counters
                     intWP = 1
@@ -172,25 +172,25 @@ Module basMissionBuilder
                     ' Place the termination value into strLine if the unit does not continue
                     ' Determine whether we are still on the same line
 
-                    Do While Not rs_Renamed.EOF
+                    Do While Not rsWay.EOF
 
-                        If dblGetDistance(strLastX, strLastY, rs_Renamed.Fields.Item("Way_X_Axis").Value, rs_Renamed.Fields.Item("Way_Y_Axis").Value) < dblMinWaypointSeparation Then
+                        If dblGetDistance(strLastX, strLastY, rsWay.Fields.Item("Way_X_Axis").Value, rsWay.Fields.Item("Way_Y_Axis").Value) < dblMinWaypointSeparation Then
 
-                            rs_Renamed.MoveNext()
+                            rsWay.MoveNext()
 
                         Else
 
-                            terrain = 0 - CInt(rs_Renamed.Fields.Item("Terrain").Value) - 1
+                            terrain = 0 - CInt(rsWay.Fields.Item("Terrain").Value) - 1
 
                             ' Check for bridge
                             ' If form is mobile and new terrain is bridge then
                             If isBridgeDestroyed(item, terrain, 0) = True Then
                                 If intWP <= 2 Then
-                                    hill = rs_Renamed.Fields.Item("Way_X_Axis").Value - rsUnits.Fields.Item("Start_X_Axis").Value
-                                    km = rs_Renamed.Fields.Item("Way_Y_Axis").Value - rsUnits.Fields.Item("Start_Y_Axis").Value
+                                    hill = rsWay.Fields.Item("Way_X_Axis").Value - rsUnits.Fields.Item("Start_X_Axis").Value
+                                    km = rsWay.Fields.Item("Way_Y_Axis").Value - rsUnits.Fields.Item("Start_Y_Axis").Value
                                     elevation = dblConvertAtan2Angle(System.Math.Atan2(km, hill))
                                     Call subMakeStationary(item, 0, elevation)
-                                    rs_Renamed.Close()
+                                    rsWay.Close()
                                     Exit Sub
                                 Else
                                     bolTerrainChanged = True
@@ -198,21 +198,21 @@ Module basMissionBuilder
                                 End If
                             End If
 
-                            If rs_Renamed.Fields.Item("Terrain").Value = 120 Then
+                            If rsWay.Fields.Item("Terrain").Value = 120 Then
                                 intWP = intWP + 1
                                 Exit Do
                             Else
-                                strLine = strLine & "  " & strPad(rs_Renamed.Fields.Item("Way_X_Axis").Value) & " " & strPad(rs_Renamed.Fields.Item("Way_Y_Axis").Value) & " " & strPad(rs_Renamed.Fields.Item("Terrain").Value) & vbNewLine
+                                strLine = strLine & "  " & strPad(rsWay.Fields.Item("Way_X_Axis").Value) & " " & strPad(rsWay.Fields.Item("Way_Y_Axis").Value) & " " & strPad(rsWay.Fields.Item("Terrain").Value) & vbNewLine
 
                                 ' Else assign rs to the variables lastx and lasty
-                                strLastX = strPad(rs_Renamed.Fields.Item("Way_X_Axis").Value)
-                                strLastY = strPad(rs_Renamed.Fields.Item("Way_Y_Axis").Value)
+                                strLastX = strPad(rsWay.Fields.Item("Way_X_Axis").Value)
+                                strLastY = strPad(rsWay.Fields.Item("Way_Y_Axis").Value)
 
                                 ' increment the counter
                                 intWP = intWP + 1
 
                                 ' move to the next position in the recordset
-                                rs_Renamed.MoveNext()
+                                rsWay.MoveNext()
                             End If
                         End If
                     Loop
@@ -227,25 +227,25 @@ Module basMissionBuilder
                     End If
 
                     ' Check to determine  whether a secondary waypoint exists
-                    If Not rs_Renamed.EOF Then
+                    If Not rsWay.EOF Then
 
                         ' Introduce a new waypoint if the terrain type changes
                         If UCase(Left(rsUnits.Fields.Item("Object_Class").Value, 1)) = "S" Then
 
-                            Dim strTheHeader As Object = "  " & strPad(rs_Renamed.Fields.Item("Way_X_Axis").Value) & " " & strPad(rs_Renamed.Fields.Item("Way_Y_Axis").Value) & " 120.00 " & CInt(rs_Renamed.Fields.Item("Delay").Value) & " NNN "
+                            Dim strTheHeader As Object = "  " & strPad(rsWay.Fields.Item("Way_X_Axis").Value) & " " & strPad(rsWay.Fields.Item("Way_Y_Axis").Value) & " 120.00 " & CInt(rsWay.Fields.Item("Delay").Value) & " NNN "
                             'ships, speeds up to 120 knots
-                            strFirstWaypoint = strTheHeader & strShipSpeed(Math.Min((1 - remainingFuel) * rsUnits.Fields("Speed").Value / 3600, rs_Renamed.Fields("Way_Speed").Value)) & vbNewLine
+                            strFirstWaypoint = strTheHeader & strShipSpeed(Math.Min((1 - remainingFuel) * rsUnits.Fields("Speed").Value / 3600, rsWay.Fields("Way_Speed").Value)) & vbNewLine
                         Else
-                            strFirstWaypoint = "  " & strPad(rs_Renamed.Fields.Item("Way_X_Axis").Value) & " " & strPad(rs_Renamed.Fields.Item("Way_Y_Axis").Value) & " " & strPad(rs_Renamed.Fields.Item("Terrain").Value) & " " & CInt(rs_Renamed.Fields.Item("Delay").Value) & " NNN " & rsUnits.Fields.Item("Number_Name").Value & vbNewLine
+                            strFirstWaypoint = "  " & strPad(rsWay.Fields.Item("Way_X_Axis").Value) & " " & strPad(rsWay.Fields.Item("Way_Y_Axis").Value) & " " & strPad(rsWay.Fields.Item("Terrain").Value) & " " & CInt(rsWay.Fields.Item("Delay").Value) & " NNN " & rsUnits.Fields.Item("Number_Name").Value & vbNewLine
                         End If
 
-                        rs_Renamed.MoveNext()
+                        rsWay.MoveNext()
 
-                        If rs_Renamed.EOF Then
-                            rs_Renamed.MovePrevious()
-                            orientation = rs_Renamed.Fields.Item("Orientation").Value
-                            strWaypointList = strWaypointList & "  " & strPad(rs_Renamed.Fields.Item("Way_X_Axis").Value) & " " & strPad(rs_Renamed.Fields.Item("Way_Y_Axis").Value) & " " & strPad(rs_Renamed.Fields.Item("Terrain").Value) & vbNewLine
-                            rs_Renamed.MoveNext()
+                        If rsWay.EOF Then
+                            rsWay.MovePrevious()
+                            orientation = rsWay.Fields.Item("Orientation").Value
+                            strWaypointList = strWaypointList & "  " & strPad(rsWay.Fields.Item("Way_X_Axis").Value) & " " & strPad(rsWay.Fields.Item("Way_Y_Axis").Value) & " " & strPad(rsWay.Fields.Item("Terrain").Value) & vbNewLine
+                            rsWay.MoveNext()
                         End If
 
                     End If
@@ -264,7 +264,7 @@ Module basMissionBuilder
 
                     ' If the mobile element does not have any waypoints, go to subMakeStationary()
                     Call subMakeStationary(item, 0, -99)
-                    rs_Renamed.Close()
+                    rsWay.Close()
 
                     Exit Try
 
@@ -403,7 +403,7 @@ ContinueLoop1:
                 End If
 
                 ' Close the current recordset
-                rs_Renamed.Close()
+                rsWay.Close()
 
             End If
 
@@ -411,22 +411,22 @@ ContinueLoop1:
             ' write the waypoint data if any exist
             If strUnitRelationship(item, rsUnits.Fields.Item("Obj_Group_Name").Value, strThisMissionSequenceNumber, strLeadChiefName) = "Leader" Then
                 strSQL = "SELECT Task_Forces.Unit_Group_Name, ObjMissionData.Quantity, ObjMissionData.Start_X_Axis, ObjMissionData.Start_Y_Axis, Object_Specifications.Mobile, ObjMissionData.Skill, ObjMissionData.Fuel, Object_Specifications.Object_Class, Object_Specifications.Fuel_Capacity, Object_Specifications.Range, Object_Specifications.Number_Name FROM Task_Forces,ObjMissionData,Object_Specifications WHERE Task_Forces.Mission_Sequence = '" & strThisMissionSequenceNumber & "' AND " & "Task_Forces.Task_Force_Name = '" & strLeadChiefName & "' AND " & "Task_Forces.Nationality = '" & rsUnits.Fields.Item("Obj_Nationality").Value & "' AND " & "Task_Forces.Task_Force_Rank = 'Subordinate' AND " & "ObjMissionData.Quantity>0 AND " & "Task_Forces.Unit_Group_Name=ObjMissionData.Obj_Group_Name AND " & "ObjMissionData.Obj_Type=Object_Specifications.Object_Type AND " & "ObjMissionData.Mission_Name='" & strLastMissionName & "' " & "ORDER BY Unit_Group_Name;"
-                openDBRecordset(item, rs_Renamed1, strSQL)
-                Do While rs_Renamed1.EOF <> True
+                openDBRecordset(item, rsSub, strSQL)
+                Do While rsSub.EOF <> True
 
-                    dSpeed = CDbl(rs_Renamed1.Fields.Item("Fuel").Value) / CDbl(rs_Renamed1.Fields.Item("Fuel_Capacity").Value) / (CS_Global_Fuel_Consumption_Multiplier / 10) * CDbl(rs_Renamed1.Fields.Item("Range").Value) * 1000
+                    dSpeed = CDbl(rsSub.Fields.Item("Fuel").Value) / CDbl(rsSub.Fields.Item("Fuel_Capacity").Value) / (CS_Global_Fuel_Consumption_Multiplier / 10) * CDbl(rsSub.Fields.Item("Range").Value) * 1000
 
-                    strChiefType = rs_Renamed1.Fields.Item("Object_Class").Value
-                    If Left(rs_Renamed1.Fields.Item("Object_Class").Value, 1) = "S" Then
+                    strChiefType = rsSub.Fields.Item("Object_Class").Value
+                    If Left(rsSub.Fields.Item("Object_Class").Value, 1) = "S" Then
                         'object/task force is a sea group
-                        subInitiateSubordinateSeaMission(item, rs_Renamed1.Fields.Item("Unit_Group_Name").Value, rsUnits.Fields.Item("Obj_Nationality").Value, rs_Renamed1.Fields.Item("Object_Class").Value, rs_Renamed1.Fields.Item("Quantity").Value, rs_Renamed1.Fields.Item("Start_X_Axis").Value, rs_Renamed1.Fields.Item("Start_Y_Axis").Value, orientation, rs_Renamed1.Fields.Item("Mobile").Value, rs_Renamed1.Fields.Item("Skill").Value, strWaypointList, dSpeed)
+                        subInitiateSubordinateSeaMission(item, rsSub.Fields.Item("Unit_Group_Name").Value, rsUnits.Fields.Item("Obj_Nationality").Value, rsSub.Fields.Item("Object_Class").Value, rsSub.Fields.Item("Quantity").Value, rsSub.Fields.Item("Start_X_Axis").Value, rsSub.Fields.Item("Start_Y_Axis").Value, orientation, rsSub.Fields.Item("Mobile").Value, rsSub.Fields.Item("Skill").Value, strWaypointList, dSpeed)
 
                     Else
-                        subInitiateSubordinateGroundMission(item, rs_Renamed1.Fields.Item("Unit_Group_Name").Value, rsUnits.Fields.Item("Obj_Nationality").Value, rs_Renamed1.Fields.Item("Object_Class").Value, rs_Renamed1.Fields.Item("Number_Name").Value, rs_Renamed1.Fields.Item("Quantity").Value, rs_Renamed1.Fields.Item("Start_X_Axis").Value, rs_Renamed1.Fields.Item("Start_Y_Axis").Value, orientation, rs_Renamed1.Fields.Item("Mobile").Value, rs_Renamed1.Fields.Item("Skill").Value, strWaypointList, dSpeed)
+                        subInitiateSubordinateGroundMission(item, rsSub.Fields.Item("Unit_Group_Name").Value, rsUnits.Fields.Item("Obj_Nationality").Value, rsSub.Fields.Item("Object_Class").Value, rsSub.Fields.Item("Number_Name").Value, rsSub.Fields.Item("Quantity").Value, rsSub.Fields.Item("Start_X_Axis").Value, rsSub.Fields.Item("Start_Y_Axis").Value, orientation, rsSub.Fields.Item("Mobile").Value, rsSub.Fields.Item("Skill").Value, strWaypointList, dSpeed)
                     End If
-                    rs_Renamed1.MoveNext()
+                    rsSub.MoveNext()
                 Loop
-                rs_Renamed1.Close()
+                rsSub.Close()
             End If
 
         Catch ex As Exception

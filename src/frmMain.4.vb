@@ -556,29 +556,29 @@ Partial Public Class frmMain
         End Try
     End Sub
     Private Sub cmdLogFileLocation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLogFileLocation.Click
-        Dim sFolder_Renamed As String
+        Dim sFolder As String
         Dim sPrompt As String
 
         sPrompt = "Locate game logfile (where coop information is written during each mission)"
         ' A cancelled dialog leaves the box untouched. Setting the box text hands storage in User
         ' to its TextChanged handler.
-        If Not BrowserDialogFile(sFolder_Renamed, sPrompt, "All files|*.*") Then Exit Sub
-        If sFolder_Renamed <> "" Then
-            txtLogFileLocation.Text = sFolder_Renamed
+        If Not BrowserDialogFile(sFolder, sPrompt, "All files|*.*") Then Exit Sub
+        If sFolder <> "" Then
+            txtLogFileLocation.Text = sFolder
         End If
     End Sub
     Private Sub cmdMissionsFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdMissionsFolder.Click
-        Dim sFolder_Renamed As String
+        Dim sFolder As String
         Dim sPrompt As String
 
         sPrompt = "Select a Folder to store all SEOW Missions for hosting etc..."
         ' A cancelled dialog or an empty choice leaves the current folder in place.
-        If Not BrowserDialogFolder(sFolder_Renamed, sPrompt) Then Exit Sub
-        If sFolder_Renamed <> "" Then
-            txtMissionFolder.Text = sFolder_Renamed
+        If Not BrowserDialogFolder(sFolder, sPrompt) Then Exit Sub
+        If sFolder <> "" Then
+            txtMissionFolder.Text = sFolder
             ' The folder is written into User directly, even while lockAllEvenement makes the
             ' TextChanged handler skip it.
-            User(TreeView.SelectedNode.Index).txtMissionFolder = sFolder_Renamed
+            User(TreeView.SelectedNode.Index).txtMissionFolder = sFolder
         End If
     End Sub
 

@@ -54,7 +54,7 @@ Partial Module modMissionAnalyzer
         Dim strAlliedEventId As String
         Dim Obj1 As String
         Dim Obj1Group As String
-        Dim Event_Renamed As String
+        Dim strEvent As String
         Dim Obj2 As String
         Dim Obj2Group As String
         Dim strFreightEventId As String
@@ -107,7 +107,7 @@ Partial Module modMissionAnalyzer
 
                             Obj1 = arrFreightParts(0)
                             Obj1Group = arrFreightParts(1)
-                            Event_Renamed = arrFreightParts(2)
+                            strEvent = arrFreightParts(2)
                             Obj2 = arrFreightParts(3)
                             Obj2Group = arrFreightParts(4)
                             strDestroyer = arrFreightParts(5)
@@ -444,7 +444,7 @@ Partial Module modMissionAnalyzer
         Dim rscTransferTo As New ADODB.Recordset
         Dim side1 As String
         Dim side2 As String
-        Dim event_Renamed As String
+        Dim strEvent As String
         Dim strLossEvent As String
         Dim strPilot As String
         Dim strSide As String
@@ -475,9 +475,9 @@ Partial Module modMissionAnalyzer
                 If InStr("|" & strAirframesLost, "|" & ptrCapture.Airframe_Name & "|") < 1 Then
                     '*** record that this airframe has been advanced
                     If CS_Aircraft_Capture = 1 Then
-                        event_Renamed = "captured by"
+                        strEvent = "captured by"
                     Else
-                        event_Renamed = "destroyed by"
+                        strEvent = "destroyed by"
                     End If
 
                     ' Any alignment other than "r" is written as Allied Forces. Obj2 and Obj2Group
@@ -491,7 +491,7 @@ Partial Module modMissionAnalyzer
                     End If
                     strLossEvent = "INSERT INTO ActionData " & _
                                                             "(Obj1, Obj1Group, Event, Obj2, Obj2Group, Mission, Y_Axis, X_Axis, EventTime) " & _
-                                                            "VALUES ('" & strSQLquote(ptrCapture.Airframe_Name) & "', '" & strSQLquote(strFlightName) & "', '" & event_Renamed & "', '" & strSQLquote(side1) & "', '" & strSQLquote(side2) & "', " & _
+                                                            "VALUES ('" & strSQLquote(ptrCapture.Airframe_Name) & "', '" & strSQLquote(strFlightName) & "', '" & strEvent & "', '" & strSQLquote(side1) & "', '" & strSQLquote(side2) & "', " & _
                                                               "'" & strSQLquote(StrMissionName) & "', " & _
                                                               "'" & CStr(CInt(ptrCapture.Y)) & "', " & _
                                                               "'" & CStr(CInt(ptrCapture.X)) & "', " & _

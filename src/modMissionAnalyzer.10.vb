@@ -23,7 +23,7 @@ Partial Module modMissionAnalyzer
 
         ' Fields used: 0 time, 2 protagonist, 3 event type, 4 damage value, 7 antagonist, last two
         ' X and Y.
-        strFields = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries) 'remove all tabs and double spaces
+        strFields = strLogFields(strLine) 'remove all tabs and double spaces
         dtEventTime = CDate(Trim(Replace(strFields(0), "\t", "")))
 
         strProtagonist = Trim(Replace(strFields(2), "\t", ""))
@@ -159,7 +159,7 @@ Partial Module modMissionAnalyzer
         Try 'strings for date/time, speed value, X, Y
 
             ' Fields used: 0 time, 2 unit, 5 speed, last two X and Y.
-            strFields = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries) '\t and  multiple spaces removed
+            strFields = strLogFields(strLine) '\t and  multiple spaces removed
             strMaxSpeedEventtime = Trim(Replace(strFields(0), "\t", ""))
             ' Seconds between the start of the last mission sequence and this event.
             lngTimeFromLastSeqnum = intMissionIntervalSeconds(strLastMissionSequenceNumber, CDate(strMaxSpeedEventtime))
@@ -277,7 +277,7 @@ Partial Module modMissionAnalyzer
         Dim oCombinedUnit As SE_CombinedUnit
 
         Try
-            strFields = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries) 'remove all tabs and double spaces
+            strFields = strLogFields(strLine) 'remove all tabs and double spaces
             ' Field 1 holds the unit name. Time, unit, speed or damage in the other handlers come
             ' from fields 0, 2 and beyond.
             strUNM = Trim(Replace(strFields(1), "\t", ""))

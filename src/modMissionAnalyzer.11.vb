@@ -134,7 +134,7 @@ Partial Module modMissionAnalyzer
 			isDriveable = False
 			
 			' Tabs count as spaces and runs of spaces as one. Then trim and split on datablock.
-			Words = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+			Words = strLogFields(strLine)
 			
 			' Time of the event
 			dtTime = Trim(Words(0))

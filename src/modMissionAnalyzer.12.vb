@@ -21,7 +21,7 @@ Partial Module modMissionAnalyzer
             ' Lines with no usable killer name, and plain "was killed at" lines, end here.
             If InStr(strLine, "has chute destroyed by _para_") > 0 Or InStr(strLine, "has chute destroyed by NONAME") > 0 Or InStr(strLine, "has chute destroyed by  at") > 0 Or InStr(strLine, "was killed at ") > 0 Then Exit Sub
             '---determine killed paratrooper---
-            strFields = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+            strFields = strLogFields(strLine)
             lngActionTime = Trim(strFields(0))
             ' The last two fields are the X and Y map coordinates.
             dblObjectX = strFields(strFields.Length - 2)

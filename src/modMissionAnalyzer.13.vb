@@ -45,7 +45,7 @@ Partial Module modMissionAnalyzer
         Try
             strLineParts = Nothing
 
-            strLineParts = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+            strLineParts = strLogFields(strLine)
 
             ' The name starts 5 characters after "Name:". For example, "Name: Bob" gives InStr =
             ' 1, so the start is 6 and Mid returns " Bob", which is trimmed below.
@@ -173,7 +173,7 @@ Partial Module modMissionAnalyzer
         Dim puprPilotRecord As Pilot_Record
 
         Try
-            strLineParts = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+            strLineParts = strLogFields(strLine)
 
             If InStr(strLine, "trying to occupy") > 0 Then
                 strAircraft = strLineParts(UBound(strLineParts))

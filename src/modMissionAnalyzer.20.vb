@@ -61,7 +61,7 @@ Partial Module modMissionAnalyzer
 
         Try
             hasDropMissionOccurred = False
-            strFields = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+            strFields = strLogFields(strLine)
             ' "r01001(0)" gives airframe "r01001" and flight "r0100".
             strFlight = strFields(1)
             If InStr(strFlight, "(") > 0 Then strFlight = Left(strFlight, InStr(strFlight, "(") - 1)
@@ -86,6 +86,11 @@ Partial Module modMissionAnalyzer
         For Each chrText In strText & ""
             If AscW(chrText) >= 32 Then strPack = strPack & chrText
         Next
+    End Function
+
+    ' The fields of an event-log line: a tab counts as a space, and a run of spaces parts two fields.
+    Private Function strLogFields(ByVal strLine As String) As String()
+        Return Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
     Private Sub setAICrewDefault(ByRef udtCrew As AICrewDisposition)

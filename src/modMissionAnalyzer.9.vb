@@ -9,7 +9,7 @@ Partial Module modMissionAnalyzer
         Try
 
             ' Tabs count as spaces, and a run of spaces leaves no empty entry in items.
-            Dim items() As String = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+            Dim items() As String = strLogFields(strLine)
             Dim EventTime As Date = CDate(Trim(Replace(items(0), "\t", "")))
             ' This drops the first nine characters, the time and its separator, as in "12:34:56 ".
             Dim strPilotName As String = Right(strLine, Len(strLine) - 9)
@@ -52,7 +52,7 @@ Partial Module modMissionAnalyzer
         Dim intIndex As Integer
         Dim isSubTarget As Boolean
 
-        Dim items() As String = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+        Dim items() As String = strLogFields(strLine)
         Dim EventTime As Date = CDate(Trim(Replace(items(0), "\t", "")))
         Dim fptr As String = Trim(Replace(items(1), "\t", ""))
         If InStr(fptr, "(") > 0 Then fptr = Left(fptr, InStr(fptr, "(") - 1)
@@ -207,7 +207,7 @@ ErrorHandler:
         Dim supplayETA As Integer
 
         Try
-            Dim items() As String = Trim(Replace(strLine, vbTab, " ")).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+            Dim items() As String = strLogFields(strLine)
             EventTime = CDate(Trim(Replace(items(0), "\t", "")))
             action = Trim(Replace(items(1), "\t", ""))
             Dim fptrOrig As String = action

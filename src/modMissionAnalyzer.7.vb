@@ -71,9 +71,9 @@ Partial Module modMissionAnalyzer
             strWaypointClause = strWaypointHeader
             strUnitClause = strUnitHeader
 
-            ' With no [CHIEFS] section, this stops at [NSTATIONARY], and both loops below then end
-            ' at once.
-            Do Until InStr(UCase(strLine), "[CHIEFS]") > 0 Or InStr(UCase(strLine), "[NSTATIONARY]") > 0
+            ' With no [CHIEFS] section, this stops at [NSTATIONARY], [ROCKET] or [BUILDINGS], and
+            ' both loops below then end at once.
+            Do Until InStr(UCase(strLine), "[CHIEFS]") > 0 Or InStr(UCase(strLine), "[NSTATIONARY]") > 0 Or InStr(UCase(strLine), "[ROCKET]") > 0 Or InStr(UCase(strLine), "[BUILDINGS]") > 0
                 strLine = srMissionMA.ReadLine
             Loop
             If InStr(UCase(strLine), "[CHIEFS]") > 0 Then

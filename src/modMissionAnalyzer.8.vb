@@ -25,6 +25,7 @@ Partial Module modMissionAnalyzer
 
             Do Until InStr(UCase(strLine), "[NSTATIONARY]") > 0 Or InStr(UCase(strLine), "[ROCKET]") > 0 Or InStr(UCase(strLine), "[BUILDINGS]") > 0 Or InStr(UCase(strLine), "[TARGET]") > 0
                 strLine = srMissionMA.ReadLine
+                If strLine Is Nothing Then Exit Sub
             Loop
 
             If InStr(UCase(strLine), "[NSTATIONARY]") > 0 Then strLine = srMissionMA.ReadLine

@@ -85,6 +85,23 @@ Public Class InitializeTests
         End Try
     End Sub
 
+    ''' <summary>A template with no [Chiefs] and no [NStationary] section: its flights are imported.</summary>
+    <Fact>
+    Public Sub TemplateWithoutGroundUnitsIsImported()
+        ResetDatabase("tests/data/campaign.sql")
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "solvonex-init-tests")
+        IO.Directory.CreateDirectory(dir)
+        Dim lines As String() = IO.File.ReadAllLines(RepoPath("tests/data/template/TestCampaign.mis"))
+        IO.File.WriteAllLines(IO.Path.Combine(dir, "Air.mis"), lines.Take(Array.IndexOf(lines, "[Chiefs]")).Concat(lines.Skip(Array.IndexOf(lines, "[Buildings]"))))
+        IO.File.Copy(RepoPath("tests/data/template/TestCampaign.properties"), IO.Path.Combine(dir, "Air.properties"), True)
+        Dim main As frmMain = Import(IO.Path.Combine(dir, "Air.mis"))
+        Try
+            Assert.Equal("Initialized g0100,r0100", CStr(Scalar("SELECT CONCAT(Campaign_Status, ' ', (SELECT GROUP_CONCAT(Obj_Group_Name ORDER BY Obj_Group_Name) FROM ObjMissionData)) FROM Sector_Status")))
+        Finally
+            QuitProgram()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub UnknownAircraftTypeFlushesTheDatabase()
         ResetDatabase("tests/data/campaign.sql")

@@ -377,10 +377,10 @@ Module basCfg
 
         LoadOneDbSection = False
 
-        ' Resizes User to exactly item + 1 entries and keeps the earlier ones. Called in order
-        ' from LoadConfigSettings, this grows the array by one each time. Called with a lower item
-        ' from OpenAndLoadOneDbSection, it drops every entry above item.
-        ReDim Preserve User(item)
+        ' Grows User to item + 1 entries and keeps the earlier ones. Called in order from
+        ' LoadConfigSettings, this grows the array by one each time. Called with a lower item
+        ' from OpenAndLoadOneDbSection, the entries above item stay.
+        If item > UBound(User) Then ReDim Preserve User(item)
 
         ' Holds the XML element name of this profile. SaveOneDbSection writes back to that name,
         ' so it must stay equal to an existing section name.
@@ -800,11 +800,13 @@ Module basCfg
 
         'Upper bound of table user.
         UserCount = UBound(User)
+        ' With no profile section in the file, User(0) is only the default entry.
+        If User(0).ProfileCode = "" Then UserCount = -1
 
         ' The new section number is UBound(User) + 2, one past the count of loaded profiles,
         ' padded as in BuildLibdataBaseSection. Example: with profiles 01 to 03 loaded, UBound is
-        ' 2 and the new name ends in 04; UBound 8 gives 10. User is not grown here, so a second
-        ' call before User grows builds the same name again.
+        ' 2 and the new name ends in 04; UBound 8 gives 10; with none loaded it ends in 01. User
+        ' is not grown here, so a second call before User grows builds the same name again.
         If UserCount + 2 < 10 Then
             strValue = LibUsersDbSection & "0" & CStr(UserCount + 2)
         Else

@@ -618,10 +618,16 @@ Partial Public Class frmMain
         ListAddDbItemInConfigFile()
 
         ' The new entry goes one past the current upper bound of User. OpenAndLoadOneDbSection has
-        ' to make User reach this index before AddAndBuildDatabaseItem reads User(item).
+        ' to make User reach this index before AddAndBuildDatabaseItem reads User(item). With no
+        ' profile loaded, the new one takes the default entry 0 and the selected empty node.
         item = VB.UBound(User) + 1
+        If User(0).ProfileCode = "" Then
+            item = 0
+            TreeView.Nodes.Clear()
+        End If
         OpenAndLoadOneDbSection(item)
         AddAndBuildDatabaseItem(item)
+        If item = 0 Then TreeView.SelectedNode = TreeView.Nodes(0)
 
         CursorDefault()
 

@@ -63,6 +63,29 @@ Public Class ProfilesTests
         End Try
     End Sub
 
+    ''' <summary>A settings file with no profile section: the added profile is DB01, takes the empty node, and is there at the next start.</summary>
+    <Fact>
+    Public Sub ProfileAddedToAFileWithNoneIsLoadedAtTheNextStart()
+        ResetDatabase()
+        Dim doc As New Xml.XmlDocument()
+        doc.Load(ConfigFile)
+        Dim settings As Xml.XmlNode = doc.SelectSingleNode("/configuration/appSettings")
+        settings.RemoveChild(settings.Item("DB01"))
+        doc.Save(ConfigFile)
+        Dim main As frmMain = StartProgram()
+        Try
+            Ui(Sub()
+                   main.MenuAddDbItem.PerformClick()
+                   Assert.Equal({"DB01"}, main.TreeView.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray())
+               End Sub)
+            QuitProgram()
+            main = StartProgram()
+            Ui(Sub() Assert.Equal("DB01", User(0).ProfileCode))
+        Finally
+            QuitProgram()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub WrongPasswordFailsAndAnEmptyDatabaseNameIsRefusedBeforeConnecting()
         ResetDatabase()

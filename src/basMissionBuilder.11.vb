@@ -11,7 +11,7 @@ Partial Module basMissionBuilder
         strTileY = "invalid"
         strCoordsToTileCode = "invalid"
         intCounter = 0
-        While intCounter < arrTileCodes.GetUpperBound(1)
+        While intCounter <= arrTileCodes.GetUpperBound(1)
             ' A null code is skipped, so that axis stays "invalid" unless another entry matches.
             If (arrTileCodes(0, intCounter) = intTileX) And (arrTileCodes(1, intCounter) IsNot DBNull.Value) Then
                 strTileX = arrTileCodes(1, intCounter)
